@@ -1,0 +1,2 @@
+Namespace ESRI.ArcGIS.esriSystem
+End Namespace
