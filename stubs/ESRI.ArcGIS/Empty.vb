@@ -1,2 +1,0 @@
-Namespace ESRI.ArcGIS.esriSystem
-End Namespace
