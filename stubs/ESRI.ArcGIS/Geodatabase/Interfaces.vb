@@ -137,3 +137,11 @@ Namespace ESRI.ArcGIS.Geodatabase
     End Interface
 
 End Namespace
+
+Namespace ESRI.ArcGIS.Geodatabase
+
+    Public Interface IDatasetName
+        Property Name As String
+    End Interface
+
+End Namespace

@@ -200,6 +200,12 @@ Namespace ESRI.ArcGIS.Geometry
             Return Factory.ToGeometry(New NG.Envelope(m_xMin, m_xMax, m_yMin, m_yMax))
         End Function
 
+        Protected Overrides Sub MapCoords(f As Func(Of Double(), Double()))
+            If IsEmpty Then Return
+            Dim a = f({m_xMin, m_yMin}), b = f({m_xMax, m_yMax})
+            PutCoords(a(0), a(1), b(0), b(1))
+        End Sub
+
         Protected Overrides Sub CopyFrom(src As GeometryBase)
             Dim e = src.Envelope
             If e.IsEmpty Then SetEmpty() Else PutCoords(e.XMin, e.YMin, e.XMax, e.YMax)

@@ -6,7 +6,7 @@ Namespace ESRI.ArcGIS.Geometry
 
     <Serializable>
     Public MustInherit Class GeometryBase
-        Implements IGeometry, IClone, IRelationalOperator, ITopologicalOperator
+        Implements IGeometry, IClone, IRelationalOperator, ITopologicalOperator, ITransform2D
 
         Private m_spatialReference As ISpatialReference
 
@@ -19,6 +19,16 @@ Namespace ESRI.ArcGIS.Geometry
         Public MustOverride ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
         Public MustOverride ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
         Public MustOverride Sub SetEmpty() Implements IGeometry.SetEmpty
+        ''' <summary>Maps every coordinate through f (moves and scales).</summary>
+        Protected MustOverride Sub MapCoords(f As Func(Of Double(), Double()))
+
+        Public Sub Move(dx As Double, dy As Double) Implements ITransform2D.Move
+            MapCoords(Function(c) New Double() {c(0) + dx, c(1) + dy})
+        End Sub
+
+        Public Sub Scale(Origin As IPoint, sx As Double, sy As Double) Implements ITransform2D.Scale
+            MapCoords(Function(c) New Double() {Origin.X + (c(0) - Origin.X) * sx, Origin.Y + (c(1) - Origin.Y) * sy})
+        End Sub
 
         Public Overridable ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
             Get

@@ -133,3 +133,12 @@ Namespace ESRI.ArcGIS.Geometry
     End Interface
 
 End Namespace
+
+Namespace ESRI.ArcGIS.Geometry
+
+    Public Interface ITransform2D
+        Sub Move(dx As Double, dy As Double)
+        Sub Scale(Origin As IPoint, sx As Double, sy As Double)
+    End Interface
+
+End Namespace

@@ -58,6 +58,12 @@ Namespace ESRI.ArcGIS.Geometry
             Return Factory.CreatePoint(New NG.Coordinate(m_x, m_y))
         End Function
 
+        Protected Overrides Sub MapCoords(f As Func(Of Double(), Double()))
+            If IsEmpty Then Return
+            Dim c = f({m_x, m_y})
+            m_x = c(0) : m_y = c(1)
+        End Sub
+
         Protected Overrides Sub CopyFrom(src As GeometryBase)
             Dim p = CType(src, Point)
             m_x = p.m_x : m_y = p.m_y

@@ -126,6 +126,14 @@ Namespace ESRI.ArcGIS.Geometry
             Next
         End Sub
 
+        Protected Overrides Sub MapCoords(f As Func(Of Double(), Double()))
+            For Each p In m_parts
+                For i = 0 To p.Count - 1
+                    p(i) = f(p(i))
+                Next
+            Next
+        End Sub
+
         Protected Overrides Sub CopyFrom(src As GeometryBase)
             m_parts.Clear()
             AddPartFrom(CType(src, PolyBase))

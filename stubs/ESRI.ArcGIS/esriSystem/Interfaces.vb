@@ -91,3 +91,13 @@ Namespace ESRI.ArcGIS.esriSystem
     End Enum
 
 End Namespace
+
+Namespace ESRI.ArcGIS.esriSystem
+
+    ''' <summary>A name object: a light-weight reference to a data object.</summary>
+    Public Interface IName
+        Property NameString As String
+        Function Open() As Object
+    End Interface
+
+End Namespace

@@ -1,0 +1,125 @@
+' Stands in for the host's Page coclass (Carto): the paper of a page layout.
+Namespace ESRI.ArcGIS.Carto
+
+    <Serializable>
+    Public Class Page
+        Implements IPage
+
+        Private m_formID As esriPageFormID = esriPageFormID.esriPageFormLetter
+        Private m_orientation As Short = 1
+        Private m_units As esriUnits = esriUnits.esriInches
+        Private m_mapping As esriPageToPrinterMapping = esriPageToPrinterMapping.esriPageMappingScale
+        Private m_stretch As Boolean
+        Private m_customWidth As Double = 8.5, m_customHeight As Double = 11
+        Private m_printerWidth As Double = 8.5, m_printerHeight As Double = 11
+
+        Public Property FormID As esriPageFormID Implements IPage.FormID
+            Get
+                Return m_formID
+            End Get
+            Set(value As esriPageFormID)
+                m_formID = value
+            End Set
+        End Property
+
+        ''' <summary>1 portrait, 2 landscape.</summary>
+        Public Property Orientation As Short Implements IPage.Orientation
+            Get
+                Return m_orientation
+            End Get
+            Set(value As Short)
+                m_orientation = value
+            End Set
+        End Property
+
+        Public Property Units As esriUnits Implements IPage.Units
+            Get
+                Return m_units
+            End Get
+            Set(value As esriUnits)
+                m_units = value
+            End Set
+        End Property
+
+        Public Property PageToPrinterMapping As esriPageToPrinterMapping Implements IPage.PageToPrinterMapping
+            Get
+                Return m_mapping
+            End Get
+            Set(value As esriPageToPrinterMapping)
+                m_mapping = value
+            End Set
+        End Property
+
+        Public Property StretchGraphicsWithPage As Boolean Implements IPage.StretchGraphicsWithPage
+            Get
+                Return m_stretch
+            End Get
+            Set(value As Boolean)
+                m_stretch = value
+            End Set
+        End Property
+
+        Private Shared Function InchesPer(u As esriUnits) As Double
+            Select Case u
+                Case esriUnits.esriCentimeters : Return 1 / 2.54
+                Case esriUnits.esriMillimeters : Return 1 / 25.4
+                Case esriUnits.esriPoints : Return 1 / 72
+                Case Else : Return 1
+            End Select
+        End Function
+
+        ''' <summary>The page's size in its units, as it lies (landscape swaps standard forms).</summary>
+        Public Sub QuerySize(ByRef Width As Double, ByRef Height As Double) Implements IPage.QuerySize
+            Dim w, h As Double
+            Select Case m_formID
+                Case esriPageFormID.esriPageFormLegal : w = 8.5 : h = 14
+                Case esriPageFormID.esriPageFormTabloid : w = 11 : h = 17
+                Case esriPageFormID.esriPageFormC : w = 17 : h = 22
+                Case esriPageFormID.esriPageFormD : w = 22 : h = 34
+                Case esriPageFormID.esriPageFormE : w = 34 : h = 44
+                Case esriPageFormID.esriPageFormA5 : w = 5.83 : h = 8.27
+                Case esriPageFormID.esriPageFormA4 : w = 8.27 : h = 11.69
+                Case esriPageFormID.esriPageFormA3 : w = 11.69 : h = 16.54
+                Case esriPageFormID.esriPageFormA2 : w = 16.54 : h = 23.39
+                Case esriPageFormID.esriPageFormA1 : w = 23.39 : h = 33.11
+                Case esriPageFormID.esriPageFormA0 : w = 33.11 : h = 46.81
+                Case esriPageFormID.esriPageFormSameAsPrinter : w = m_printerWidth : h = m_printerHeight
+                Case esriPageFormID.esriPageFormCUSTOM
+                    Width = m_customWidth : Height = m_customHeight
+                    Return
+                Case Else : w = 8.5 : h = 11
+            End Select
+            If m_orientation = 2 AndAlso m_formID <> esriPageFormID.esriPageFormSameAsPrinter Then
+                Dim s = w : w = h : h = s
+            End If
+            Width = w / InchesPer(m_units) : Height = h / InchesPer(m_units)
+        End Sub
+
+        Public Sub PutCustomSize(Width As Double, Height As Double) Implements IPage.PutCustomSize
+            m_formID = esriPageFormID.esriPageFormCUSTOM
+            m_customWidth = Width : m_customHeight = Height
+        End Sub
+
+        ''' <summary>Takes the printer's paper size (for a page of the printer's form).</summary>
+        Public Sub PrinterChanged(printer As IPrinter)
+            If printer Is Nothing OrElse printer.Paper Is Nothing Then Return
+            printer.Paper.QueryPaperSize(m_printerWidth, m_printerHeight)
+        End Sub
+
+        ''' <summary>The number of sheets the page needs on the printer: several when tiled, else one.</summary>
+        Public Function PrinterPageCount(printer As IPrinter, scale As Double, overlap As Double) As Short Implements IPage.PrinterPageCount
+            If m_mapping <> esriPageToPrinterMapping.esriPageMappingTile OrElse printer Is Nothing Then Return 1
+            Dim w, h, pw, ph As Double
+            QuerySize(w, h)
+            w *= InchesPer(m_units) * If(scale > 0, scale, 1) : h *= InchesPer(m_units) * If(scale > 0, scale, 1)
+            printer.Paper.QueryPaperSize(pw, ph)
+            Return CShort(Math.Ceiling((w - overlap) / Math.Max(0.1, pw - overlap)) * Math.Ceiling((h - overlap) / Math.Max(0.1, ph - overlap)))
+        End Function
+    End Class
+
+    <Serializable>
+    Public Class PageClass
+        Inherits Page
+    End Class
+
+End Namespace
