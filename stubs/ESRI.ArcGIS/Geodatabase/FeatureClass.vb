@@ -173,7 +173,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
 
         Public Function Search(filter As IQueryFilter, Recycling As Boolean) As IFeatureCursor Implements IFeatureClass.Search
-            Return New Cursor(Query(filter), m_fields)
+            Return New RowCursor(Query(filter), m_fields)
         End Function
 
         Public Function GetFeature(ID As Integer) As IFeature Implements IFeatureClass.GetFeature
@@ -186,7 +186,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
 
         Public Function SearchRows(QueryFilter As IQueryFilter, Recycling As Boolean) As ICursor Implements ITable.Search
-            Return New Cursor(Query(QueryFilter), m_fields)
+            Return New RowCursor(Query(QueryFilter), m_fields)
         End Function
 
         Public Function GetRow(OID As Integer) As IRow Implements ITable.GetRow

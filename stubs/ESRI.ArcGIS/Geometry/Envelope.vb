@@ -130,7 +130,7 @@ Namespace ESRI.ArcGIS.Geometry
             End If
         End Sub
 
-        Public Sub Union(inEnvelope As IEnvelope) Implements IEnvelope.Union
+        Public Overloads Sub Union(inEnvelope As IEnvelope) Implements IEnvelope.Union
             If inEnvelope Is Nothing OrElse inEnvelope.IsEmpty Then Return
             If IsEmpty Then
                 PutCoords(inEnvelope.XMin, inEnvelope.YMin, inEnvelope.XMax, inEnvelope.YMax)
@@ -139,7 +139,7 @@ Namespace ESRI.ArcGIS.Geometry
             End If
         End Sub
 
-        Public Sub Intersect(inEnvelope As IEnvelope) Implements IEnvelope.Intersect
+        Public Overloads Sub Intersect(inEnvelope As IEnvelope) Implements IEnvelope.Intersect
             If IsEmpty OrElse inEnvelope Is Nothing OrElse inEnvelope.IsEmpty Then SetEmpty() : Return
             Dim x1 = Math.Max(m_xMin, inEnvelope.XMin), y1 = Math.Max(m_yMin, inEnvelope.YMin)
             Dim x2 = Math.Min(m_xMax, inEnvelope.XMax), y2 = Math.Min(m_yMax, inEnvelope.YMax)

@@ -1,7 +1,7 @@
 ' Stands in for the host's cursors (Geodatabase ICursor / IFeatureCursor): rows handed out one by one.
 Namespace ESRI.ArcGIS.Geodatabase
 
-    Public Class Cursor
+    Public Class RowCursor
         Implements ICursor, IFeatureCursor
 
         Private ReadOnly m_rows As List(Of Feature)

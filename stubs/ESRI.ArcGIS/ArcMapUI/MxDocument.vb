@@ -1,0 +1,168 @@
+' Stands in for the host's MxDocument coclass (ArcMapUI): the open map document with its page layout and maps;
+' it raises the document events the host tells it of.
+Namespace ESRI.ArcGIS.ArcMapUI
+
+    Public Class MxDocument
+        Implements IDocument, IMxDocument, IDocumentEvents_Event
+
+        Private ReadOnly m_parent As IApplication
+        Private ReadOnly m_commandBars As ICommandBars
+        Private m_title As String = "Untitled"
+        Private m_pageLayout As IPageLayout
+        Private ReadOnly m_maps As New Maps()
+        Private m_focusMap As IMap
+        Private m_activeView As IActiveView
+        Private m_contentsView As IContentsView = New ContentsView()
+
+        Public Event NewDocument() Implements IDocumentEvents_Event.NewDocument
+        Public Event OpenDocument() Implements IDocumentEvents_Event.OpenDocument
+        Public Event CloseDocument() Implements IDocumentEvents_Event.CloseDocument
+        Public Event ActiveViewChanged() Implements IDocumentEvents_Event.ActiveViewChanged
+        Public Event MapsChanged() Implements IDocumentEvents_Event.MapsChanged
+
+        ''' <summary>A document of the given maps and page layout, shown in layout view.</summary>
+        Public Sub New(parent As IApplication, commandBars As ICommandBars, maps As IEnumerable(Of IMap), pageLayout As IPageLayout)
+            m_parent = parent : m_commandBars = commandBars
+            For Each m In maps
+                m_maps.Add(m)
+            Next
+            m_focusMap = If(m_maps.Count > 0, m_maps.Item(0), Nothing)
+            m_pageLayout = pageLayout
+            m_activeView = CType(pageLayout, IActiveView)
+        End Sub
+
+        Public Sub RaiseNewDocument()
+            RaiseEvent NewDocument()
+        End Sub
+
+        Public Sub RaiseOpenDocument()
+            RaiseEvent OpenDocument()
+        End Sub
+
+        Public Sub RaiseCloseDocument()
+            RaiseEvent CloseDocument()
+        End Sub
+
+        Public ReadOnly Property Type As esriDocumentType Implements IDocument.Type
+            Get
+                Return esriDocumentType.esriMapDocument
+            End Get
+        End Property
+
+        Public Property Title As String Implements IDocument.Title
+            Get
+                Return m_title
+            End Get
+            Set(value As String)
+                m_title = value
+            End Set
+        End Property
+
+        Public ReadOnly Property CommandBars As ICommandBars Implements IDocument.CommandBars
+            Get
+                Return m_commandBars
+            End Get
+        End Property
+
+        Public ReadOnly Property Parent As IApplication Implements IDocument.Parent
+            Get
+                Return m_parent
+            End Get
+        End Property
+
+        ''' <summary>Setting a page layout makes its data frames' maps the document's maps.</summary>
+        Public Property PageLayout As IPageLayout Implements IMxDocument.PageLayout
+            Get
+                Return m_pageLayout
+            End Get
+            Set(value As IPageLayout)
+                Dim wasActive = m_activeView Is m_pageLayout
+                m_pageLayout = value
+                Dim frameMaps = CType(value, ViewBase).Elements.OfType(Of IMapFrame)().Select(Function(f) f.Map).Where(Function(m) m IsNot Nothing).ToList()
+                If frameMaps.Count > 0 Then
+                    m_maps.Reset()
+                    For Each m In frameMaps
+                        m_maps.Add(m)
+                    Next
+                    If Not frameMaps.Contains(m_focusMap) Then m_focusMap = If(CType(value, IActiveView).FocusMap, frameMaps(0))
+                    RaiseEvent MapsChanged()
+                End If
+                If wasActive OrElse Not TypeOf m_activeView Is IMap Then
+                    m_activeView = CType(value, IActiveView)
+                Else
+                    m_activeView = CType(m_focusMap, IActiveView)
+                End If
+                RaiseEvent ActiveViewChanged()
+            End Set
+        End Property
+
+        Public Property FocusMap As IMap Implements IMxDocument.FocusMap
+            Get
+                Return m_focusMap
+            End Get
+            Set(value As IMap)
+                m_focusMap = value
+                CType(m_pageLayout, IActiveView).FocusMap = value
+                If TypeOf m_activeView Is IMap Then m_activeView = CType(value, IActiveView)
+            End Set
+        End Property
+
+        Public ReadOnly Property Maps As IMaps Implements IMxDocument.Maps
+            Get
+                Return m_maps
+            End Get
+        End Property
+
+        ''' <summary>The page layout (layout view) or the focus map (data view).</summary>
+        Public Property ActiveView As IActiveView Implements IMxDocument.ActiveView
+            Get
+                Return m_activeView
+            End Get
+            Set(value As IActiveView)
+                If TypeOf value Is IMap Then
+                    m_focusMap = CType(value, IMap)
+                    CType(m_pageLayout, IActiveView).FocusMap = m_focusMap
+                End If
+                m_activeView = value
+                RaiseEvent ActiveViewChanged()
+            End Set
+        End Property
+
+        Public ReadOnly Property ActivatedView As IActiveView Implements IMxDocument.ActivatedView
+            Get
+                Return m_activeView
+            End Get
+        End Property
+
+        Public Property CurrentContentsView As IContentsView Implements IMxDocument.CurrentContentsView
+            Get
+                Return m_contentsView
+            End Get
+            Set(value As IContentsView)
+                m_contentsView = value
+            End Set
+        End Property
+
+        Public Sub UpdateContents() Implements IMxDocument.UpdateContents
+            m_contentsView?.Refresh(Nothing)
+        End Sub
+    End Class
+
+    ''' <summary>The table of contents of the document's layers; Refresh tells the host to redraw it.</summary>
+    Public Class ContentsView
+        Implements IContentsView
+
+        Public Shared Property RefreshHandler As Action
+
+        Public ReadOnly Property Name As String Implements IContentsView.Name
+            Get
+                Return "Display"
+            End Get
+        End Property
+
+        Public Sub Refresh(item As Object) Implements IContentsView.Refresh
+            RefreshHandler?.Invoke()
+        End Sub
+    End Class
+
+End Namespace
