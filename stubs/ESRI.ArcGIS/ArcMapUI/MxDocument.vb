@@ -20,15 +20,24 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public Event ActiveViewChanged() Implements IDocumentEvents_Event.ActiveViewChanged
         Public Event MapsChanged() Implements IDocumentEvents_Event.MapsChanged
 
-        ''' <summary>A document of the given maps and page layout, shown in layout view.</summary>
-        Public Sub New(parent As IApplication, commandBars As ICommandBars, maps As IEnumerable(Of IMap), pageLayout As IPageLayout)
+        ''' <summary>The application's one document; the host gives it its content with SetContent.</summary>
+        Public Sub New(parent As IApplication, commandBars As ICommandBars)
             m_parent = parent : m_commandBars = commandBars
+        End Sub
+
+        ''' <summary>Replaces the document's content (on New and Open): its maps, page layout, focus map and view.</summary>
+        Public Sub SetContent(maps As IEnumerable(Of IMap), pageLayout As IPageLayout, focusMap As IMap, layoutView As Boolean, title As String)
+            m_maps.Reset()
             For Each m In maps
                 m_maps.Add(m)
             Next
-            m_focusMap = If(m_maps.Count > 0, m_maps.Item(0), Nothing)
+            m_focusMap = If(focusMap, If(m_maps.Count > 0, m_maps.Item(0), Nothing))
             m_pageLayout = pageLayout
-            m_activeView = CType(pageLayout, IActiveView)
+            CType(pageLayout, IActiveView).FocusMap = m_focusMap
+            m_activeView = If(layoutView OrElse m_focusMap Is Nothing, CType(pageLayout, IActiveView), CType(m_focusMap, IActiveView))
+            m_title = title
+            RaiseEvent MapsChanged()
+            RaiseEvent ActiveViewChanged()
         End Sub
 
         Public Sub RaiseNewDocument()
