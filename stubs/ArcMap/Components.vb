@@ -10,6 +10,11 @@ Public NotInheritable Class Components
     Private Shared ReadOnly s_types As New List(Of Type)
     Private Shared s_loaded As Boolean
 
+    ''' <summary>The folder the host program was started from (its original place, also when shadow-copied).</summary>
+    Public Shared Function ProgramFolder() As String
+        Return Path.GetDirectoryName(New Uri(GetType(Components).Assembly.CodeBase).LocalPath)
+    End Function
+
     ''' <summary>Loads every product assembly (*.dll) of the folder once and calls each public ComRegisterFunction with its type.</summary>
     Public Shared Sub LoadAndRegister(folder As String)
         If s_loaded Then Return
@@ -18,9 +23,10 @@ Public NotInheritable Class Components
         For Each file In Directory.GetFiles(folder, "*.dll").OrderBy(Function(f) f)
             Dim name = Path.GetFileNameWithoutExtension(file)
             If s_skip.Any(Function(p) name.StartsWith(p, StringComparison.OrdinalIgnoreCase)) Then Continue For
-            Dim asm As Assembly
+            ' An assembly already loaded (a test's reference, a shadow copy) is used as it is, so its Shared state stays one.
+            Dim asm = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(Function(a) a.GetName().Name.Equals(name, StringComparison.OrdinalIgnoreCase))
             Try
-                asm = Assembly.LoadFrom(file)
+                If asm Is Nothing Then asm = Assembly.LoadFrom(file)
             Catch ex As BadImageFormatException
                 Continue For
             End Try

@@ -21,7 +21,7 @@ Public Class MxApplication
     Public Shared Function Start(Optional documentPath As String = "", Optional showWindow As Boolean = False) As MxApplication
         Dim app As New MxApplication()
         AppRef.Running = app
-        Components.LoadAndRegister(Path.GetDirectoryName(GetType(MxApplication).Assembly.Location))
+        Components.LoadAndRegister(Components.ProgramFolder())
         app.StartExtensions()
         If documentPath <> "" Then
             app.OpenDocument(documentPath)
@@ -305,7 +305,7 @@ Public Class MxApplication
 
     Private ReadOnly Property TemplateItem(index As Integer) As String Implements ITemplates.Item
         Get
-            If index = 0 Then Return Path.Combine(Path.GetDirectoryName(GetType(MxApplication).Assembly.Location), "Normal.mxt")
+            If index = 0 Then Return Path.Combine(Components.ProgramFolder(), "Normal.mxt")
             Return If(m_documentPath = "", m_document.Title, m_documentPath)
         End Get
     End Property
