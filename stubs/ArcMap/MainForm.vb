@@ -21,7 +21,8 @@ Public Class MainForm
         Text = "ArcMap"
         Size = New Size(1100, 800)
         m_view.App = app
-        Dim split As New SplitContainer() With {.Dock = DockStyle.Fill, .SplitterDistance = 220}
+        Dim split As New SplitContainer() With {.Dock = DockStyle.Fill, .FixedPanel = FixedPanel.Panel1}
+        AddHandler Load, Sub() split.SplitterDistance = 220
         split.Panel1.Controls.Add(m_toc)
         split.Panel2.Controls.Add(m_view)
         Dim status As New StatusStrip()
@@ -171,7 +172,7 @@ Public Class MainForm
             Trace.WriteLine("Command " & progId & " failed to start: " & ex.Message)
         End Try
         If ci IsNot Nothing Then
-            named.Add(ci.Command.GetType())
+            If ci.Command IsNot Nothing Then named.Add(ci.Command.GetType())
             item.Tag = ci
             AddHandler item.Click, Sub()
                                        Run(AddressOf ci.Execute)

@@ -10,7 +10,7 @@ Namespace ESRI.ArcGIS.Carto
         Private m_extentType As esriExtentTypeEnum = esriExtentTypeEnum.esriExtentDefault
         Private m_draftMode As Boolean
         Private m_border As Object = New SimpleLineSymbol()
-        Private m_background As Object
+        Private m_background As Object = New SimpleFillSymbol() With {.Color = RgbColor.FromRgb(255, 255, 255), .Outline = Nothing}
 
         Public Property Map As IMap Implements IMapFrame.Map
             Get
