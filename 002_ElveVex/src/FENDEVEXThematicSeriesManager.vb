@@ -662,7 +662,7 @@ Public Class FENDEVEXThematicSeriesManager
         SetMapExtent(ThemeID) 'change map extent
 
         'flash it
-        vClassId = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        vClassId = CreateObject("esriFramework.AppRef").GetType()
         ' The AppRef ProgID returns the running ArcMap application, so this only works when the
         ' component runs inside that process.
         pApplication = System.Activator.CreateInstance(vClassId)

@@ -153,7 +153,7 @@ Partial Public Class ThematicSeriesPropertyPage
             Dim pApp As IApplication
             ' esriFramework.AppRef returns the running ArcGIS application from within its process.
             ' That gives access to the document's command bars.
-            tAppRefType = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+            tAppRefType = CreateObject("esriFramework.AppRef").GetType()
             oAppRef = System.Activator.CreateInstance(tAppRefType)
             pApp = CType(oAppRef, IApplication)
 

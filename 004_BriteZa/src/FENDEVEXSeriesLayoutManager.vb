@@ -153,7 +153,7 @@ Public Class FENDEVEXSeriesLayoutManager
         Dim objAppRef As Object
         ' AppRef returns the running ArcMap application, so each call looks up the document
         ' afresh.
-        objAppRef = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        objAppRef = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication
         Dim pMXDoc As IMxDocument
         Dim pPageLayout As IPageLayout
@@ -184,7 +184,7 @@ Public Class FENDEVEXSeriesLayoutManager
     ''' </summary>
     Public Sub Update(ByRef Key As String)
         Dim objAppRef As Object
-        objAppRef = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        objAppRef = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication
         Dim pMXDoc As IMxDocument
         Dim pObjCopy As IObjectCopy
@@ -217,7 +217,7 @@ Public Class FENDEVEXSeriesLayoutManager
         allKeys = LayoutCollection.GetLayoutCollectionKeys()
 
         Dim objAppRef As Object
-        objAppRef = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        objAppRef = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication
         pApp = CType(objAppRef, IApplication)
         Dim newKey As String
@@ -256,7 +256,7 @@ Public Class FENDEVEXSeriesLayoutManager
         End If
 
         Dim objAppRef As Object
-        objAppRef = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        objAppRef = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication
         pApp = CType(objAppRef, IApplication)
 
@@ -279,7 +279,7 @@ Public Class FENDEVEXSeriesLayoutManager
         If LicenseLevel(fendevexLic) < FENDEVEXLicense.FENDEVEXBasic Then Exit Sub
 
         Dim objAppRef As Object
-        objAppRef = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        objAppRef = CreateObject("esriFramework.AppRef")
         Dim pApp As IApplication
         pApp = CType(objAppRef, IApplication)
 

@@ -116,7 +116,7 @@ Public Class FENDEVEXPageLayoutManager
         Dim pAppReftype As Type
         ' AppRef returns the running application, so this class can work without a reference
         ' passed in from the extension.
-        pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppReftype = CreateObject("esriFramework.AppRef").GetType()
         pAppRef = Activator.CreateInstance(pAppReftype)
         pApp = CType(pAppRef, IApplication)
 
@@ -148,7 +148,7 @@ Public Class FENDEVEXPageLayoutManager
 
         ' Get ArcMap App
         Dim pAppReftype As Type
-        pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppReftype = CreateObject("esriFramework.AppRef").GetType()
         pAppRef = Activator.CreateInstance(pAppReftype)
         pApp = CType(pAppRef, IApplication)
 
@@ -184,7 +184,7 @@ Public Class FENDEVEXPageLayoutManager
         ' Get ArcMap App
         pCollection = LayoutCollection.GetLayoutCollectionKeys()
         Dim pAppReftype As Type
-        pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppReftype = CreateObject("esriFramework.AppRef").GetType()
         pAppRef = Activator.CreateInstance(pAppReftype)
         pApp = CType(pAppRef, IApplication)
 
@@ -229,7 +229,7 @@ Public Class FENDEVEXPageLayoutManager
 
         ' Get ArcMap App
         Dim pAppReftype As Type
-        pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppReftype = CreateObject("esriFramework.AppRef").GetType()
 
         pAppRef = Activator.CreateInstance(pAppReftype)
         pApp = CType(pAppRef, IApplication)
@@ -268,7 +268,7 @@ Public Class FENDEVEXPageLayoutManager
 
         ' Get ArcMap App
         Dim pAppReftype As Type
-        pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppReftype = CreateObject("esriFramework.AppRef").GetType()
 
         pAppRef = Activator.CreateInstance(pAppReftype)
         pApp = CType(pAppRef, IApplication)
@@ -456,7 +456,7 @@ Public Class FENDEVEXPageLayoutManager
         If LayoutCollection.CountLayouts() = 0 Then
             ' Get ArcMap App
             Dim pAppReftype As Type
-            pAppReftype = Type.GetTypeFromProgID("esriFramework.AppRef")
+            pAppReftype = CreateObject("esriFramework.AppRef").GetType()
 
             pAppRef = Activator.CreateInstance(pAppReftype)
             pApp = CType(pAppRef, IApplication)

@@ -1,4 +1,4 @@
-Imports MLCExceptionHandler
+Imports FENDEVEXExceptionHandler
 Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Geodatabase
@@ -176,7 +176,7 @@ Public NotInheritable Class CnvToAnchoredElement
             End If
 
         Catch ex As Exception
-            MLCExceptionHandler.HandledExceptionManager.ShowDialog("An error has occured while attempting to add anchor properties to the selected element" & vbCrLf & "The anchor properties were not added to the element.", , , ex)
+            FENDEVEXExceptionHandler.HandledExceptionManager.ShowDialog("An error has occured while attempting to add anchor properties to the selected element" & vbCrLf & "The anchor properties were not added to the element.", , , ex)
         End Try
     End Sub
 

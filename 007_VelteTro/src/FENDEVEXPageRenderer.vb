@@ -615,7 +615,7 @@ Friend Class FENDEVEXPageRenderer
 
         ' esriFramework.AppRef returns the running ArcMap application, so this works only inside
         ' the ArcMap process.
-        sReadReferencesFlag = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
         pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document
@@ -1091,7 +1091,7 @@ Friend Class FENDEVEXPageRenderer
         Dim sTextType As String
         Dim lMapSeriesPages As Integer
 
-        sReadReferencesFlag = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
         pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document
@@ -1726,7 +1726,7 @@ Friend Class FENDEVEXPageRenderer
         Dim pRefInstance As Object
         'Create an AppRef instance using the known ProgID
         Dim sReadReferencesFlag As System.Type
-        sReadReferencesFlag = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
         pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document

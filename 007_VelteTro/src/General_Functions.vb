@@ -72,7 +72,7 @@ Partial Module General_Functions
         Dim iApp As ESRI.ArcGIS.Framework.IApplication
 
         ' AppRef refers to the running ArcGIS application, so this only works inside that process.
-        t = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        t = CreateObject("esriFramework.AppRef").GetType()
         app = System.Activator.CreateInstance(t)
         iApp = CType(app, ESRI.ArcGIS.Framework.IApplication)
         ' ClearStatusBar takes precedence over AnimationOnly, and sMessage is ignored in both of

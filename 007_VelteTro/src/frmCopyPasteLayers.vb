@@ -68,7 +68,7 @@ Friend Class frmCopyPasteLayers
 		Dim pSubnode2 As System.Windows.Forms.TreeNode
 		Dim pSubnode3 As System.Windows.Forms.TreeNode
         ' esriFramework.AppRef gives the running application from inside the add-in.
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
         oPropertyBag = Activator.CreateInstance(pType)
         pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
 		pTOCNodes = m_pTOCLayoutsManager.TreeNodes
@@ -287,7 +287,7 @@ Friend Class frmCopyPasteLayers
 		' Nothing is changed unless the user answers Yes.
 		myResult = MsgBox("This operation can not be undone!" & vbCrLf & vbCrLf & "Copy layers to selected layouts?", MsgBoxStyle.YesNo, "Can't Undo")
 		If myResult = MsgBoxResult.No Then Exit Sub
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
         oPropertyBag = Activator.CreateInstance(pType)
         pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = pApp.Document
@@ -345,7 +345,7 @@ Friend Class frmCopyPasteLayers
         Dim pLayers As IMapLayers
 		myResult = MsgBox("This operation can not be undone!" & vbCrLf & vbCrLf & "Replace layers in selected layouts?", MsgBoxStyle.YesNo, "Can't Undo")
 		If myResult = MsgBoxResult.No Then Exit Sub
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
         oPropertyBag = Activator.CreateInstance(pType)
         pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = pApp.Document
@@ -508,7 +508,7 @@ Friend Class frmCopyPasteLayers
 		Dim pLayer As ESRI.ArcGIS.Carto.ILayer
 		Dim pMap As ESRI.ArcGIS.Carto.IMap
 		Dim pMxDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
         oPropertyBag = Activator.CreateInstance(pType)
         pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
         pMxDoc = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
@@ -675,7 +675,7 @@ Friend Class frmCopyPasteLayers
 		Dim pMxDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
 		Dim pPageLayout As ESRI.ArcGIS.Carto.IPageLayout
 		Dim pTempElement As ESRI.ArcGIS.Carto.IElement
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
         oPropertyBag = Activator.CreateInstance(pType)
         pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)

@@ -1050,7 +1050,7 @@ Friend Class frmExport
     Private Sub frmExport_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' Gets the running application through AppRef rather than through a reference passed in.
-        Dim pAppT As System.Type = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        Dim pAppT As System.Type = CreateObject("esriFramework.AppRef").GetType()
         Dim pAppO As Object = System.Activator.CreateInstance(pAppT)
         m_pApp = CType(pAppO, ESRI.Arcgis.Framework.IApplication)
 

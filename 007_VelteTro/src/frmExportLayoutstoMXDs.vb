@@ -46,7 +46,7 @@ Friend Class frmExportLayoutstoMXDs
 	End Sub
 	
 	Private Sub cmdExportLayouts_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExportLayouts.Click
-        Dim aApplication As Object = Activator.CreateInstance(Type.GetTypeFromProgID("esriFramework.AppRef"))
+        Dim aApplication As Object = CreateObject("esriFramework.AppRef")
         Dim pApplication As ESRI.ArcGIS.Framework.IApplication
         pApplication = CType(aApplication, ESRI.ArcGIS.Framework.IApplication)
 

@@ -893,7 +893,7 @@ Friend Class frmPrint
 
         Dim pType As Type
         ' AppRef returns the application this extension runs inside, not a new instance.
-        pType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pType = CreateObject("esriFramework.AppRef").GetType()
 
         obj = Activator.CreateInstance(pType)
         m_pApp = CType(obj, ESRI.ArcGIS.Framework.IApplication)

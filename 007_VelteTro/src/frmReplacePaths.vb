@@ -287,7 +287,7 @@ ErrorHandler:
 		Dim objAppObj As Object
 		
 		' Attaches to the running host application rather than starting a new one.
-		objAppType = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+		objAppType = CreateObject("esriFramework.AppRef").GetType()
 		objAppObj = System.Activator.CreateInstance(objAppType)
 		m_pApp = objAppObj
 		

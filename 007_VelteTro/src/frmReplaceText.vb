@@ -132,7 +132,7 @@ Friend Class frmReplaceText
 
         ' AppRef gives the application object of the running ArcMap process. Its document is the
         ' one whose layouts were just changed.
-        pAppType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppType = CreateObject("esriFramework.AppRef").GetType()
         pAppObject = Activator.CreateInstance(pAppType)
         pAppRef = CType(pAppObject, IApplication)
         pMxDoc = CType(pAppRef.Document, IMxDocument)
@@ -506,7 +506,7 @@ Friend Class frmReplaceText
 
 
         ' Get application root object
-        pAppType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppType = CreateObject("esriFramework.AppRef").GetType()
         pAppObject = Activator.CreateInstance(pAppType)
         pAppRef = CType(pAppObject, IApplication)
         pMxDoc = CType(pAppRef.Document, IMxDocument)

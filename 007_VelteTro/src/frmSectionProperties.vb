@@ -412,7 +412,7 @@ Friend Class frmSectionProperties
         Dim pMxDoc As IMxDocument
 
         'this forces and update command to be queued most likely due to the massive amount of data changed.
-        myAppRef = Activator.CreateInstance(System.Type.GetTypeFromProgID("esriFramework.AppRef"))
+        myAppRef = CreateObject("esriFramework.AppRef")
         ' AppRef gives the ArcMap application already running, whose document is the one to mark
         ' changed.
         pApp = myAppRef

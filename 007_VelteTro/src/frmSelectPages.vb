@@ -789,7 +789,7 @@ Friend Class frmSelectPages
 
 		' AppRef returns the running application, so no IApplication has to be passed into the
 		' form.
-		t = Type.GetTypeFromProgID("esriFramework.AppRef")
+		t = CreateObject("esriFramework.AppRef").GetType()
 		o = System.Activator.CreateInstance(t)
         m_pApp = o
 

@@ -186,7 +186,7 @@ Public Class EvnoLorManager
             ' The running application is reached through AppRef, so this only works inside the
             ' host process. Page units are captured here because GetTextSize converts every text
             ' measurement into them.
-            pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+            pAppRefType = CreateObject("esriFramework.AppRef").GetType()
             pAppRefObj = Activator.CreateInstance(pAppRefType)
             pApp = CType(pAppRefObj, IApplication)
             pMxDocument = CType(pApp.Document, IMxDocument)
@@ -469,7 +469,7 @@ End Sub
         Dim MergeWithBreakGroup As IElement
         Dim pRowElement As IElement
 
-        pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
         pAppRefObj = Activator.CreateInstance(pAppRefType)
         pApp = CType(pAppRefObj, IApplication)
         pMxDocument = CType(pApp.Document, IMxDocument)
@@ -1520,7 +1520,7 @@ End Sub
         Dim pTableSortCallBack As ITableSortCallBack
 
         'Create a temporary working database table that we can insert the listings into
-        pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
         pAppRefObj = Activator.CreateInstance(pAppRefType)
         pApp = CType(pAppRefObj, IApplication)
         pCol = New Collection
@@ -2623,7 +2623,7 @@ End Sub
 
         '-------------------------------------------------------------------------
         'Figure out how much vertical space is available
-        pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
         pAppRefObj = Activator.CreateInstance(pAppRefType)
         pApp = CType(pAppRefObj, IApplication)
 
@@ -2902,7 +2902,7 @@ End Sub
         Dim sSepArray() As String
         Dim bMergeFirstColumn As Boolean
         '-----------------------------------------------------------------------------
-        pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
         pAppRefObj = Activator.CreateInstance(pAppRefType)
         pApp = CType(pAppRefObj, IApplication)
         'Dimension the property collection
@@ -3048,7 +3048,7 @@ End Sub
         '****************************************************************************
         'The first listing on a page is built from the first row of the page,
         'the last listing from the last row, using all but the last sort column.
-        pAppRefType = Type.GetTypeFromProgID("esriFramework.AppRef")
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
         pAppRefObj = Activator.CreateInstance(pAppRefType)
         pApp = CType(pAppRefObj, IApplication)
         '----------------------------------------------------------------------

@@ -47,7 +47,7 @@ Module General_Functions
         Dim pApp As IApplication
 
         ' Get the existing instance of ArcMap. (ArcMap should already be running.)
-        Dim pType As System.Type = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        Dim pType As System.Type = CreateObject("esriFramework.AppRef").GetType()
         ' Creating esriFramework.AppRef returns a reference to the running application rather than
         ' starting a new one.
         pObject = Activator.CreateInstance(pType)

@@ -183,7 +183,7 @@ Partial Public Class SeriesIndexPropertyPage
                 End If
 
                 '++++++++++++++++++++++Refresh Layouts+++++++++++++++++++++++
-                Dim pApp_obj As System.Type = Type.GetTypeFromProgID("esriFramework.AppRef")
+                Dim pApp_obj As System.Type = CreateObject("esriFramework.AppRef").GetType()
                 ' AppRef returns the running ArcMap application, not a new instance, so the
                 ' commands below act on the open document.
                 o_pApp = Activator.CreateInstance(pApp_obj)

@@ -190,7 +190,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
         Dim sFullFilePath As String
         ' The running application is reached through its AppRef so its window can parent the modal
         ' catalog dialog.
-        oType = System.Type.GetTypeFromProgID("esriFramework.AppRef")
+        oType = CreateObject("esriFramework.AppRef").GetType()
         oObj = System.Activator.CreateInstance(oType)
         oActiveRef = CType(oObj, ESRI.ArcGIS.Framework.IApplication)
 
