@@ -16,6 +16,9 @@ Public Class MainForm
     ''' <summary>Where the dockable windows (the product's TOC window) are to be docked; empty until they come.</summary>
     Public ReadOnly DockArea As New Panel() With {.Dock = DockStyle.Left, .Width = 0}
 
+    ''' <summary>The status bar's progress animation; hidden until the product shows it.</summary>
+    Public ReadOnly StatusProgress As New ToolStripProgressBar() With {.Visible = False}
+
     Public Sub New(app As MxApplication)
         m_app = app
         Text = "ArcMap"
@@ -27,6 +30,7 @@ Public Class MainForm
         split.Panel2.Controls.Add(m_view)
         Dim status As New StatusStrip()
         status.Items.Add(m_status)
+        status.Items.Add(StatusProgress)
         Controls.Add(split)
         Controls.Add(DockArea)
         Controls.Add(status)

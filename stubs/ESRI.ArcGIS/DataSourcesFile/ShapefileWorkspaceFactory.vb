@@ -46,6 +46,20 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             If IO.File.Exists(bare & ".dbf") Then Return New FeatureClass(bare & ".dbf", Me)
             Throw New COMException("Table not found: " & Name, &H80040351)
         End Function
+
+        ''' <summary>The folder's dBASE tables (.dbf without a .shp) or its shapefiles.</summary>
+        Public ReadOnly Property Datasets(datasetType As esriDatasetType) As IEnumDataset Implements IWorkspace.Datasets
+            Get
+                Dim shapes = datasetType = esriDatasetType.esriDTFeatureClass
+                Dim files = IO.Directory.GetFiles(m_folder, If(shapes, "*.shp", "*.dbf")).OrderBy(Function(f) f)
+                Return New EnumDataset(files.Where(Function(f) shapes OrElse Not IO.File.Exists(IO.Path.ChangeExtension(f, ".shp"))).Select(Function(f) CType(New FeatureClass(f, Me), IDataset)))
+            End Get
+        End Property
+
+        ''' <summary>Shapefiles and dBASE tables are only read here.</summary>
+        Public Function CreateTable(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, ConfigKeyword As String) As ITable Implements IFeatureWorkspace.CreateTable
+            Throw New COMException("The workspace is read-only: " & m_folder, &H80040219)
+        End Function
     End Class
 
 End Namespace

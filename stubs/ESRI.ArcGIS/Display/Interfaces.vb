@@ -105,6 +105,15 @@ Namespace ESRI.ArcGIS.Display
         Property Angle As Double
         Property HorizontalAlignment As esriTextHorizontalAlignment
         Property VerticalAlignment As esriTextVerticalAlignment
+        Sub GetTextSize(hDC As Integer, transformation As ITransformation, text As String, ByRef xSize As Double, ByRef ySize As Double)
+    End Interface
+
+    Public Interface ISimpleTextSymbol
+        Inherits ITextSymbol
+    End Interface
+
+    Public Interface ITextDrawSupport
+        Sub GetDrawText(text As String, ByRef drawText As String, ByRef fontArray As Object)
     End Interface
 
     Public Interface IDisplayTransformation
@@ -121,9 +130,16 @@ Namespace ESRI.ArcGIS.Display
         Function FromPoints(points As Double) As Double
     End Interface
 
+    Public Enum esriScreenCache
+        esriAllScreenCaches = -2
+        esriNoScreenCache = -1
+    End Enum
+
     Public Interface IDisplay
         ReadOnly Property DisplayTransformation As IDisplayTransformation
         ReadOnly Property hDC As Integer
+        Sub StartDrawing(hDC As Integer, cacheID As Short)
+        Sub FinishDrawing()
     End Interface
 
     Public Interface IScreenDisplay

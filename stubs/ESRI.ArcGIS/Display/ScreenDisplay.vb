@@ -29,6 +29,14 @@ Namespace ESRI.ArcGIS.Display
                 m_hWnd = value
             End Set
         End Property
+
+        ''' <summary>The views draw on their own Graphics and text is measured without a device context, so there is
+        ''' nothing to prepare or release.</summary>
+        Public Sub StartDrawing(hDC As Integer, cacheID As Short) Implements IDisplay.StartDrawing
+        End Sub
+
+        Public Sub FinishDrawing() Implements IDisplay.FinishDrawing
+        End Sub
     End Class
 
 End Namespace

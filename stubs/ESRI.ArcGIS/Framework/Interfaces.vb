@@ -15,6 +15,14 @@ Namespace ESRI.ArcGIS.Framework
 
     Public Interface IStatusBar
         Property Message(pane As Integer) As String
+        ReadOnly Property ProgressAnimation As IAnimationProgressor
+    End Interface
+
+    Public Interface IAnimationProgressor
+        Sub Show()
+        Sub Hide()
+        Sub Play(startFrame As Integer, endFrame As Integer, repeatCount As Integer)
+        Sub [Stop]()
     End Interface
 
     Public Interface ICommandItem

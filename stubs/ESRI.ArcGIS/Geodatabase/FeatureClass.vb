@@ -193,6 +193,22 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return GetFeature(OID)
         End Function
 
+        ''' <summary>Shapefiles and dBASE tables are only read here.</summary>
+        Public Function Insert(useBuffering As Boolean) As ICursor Implements ITable.Insert
+            Throw New COMException("The table is read-only: " & m_path, &H80040219)
+        End Function
+
+        Public Function CreateRowBuffer() As IRowBuffer Implements ITable.CreateRowBuffer
+            Throw New COMException("The table is read-only: " & m_path, &H80040219)
+        End Function
+
+        ''' <summary>Deletes the files of the shapefile or dBASE table.</summary>
+        Public Sub Delete() Implements IDataset.Delete
+            For Each ext In {".shp", ".shx", ".dbf", ".prj", ".cpg"}
+                IO.File.Delete(IO.Path.ChangeExtension(m_path, ext))
+            Next
+        End Sub
+
         Public ReadOnly Property Name As String Implements IDataset.Name
             Get
                 Return IO.Path.GetFileNameWithoutExtension(m_path)

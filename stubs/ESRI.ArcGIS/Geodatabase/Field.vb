@@ -9,9 +9,9 @@ Namespace ESRI.ArcGIS.Geodatabase
             Me.m_name = name : m_type = type : m_length = length : m_precision = precision : m_scale = scale
         End Sub
 
-        Private ReadOnly m_name As String
-        Private ReadOnly m_type As esriFieldType
-        Private ReadOnly m_length, m_precision, m_scale As Integer
+        Private m_name As String
+        Private m_type As esriFieldType
+        Private m_length, m_precision, m_scale As Integer
 
         Public ReadOnly Property Name As String Implements IField.Name
             Get

@@ -83,6 +83,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function NextRow() As IRow
         ReadOnly Property Fields As IFields
         Function FindField(name As String) As Integer
+        Function InsertRow(buffer As IRowBuffer) As Object
+        Sub Flush()
     End Interface
 
     Public Interface IFeatureCursor
@@ -96,6 +98,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function RowCount(QueryFilter As IQueryFilter) As Integer
         Function Search(QueryFilter As IQueryFilter, Recycling As Boolean) As ICursor
         Function GetRow(OID As Integer) As IRow
+        Function Insert(useBuffering As Boolean) As ICursor
+        Function CreateRowBuffer() As IRowBuffer
     End Interface
 
     Public Interface IObjectClass
@@ -119,17 +123,20 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IWorkspace
         ReadOnly Property PathName As String
+        ReadOnly Property Datasets(datasetType As esriDatasetType) As IEnumDataset
     End Interface
 
     Public Interface IDataset
         ReadOnly Property Name As String
         ReadOnly Property BrowseName As String
         ReadOnly Property Workspace As IWorkspace
+        Sub Delete()
     End Interface
 
     Public Interface IFeatureWorkspace
         Function OpenFeatureClass(Name As String) As IFeatureClass
         Function OpenTable(Name As String) As ITable
+        Function CreateTable(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, ConfigKeyword As String) As ITable
     End Interface
 
     Public Interface IWorkspaceFactory
@@ -142,6 +149,52 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IDatasetName
         Property Name As String
+    End Interface
+
+    Public Enum esriDatasetType
+        esriDTFeatureClass = 5
+        esriDTTable = 10
+    End Enum
+
+    Public Interface IEnumDataset
+        Function [Next]() As IDataset
+        Sub Reset()
+    End Interface
+
+    Public Interface IRowBuffer
+        Property Value(index As Integer) As Object
+        ReadOnly Property Fields As IFields
+    End Interface
+
+    Public Interface IFieldEdit
+        Property Name As String
+        Property Type As esriFieldType
+        Property Length As Integer
+    End Interface
+
+    Public Interface IFieldsEdit
+        Property FieldCount As Integer
+        Property Field(index As Integer) As IField
+    End Interface
+
+    ''' <summary>Orders two values of a sort field: negative, zero or positive.</summary>
+    Public Interface ITableSortCallBack
+        Function Compare(value1 As Object, value2 As Object, FieldIndex As Integer, fieldSortIndex As Integer) As Integer
+    End Interface
+
+    Public Interface ITableSort
+        Property Fields As String
+        Property Ascending(Field As String) As Boolean
+        Property CaseSensitive(Field As String) As Boolean
+        Property QueryFilter As IQueryFilter
+        Property Compare As ITableSortCallBack
+        Property Table As ITable
+        Sub Sort(trackCancel As Object)
+        ReadOnly Property Rows As ICursor
+    End Interface
+
+    Public Interface IScratchWorkspaceFactory2
+        ReadOnly Property DefaultScratchWorkspace As IWorkspace
     End Interface
 
 End Namespace

@@ -31,6 +31,14 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Function FindField(name As String) As Integer Implements ICursor.FindField, IFeatureCursor.FindField
             Return m_fields.FindField(name)
         End Function
+
+        ''' <summary>A search cursor inserts nothing.</summary>
+        Public Function InsertRow(buffer As IRowBuffer) As Object Implements ICursor.InsertRow
+            Throw New COMException("Not an insert cursor", &H80040219)
+        End Function
+
+        Public Sub Flush() Implements ICursor.Flush
+        End Sub
     End Class
 
 End Namespace

@@ -85,12 +85,13 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
+        ''' <summary>On an empty line, setting the from point and then the to point adds them as its two vertices.</summary>
         Public Property FromPoint As IPoint Implements ICurve.FromPoint
             Get
                 Return Point(0)
             End Get
             Set(value As IPoint)
-                UpdatePoint(0, value)
+                If PointCount = 0 Then AddPoint(value) Else UpdatePoint(0, value)
             End Set
         End Property
 
@@ -99,7 +100,7 @@ Namespace ESRI.ArcGIS.Geometry
                 Return Point(PointCount - 1)
             End Get
             Set(value As IPoint)
-                UpdatePoint(PointCount - 1, value)
+                If PointCount < 2 Then AddPoint(value) Else UpdatePoint(PointCount - 1, value)
             End Set
         End Property
 

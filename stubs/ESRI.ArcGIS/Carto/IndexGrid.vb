@@ -1,0 +1,121 @@
+' Stands in for the host's map grids (Carto IMapGrids on MapFrame, IMapGrid, IIndexGrid, IndexGrid): a frame's
+' grids, and an index grid of columns and rows with their labels (by default A, B, C... across and 1, 2, 3... down).
+Namespace ESRI.ArcGIS.Carto
+
+    Public Interface IMapGrid
+        Property Visible As Boolean
+    End Interface
+
+    Public Interface IIndexGrid
+        Inherits IMapGrid
+        Property ColumnCount As Integer
+        Property RowCount As Integer
+        Property XLabel(index As Integer) As String
+        Property YLabel(index As Integer) As String
+    End Interface
+
+    Public Interface IMapGrids
+        ReadOnly Property MapGridCount As Integer
+        ReadOnly Property MapGrid(index As Integer) As IMapGrid
+        Sub AddMapGrid(MapGrid As IMapGrid)
+    End Interface
+
+    <Serializable>
+    Public Class IndexGrid
+        Implements IIndexGrid
+
+        Private m_visible As Boolean = True
+        Private m_columns, m_rows As Integer
+        Private ReadOnly m_xLabels As New Dictionary(Of Integer, String)
+        Private ReadOnly m_yLabels As New Dictionary(Of Integer, String)
+
+        Public Property Visible As Boolean Implements IMapGrid.Visible
+            Get
+                Return m_visible
+            End Get
+            Set(value As Boolean)
+                m_visible = value
+            End Set
+        End Property
+
+        Public Property ColumnCount As Integer Implements IIndexGrid.ColumnCount
+            Get
+                Return m_columns
+            End Get
+            Set(value As Integer)
+                m_columns = value
+            End Set
+        End Property
+
+        Public Property RowCount As Integer Implements IIndexGrid.RowCount
+            Get
+                Return m_rows
+            End Get
+            Set(value As Integer)
+                m_rows = value
+            End Set
+        End Property
+
+        ''' <summary>The label of a column (0-based).</summary>
+        Public Property XLabel(index As Integer) As String Implements IIndexGrid.XLabel
+            Get
+                CheckIndex(index, m_columns)
+                If m_xLabels.ContainsKey(index) Then Return m_xLabels(index)
+                Dim s = "", n = index + 1
+                While n > 0
+                    s = ChrW(AscW("A"c) + (n - 1) Mod 26) & s
+                    n = (n - 1) \ 26
+                End While
+                Return s
+            End Get
+            Set(value As String)
+                CheckIndex(index, m_columns)
+                m_xLabels(index) = value
+            End Set
+        End Property
+
+        ''' <summary>The label of a row (0-based).</summary>
+        Public Property YLabel(index As Integer) As String Implements IIndexGrid.YLabel
+            Get
+                CheckIndex(index, m_rows)
+                Return If(m_yLabels.ContainsKey(index), m_yLabels(index), CStr(index + 1))
+            End Get
+            Set(value As String)
+                CheckIndex(index, m_rows)
+                m_yLabels(index) = value
+            End Set
+        End Property
+
+        Private Shared Sub CheckIndex(index As Integer, count As Integer)
+            If index < 0 OrElse index >= count Then Throw New COMException("Grid index out of range: " & index, &H80070057)
+        End Sub
+    End Class
+
+    <Serializable>
+    Public Class IndexGridClass
+        Inherits IndexGrid
+    End Class
+
+    Partial Public Class MapFrame
+        Implements IMapGrids
+
+        Private ReadOnly m_grids As New List(Of IMapGrid)
+
+        Public ReadOnly Property MapGridCount As Integer Implements IMapGrids.MapGridCount
+            Get
+                Return m_grids.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property MapGrid(index As Integer) As IMapGrid Implements IMapGrids.MapGrid
+            Get
+                Return m_grids(index)
+            End Get
+        End Property
+
+        Public Sub AddMapGrid(MapGrid As IMapGrid) Implements IMapGrids.AddMapGrid
+            m_grids.Add(MapGrid)
+        End Sub
+    End Class
+
+End Namespace
