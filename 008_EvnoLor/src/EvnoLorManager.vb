@@ -1242,13 +1242,11 @@ End Sub
         '-------------------------------------------------------------
         'First must have a datbase file to link with.
         '   First check that the datafile defined exists
-        Dim vFSO
         ' The file is opened through a shapefile workspace on its folder, with the table named by
         ' the file name. So the index database is expected to be a dBASE table that the shapefile
         ' workspace can open.
         If sIndexDatabaseFile <> "" Then
-            vFSO = CreateObject("Scripting.FileSystemObject")
-            If vFSO.FileExists(sIndexDatabaseFile) Then
+            If IO.File.Exists(sIndexDatabaseFile) Then
                 'Create a pFeatureWorkspace
                 Dim pWorkspaceFact As IWorkspaceFactory
                 Dim pWorkspace1 As IWorkspace

@@ -19,8 +19,6 @@ Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.DataSourcesGDB
 Imports FENDEVEXExceptionHandler
 
-<ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), _
- ProgId("EvnoLor.SeriesIndexPropertyPage")> _
 Partial Public Class SeriesIndexPropertyPage
     Implements ESRI.ArcGIS.Framework.IComPropertyPage
 
@@ -31,27 +29,56 @@ Partial Public Class SeriesIndexPropertyPage
 
     Private m_SeriesIndexProperties As IPropertySet
     Private m_SeriesIndexElement As IGroupElement
-    Private m_pMapSeriesFrames As IElementCollection
-    Private m_pMapSeriesFrame As IElement
+    Private m_pMapSeriesFrames As Collection
+    Private m_pMapSeriesFrame As IMapFrame
     Private m_pDatabaseTable As ITable
-    Private m_pSavedListings As ISet
-    Private m_pPageGroups As ISet
+    Private m_pSavedListings As IPropertySet
+    Private m_pPageGroups As IPropertySet
     Private m_pMapSeriesManager As FENDEVEXMapSeriesManager
-    Private m_pBookLayoutManager As BookLayoutManager
-    Private m_pTOCLayoutsManager As TOCLayoutsManager
-    Private m_pExpressionBuilder As ExpressionBuilder
-    Private m_pSectionKeys As ISet
-    Private m_pTemplateKeys As ISet
+    Private m_pBookLayoutManager As FENDEVEXBookLayoutManager
+    Private m_pTOCLayoutsManager As DormeNiaManager
+    Private m_pExpressionBuilder As FENDEVEXExpressionEvaluator
+    Private m_pSectionKeys As Collection
+    Private m_pTemplateKeys As Collection
     Private m_pColumnsProperties As IPropertySet
-    Private m_pColumnDisplayOrder As ISet
-    Private m_pColumnSortOrder As ISet
+    Private m_pColumnDisplayOrder As IPropertySet
+    Private m_pColumnSortOrder As IPropertySet
 
-    Private m_pTmpColumnFontSymbol As IFontDisp
+    Private m_pTmpColumnFontSymbol As ITextSymbol
     Private m_pTmpBackgroundSymbol As ISymbol
     Private m_pTmpAlternateBackgroundSymbol As ISymbol
-    Private m_pTmpBreakFontSymbol As IFontDisp
-    Private m_pTmpTitleFontSymbol As IFontDisp
+    Private m_pTmpBreakFontSymbol As ITextSymbol
+    Private m_pTmpTitleFontSymbol As ITextSymbol
     Private m_pTmpTitleBackgroundSymbol As ISymbol
+    Private m_bLinkToMapSeries As Boolean
+    Private m_sMapSeriesSectionKey As String
+    Private m_sMapSeriesTemplateKey As String
+    Private m_sMapSeriesFrameName As String
+    Private m_sIndexDatabaseFile As String
+    Private m_pColumnNames As IPropertySet
+    Private m_bSortColumns As Boolean
+    Private m_bDisplayLeftToRight As Boolean
+    Private m_bSortAscending As Boolean
+    Private m_bRepeatColumns As Boolean
+    Private m_dRepeatSpacing As Double
+    Private m_lDefaultPage As Int32
+    Private m_bCombineListings As Boolean
+    Private m_bCombineWithNewLine As Boolean
+    Private m_sCombineDelimeter As String
+    Private m_bCombineFirstAndLast As Boolean
+    Private m_bClearRepeatingText As Boolean
+    Private m_bAddStartingBreak As Boolean
+    Private m_bAutoRefreshListings As Boolean
+    Private m_bHaveSavedListings As Boolean
+    Private m_pPageFirstListings As IPropertySet
+    Private m_pPageLastListings As IPropertySet
+    Private m_bSamplePage As Boolean
+    Private m_bValidDatabaseFile As Boolean
+    Private m_bValidMapSeriesFrame As Boolean
+    Private m_bValidColumnDefinitions As Boolean
+    Private m_bValidSizing As Boolean
+    Private m_bNeedsFullUpdate As Boolean
+    Private m_sLastColumnName As String
 
 
 #Region "Category Registration"

@@ -20,7 +20,6 @@ Imports LorlaVan.FENDEVEXExpressionEvaluator
 Imports LorlaVan.FENDEVEXExpressionBuilderForm
 Imports LorlaVan
 
-<ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated(), ProgId("EvnoLor.SeriesIndexPropertyPage")> _
 Partial Public Class SeriesIndexPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements IComPropertyPage
@@ -275,12 +274,10 @@ Partial Public Class SeriesIndexPropertyPage
         End If
         'Make the database reference
         If m_sIndexDatabaseFile <> "" Then
-            Dim pFSO As Object
-            pFSO = CreateObject("Scripting.FileSystemObject")
 
             ' A missing file clears the text box, so the next UpdateProperties stores an empty
             ' IndexDatabaseFile and m_bValidDatabaseFile stays False.
-            If pFSO.FileExists(m_sIndexDatabaseFile) Then
+            If IO.File.Exists(m_sIndexDatabaseFile) Then
                 txtDatabaseFile.Text = m_sIndexDatabaseFile
                 Dim pDatabaseFileWorkspaceFactory As IWorkspaceFactory
                 pDatabaseFileWorkspaceFactory = New ShapefileWorkspaceFactory

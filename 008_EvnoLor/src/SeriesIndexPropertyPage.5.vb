@@ -21,9 +21,6 @@ Imports ESRI.ArcGIS.DataSourcesGDB
 Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.Catalog
 
-<ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), _
- Microsoft.VisualBasic.CompilerServices.DesignerGenerated(), _
- ProgId("EvnoLor.SeriesIndexPropertyPage")> _
 Partial Public Class SeriesIndexPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements IComPropertyPage
@@ -439,67 +436,67 @@ Partial Public Class SeriesIndexPropertyPage
     ''' The guard stops writes while the controls are being filled from stored settings. Boxes for
     ''' the selected column call UpdateColumnProperties, and index-wide boxes call UpdateProperties.
     ''' </summary>
-    Private Sub ChkAddStartingBreak_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ChkAddStartingBreak_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkAddStartingBreak.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkAlternateBackground_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkAlternateBackground_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAlternateBackground.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub chkAutoRefreshListings_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkAutoRefreshListings_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkAutoRefreshListings.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkBreakColumn_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkBreakColumn_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkBreakColumn.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub chkBreakHeader_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkBreakHeader_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkBreakHeader.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub ChkClearRepeatingText_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ChkClearRepeatingText_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkClearRepeatingText.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkColumnBackground_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkColumnBackground_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkColumnBackground.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub ChkCombineFirstAndLast_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ChkCombineFirstAndLast_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkCombineFirstAndLast.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkCombineListings_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkCombineListings_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkCombineListings.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkDisplayTitle_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkDisplayTitle_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkDisplayTitle.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub chkMissingHeaders_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkMissingHeaders_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMissingHeaders.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub chkMultipleColumnGroups_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkMultipleColumnGroups_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkMultipleColumnGroups.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkSamplePage_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkSamplePage_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkSamplePage.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub chkSortIndex_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chkSortIndex_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkSortIndex.CheckStateChanged
         If m_bInitializing = True Then Exit Sub
         UpdateProperties()
     End Sub
-    Private Sub cmbAlignment_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbAlignment_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbAlignment.SelectedIndexChanged
         If m_bInitializing = True Then Exit Sub
         UpdateColumnProperties()
     End Sub
-    Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click
         Dim l_icol As Object
         Dim sNewColumn As String
         Dim sTmpString As String
@@ -557,7 +554,7 @@ Partial Public Class SeriesIndexPropertyPage
         UpdateProperties()
 
     End Sub
-    Private Sub cmdAlternateBackgroundSymbol_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdAlternateBackgroundSymbol_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAlternateBackgroundSymbol.Click
         Dim pSymbolSel As ISymbolSelector
 
         SSTabSeriesIndexProperties.Focus()
@@ -576,7 +573,7 @@ Partial Public Class SeriesIndexPropertyPage
         End If
 
     End Sub
-    Private Sub cmdBreakFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdBreakFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBreakFont.Click
         Dim pSymbolSel As ISymbolSelector
 
         SSTabSeriesIndexProperties.Focus()
@@ -596,7 +593,7 @@ Partial Public Class SeriesIndexPropertyPage
         End If
 
     End Sub
-    Private Sub cmdColumnBackgroundsymbol_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdColumnBackgroundsymbol_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdColumnBackgroundsymbol.Click
         Dim pSymbolSel As ISymbolSelector
 
         SSTabSeriesIndexProperties.Focus()
@@ -613,7 +610,7 @@ Partial Public Class SeriesIndexPropertyPage
         End If
 
     End Sub
-    Private Sub cmdColumnFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdColumnFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdColumnFont.Click
         Dim pSymbolSel As ISymbolSelector
 
         SSTabSeriesIndexProperties.Focus()

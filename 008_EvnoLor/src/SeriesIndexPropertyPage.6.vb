@@ -11,13 +11,11 @@ Imports ESRI.ArcGIS.Geometry
 
 Imports FENDEVEXMapSeries
 
-<Microsoft.VisualBasic.ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), _
-Microsoft.VisualBasic.CompilerServices.DesignerGenerated(), _
-System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partial Public Class SeriesIndexPropertyPage
+Partial Public Class SeriesIndexPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements ESRI.ArcGIS.Framework.IComPropertyPage
 
-    Private Sub cmdExpression_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdExpression_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExpression.Click
         Dim pIndexFeatureClass As IFeatureClass
         Dim pIndexLayer As IFeatureLayer
         Dim m_pFields As Collection
@@ -107,27 +105,27 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdOrderBottom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdOrderBottom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOrderBottom.Click
         RearrangeColumnOrder("Bottom")
 
     End Sub
 
-    Private Sub cmdOrderDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdOrderDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOrderDown.Click
         RearrangeColumnOrder("Down")
 
     End Sub
 
-    Private Sub cmdOrderTop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdOrderTop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOrderTop.Click
         RearrangeColumnOrder("Top")
 
     End Sub
 
-    Private Sub cmdOrderUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdOrderUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOrderUp.Click
         RearrangeColumnOrder("Up")
 
     End Sub
 
-    Private Sub cmdRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemove.Click
         Dim lResponse As Object
         Dim sColumnNameOld As String
 
@@ -170,7 +168,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdSetNewFileName_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSetNewFileName_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetNewFileName.Click
         Dim bResult As Boolean
         Dim lFieldCount As Integer
         Dim bListingFound As Boolean
@@ -264,7 +262,9 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
                 bPageFound = False
             End If
 
+            m_bInitializing = True
             txtDatabaseFile.Text = sFullFilePath
+            m_bInitializing = False
 
             m_pDatabaseTable = pTable
             ' An empty list means no columns yet, so they are defined from the new table.
@@ -287,34 +287,34 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdSortBottom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSortBottom_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSortBottom.Click
         RearrangeSortOrder("Bottom")
 
     End Sub
 
-    Private Sub cmdSortDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSortDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSortDown.Click
         RearrangeSortOrder("Down")
 
     End Sub
 
-    Private Sub cmdSortTop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSortTop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSortTop.Click
         RearrangeSortOrder("Top")
 
     End Sub
 
-    Private Sub cmdSortUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdSortUp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSortUp.Click
         RearrangeSortOrder("Up")
 
     End Sub
 
-    Private Sub cmbTitleAlignment_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbTitleAlignment_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbTitleAlignment.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub cmdTitleBackground_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdTitleBackground_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTitleBackground.Click
         SSTabSeriesIndexProperties.Focus()
 
         ' Without a working symbol there is nothing to edit. A cancelled selector also leaves the
@@ -335,7 +335,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdTitleFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdTitleFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTitleFont.Click
         SSTabSeriesIndexProperties.Focus()
 
         If m_pTmpTitleFontSymbol Is Nothing Then Exit Sub
@@ -356,7 +356,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub lstListingColumns_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lstListingColumns_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstListingColumns.SelectedIndexChanged
         If m_bInitializing Then Exit Sub
 
         ' The outgoing column's edits are saved before the controls are refilled for the new
@@ -380,7 +380,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub lstSortOrder_ItemCheck(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ItemCheckEventArgs)
+    Private Sub lstSortOrder_ItemCheck(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ItemCheckEventArgs) Handles lstSortOrder.ItemCheck
         If m_bInitializing Then Exit Sub
 
         ' ItemCheck fires before the check state changes, so GetItemChecked still returns the old
@@ -390,42 +390,42 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub txtBottomMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtBottomMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBottomMargin.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtBreakSpacing_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtBreakSpacing_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBreakSpacing.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtColumnTitle_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtColumnTitle_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtColumnTitle.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtColumnWidth_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtColumnWidth_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtColumnWidth.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtCombineDelimeter_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtCombineDelimeter_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCombineDelimeter.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateProperties()
 
     End Sub
 
-    Private Sub txtDatabaseFile_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtDatabaseFile_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDatabaseFile.TextChanged
         Dim vKeys As Object
         Dim vItems As Object
         Dim Ndx As Object
@@ -434,17 +434,18 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
         Call m_pColumnNames.GetAllProperties(vKeys, vItems)
 
+        m_bInitializing = True
         lstListingColumns.Items.Clear()
         ' The bound comes from the sort-order set while the items come from the name set, so all
         ' four column property sets must hold the same columns.
         For Ndx = 0 To m_pColumnSortOrder.Count - 1
             lstListingColumns.Items.Add(vItems(Ndx))
         Next
+        m_bInitializing = False
         ' With no columns the column property tab is disabled, so no column edits can be made.
         If lstListingColumns.Items.Count > 0 Then
             lstListingColumns.SelectedIndex = 0
             SSTabColumnProps.Enabled = True
-            Call lstListingColumns_SelectedIndexChanged(lstListingColumns, New System.EventArgs())
         Else
             SSTabColumnProps.Enabled = False
 
@@ -477,14 +478,14 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub txtDefaultPage_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtDefaultPage_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDefaultPage.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateProperties()
 
     End Sub
 
-    Private Sub txtExpression_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtExpression_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtExpression.MouseClick
         If cmdExpression.Enabled = True Then
             ' Clicking the expression box opens the builder, but only when the button itself is
             ' enabled.
@@ -493,35 +494,35 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub txtExpression_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtExpression_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtExpression.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtGroupSpacing_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtGroupSpacing_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtGroupSpacing.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateProperties()
 
     End Sub
 
-    Private Sub txtLeftMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtLeftMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtLeftMargin.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtRightMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtRightMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtRightMargin.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
 
     End Sub
 
-    Private Sub txtTopMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtTopMargin_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTopMargin.TextChanged
         If m_bInitializing Then Exit Sub
 
         Call UpdateColumnProperties()
@@ -529,7 +530,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
     End Sub
 
 
-    Private Sub cmdColumnFontToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdColumnFontToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdColumnFontToAll.Click
         If m_pTmpColumnFontSymbol Is Nothing Then Exit Sub
 
         Dim sColumnName As String
@@ -568,7 +569,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdBackgroundToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdBackgroundToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBackgroundToAll.Click
         If m_pTmpBackgroundSymbol Is Nothing Then Exit Sub
         If m_pTmpAlternateBackgroundSymbol Is Nothing Then Exit Sub
 
@@ -619,7 +620,7 @@ System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partia
 
     End Sub
 
-    Private Sub cmdMarginsToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdMarginsToAll_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMarginsToAll.Click
         If m_pTmpBackgroundSymbol Is Nothing Then Exit Sub
         If m_pTmpAlternateBackgroundSymbol Is Nothing Then Exit Sub
 

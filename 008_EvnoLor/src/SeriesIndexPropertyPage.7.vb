@@ -10,8 +10,6 @@ Imports DormeNia
 Imports ESRI.ArcGIS.Geodatabase
 Imports LorlaVan
 
-<ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), _
- System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> _
 Partial Public Class SeriesIndexPropertyPage
     Inherits System.Windows.Forms.UserControl
     Implements ESRI.ArcGIS.Framework.IComPropertyPage
@@ -360,7 +358,7 @@ Partial Public Class SeriesIndexPropertyPage
 
     End Sub
 
-    Private Sub picBackgroundSymbol_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picColumnBackgroundsymbol.MouseClick
+    Private Sub picBackgroundSymbol_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBackgroundSymbol.MouseClick
         If cmdColumnBackgroundsymbol.Enabled = True Then
             cmdColumnBackgroundsymbol_Click(cmdColumnBackgroundsymbol, New System.EventArgs())
         End If

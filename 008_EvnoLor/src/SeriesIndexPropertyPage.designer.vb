@@ -1,4 +1,4 @@
-<Global.Microsoft.VisualBasic.ComClass("5845713D-C629-4FCA-A45C-78FED89BB1D4", "B0696CB5-D2B7-415D-9F61-572125DAD523", "D7A71B79-A02D-4C0C-A182-C86B07094EBA"), Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated(), Global.System.Runtime.InteropServices.ProgId("EvnoLor.SeriesIndexPropertyPage")> Partial Public Class SeriesIndexPropertyPage
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Public Class SeriesIndexPropertyPage
     Inherits System.Windows.Forms.UserControl
 #Region "Windows Form Designer generated code "
 
