@@ -6,4 +6,11 @@ Public Enum FENDEVEXLicense
     FENDEVEXBasic = 1
     FENDEVEXAdvanced = 2
     FENDEVEXPro = 3
+    ' The levels LicenseLevel grants: no licence is the Viewer level; the paid licences, tried in this order,
+    ' are the three tiers; a running evaluation is the whole product.
+    FENDEVEXNone = FENDEVEXViewer
+    FENDEVEXEditor = FENDEVEXBasic
+    FENDEVEXRender = FENDEVEXAdvanced
+    FENDEVEXProduction = FENDEVEXPro
+    FENDEVEXDemo = FENDEVEXPro
 End Enum

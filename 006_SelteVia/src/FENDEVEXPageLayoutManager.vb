@@ -6,8 +6,7 @@ Imports System.Runtime.InteropServices
 Imports ESRI.ArcGIS.esriSystem
 Imports ESRI.ArcGIS.Framework
 
-<ClassInterface(ClassInterfaceType.None), _
-ComClass(FENDEVEXPageLayoutManager.ClassId, FENDEVEXPageLayoutManager.InterfaceId, FENDEVEXPageLayoutManager.EventsId), _
+<ComClass(FENDEVEXPageLayoutManager.ClassId, FENDEVEXPageLayoutManager.InterfaceId, FENDEVEXPageLayoutManager.EventsId), _
 ProgId("SelteVia.FENDEVEXPageLayoutManager")> _
 Public Class FENDEVEXPageLayoutManager
 

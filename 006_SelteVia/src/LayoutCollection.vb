@@ -160,6 +160,7 @@ Public Sub ChangeLayoutPosition(ByRef Key As String, ByRef Move As Object)
   Next
 
   If Before = 0 Then Exit Sub
+  If (Move = 1 And Before = 1) Or (Move = 2 And Before = Keys.Count) Then Exit Sub
 
   Select Case Move
      Case 1  'Move up

@@ -35,6 +35,9 @@ Public Class MainForm
         BuildHostMenus()
         AddHandler m_toc.AfterCheck, AddressOf TocAfterCheck
         AddHandler m_toc.AfterSelect, AddressOf TocAfterSelect
+        ' A page layout put into the document (IMxDocument.PageLayout) is shown with its maps.
+        AddHandler app.MxDocument.ActiveViewChanged, AddressOf RefreshView
+        AddHandler app.MxDocument.MapsChanged, AddressOf RefreshContents
         DocumentChanged()
     End Sub
 

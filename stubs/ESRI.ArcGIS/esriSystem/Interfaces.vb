@@ -32,6 +32,7 @@ Namespace ESRI.ArcGIS.esriSystem
 
     Public Interface IExtension
         ReadOnly Property Name As String
+        ReadOnly Property ID As UID
         Sub Startup(ByRef initializationData As Object)
         Sub Shutdown()
     End Interface
