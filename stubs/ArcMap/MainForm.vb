@@ -110,6 +110,7 @@ Public Class MainForm
         map.DropDownItems.Add(New ToolStripSeparator())
         AddItem(map, "Insert Data &Frame", Sub() m_app.InsertDataFrame())
         AddItem(map, "Insert &Text", Sub() m_app.InsertText("Text"))
+        AddItem(map, "Element &Properties...", Sub() m_app.EditSelectedElementProperties())
         AddHandler map.DropDownOpening, Sub()
                                             m_layoutViewItem.Checked = m_app.MxDocument.ActiveView Is m_app.MxDocument.PageLayout
                                             m_dataViewItem.Checked = Not m_layoutViewItem.Checked
@@ -288,6 +289,18 @@ Public Class ViewPanel
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         If App IsNot Nothing AndAlso e.Button = MouseButtons.Left Then ClickAt(e.X, e.Y, (ModifierKeys And Keys.Shift) = Keys.Shift)
+    End Sub
+
+    ''' <summary>A double-click on an element selects it and opens its properties.</summary>
+    Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
+        MyBase.OnMouseDoubleClick(e)
+        If App Is Nothing OrElse e.Button <> MouseButtons.Left Then Return
+        ClickAt(e.X, e.Y, False)
+        Try
+            If CType(App.MxDocument.PageLayout, IGraphicsContainerSelect).ElementSelectionCount > 0 Then App.EditSelectedElementProperties()
+        Catch ex As Exception
+            MessageBox.Show(Me, ex.ToString(), "ArcMap", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     ''' <summary>Selects the topmost element under the pixel (none when there is none); with Shift, toggles it in the selection.</summary>

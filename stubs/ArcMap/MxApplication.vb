@@ -22,6 +22,7 @@ Public Class MxApplication
         Dim app As New MxApplication()
         AppRef.Running = app
         Components.LoadAndRegister(Components.ProgramFolder())
+        ComPropertySheet.ClassFactory = Function(g) Components.Create(g.ToString("B"))
         app.StartExtensions()
         If documentPath <> "" Then
             app.OpenDocument(documentPath)
@@ -220,6 +221,25 @@ Public Class MxApplication
         CType(m_document.PageLayout, IGraphicsContainer).AddElement(element, 0)
         CType(m_document.PageLayout, IActiveView).Refresh()
         Return element
+    End Function
+
+    ''' <summary>Properties of the selected layout elements: a sheet of the ElementPropertyPages pages that apply to
+    ''' them. True when it was closed with OK; False (with a status message) when no page applies.</summary>
+    Public Function EditSelectedElementProperties() As Boolean
+        Dim selection = CType(m_document.PageLayout, IGraphicsContainerSelect)
+        Dim objects As New ESRI.ArcGIS.esriSystem.Set()
+        For i = 0 To selection.ElementSelectionCount - 1
+            objects.Add(selection.SelectedElement(i))
+        Next
+        Dim sheet As New ComPropertySheet() With {.Title = "Properties"}
+        sheet.AddCategoryID(New UID() With {.Value = "ElementPropertyPages"})
+        If objects.Count = 0 OrElse Not sheet.CanEdit(objects) Then
+            Message(0) = "No property pages for the selection"
+            Return False
+        End If
+        Dim result = sheet.EditProperties(objects, hWnd)
+        m_form.RefreshView()
+        Return result
     End Function
 #End Region
 

@@ -107,4 +107,14 @@ Namespace ESRI.ArcGIS.Framework
         ReadOnly Property Width As Integer
     End Interface
 
+    Public Interface IComPropertySheet
+        Property Title As String
+        Property HideHelpButton As Boolean
+        Sub ClearCategoryIDs()
+        Sub AddCategoryID(categoryID As UID)
+        Sub AddPage(page As Object)
+        Function CanEdit(objects As ISet) As Boolean
+        Function EditProperties(objects As ISet, parentWindow As Integer) As Boolean
+    End Interface
+
 End Namespace
