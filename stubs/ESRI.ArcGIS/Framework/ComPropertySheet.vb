@@ -111,6 +111,7 @@ Namespace ESRI.ArcGIS.Framework
                 page.PageSite = Me
                 page.SetObjects(objects)
                 page.Activate()
+                width = Math.Max(width, page.Width) : height = Math.Max(height, page.Height)
                 Dim tab As New TabPage(page.Title)
                 Dim c = TryCast(page, Control)
                 If c IsNot Nothing Then
@@ -118,7 +119,6 @@ Namespace ESRI.ArcGIS.Framework
                     tab.Controls.Add(c)
                 End If
                 tabs.TabPages.Add(tab)
-                width = Math.Max(width, page.Width) : height = Math.Max(height, page.Height)
             Next
             Dim buttons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36}
             m_applyButton = New Button() With {.Text = "Apply", .Enabled = False}
