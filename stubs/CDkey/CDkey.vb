@@ -1,5 +1,9 @@
-' Stands in for the outside licence-key component CDkey: MakeKeyCode computes a code from its inputs and
-' Modulus; Status computes it again and answers whether the key given is that code, and whether it has expired.
+' Stands in for the CDkey licence-key component: MakeKeyCode makes a key code from a name, an expiry date and a
+' product code under the Modulus; Status makes it again to tell whether a key is okay, expired or invalid.
+Imports System.Globalization
+Imports System.Security.Cryptography
+Imports System.Text
+
 Public Class CDkey
 
     Public Enum CDStatus
@@ -8,48 +12,32 @@ Public Class CDkey
         CDInvalid = 2
     End Enum
 
-    Private m_lModulus As Integer = 1
+    Public Property Modulus As Integer
 
-    Public Property Modulus() As Integer
-        Get
-            Return m_lModulus
-        End Get
-        Set(ByVal value As Integer)
-            m_lModulus = value
-        End Set
-    End Property
-
-    ''' <summary>The key of a name (or date), an expiry date and a seed: four groups of four characters.</summary>
-    Public Function MakeKeyCode(ByVal First As Object, ByVal Expiry As Date, ByVal Seed As String) As String
-        Const sDigits As String = "0123456789ABCDEFGHJKLMNPQRSTUVWXYZ"
-        Dim sText As String
-        Dim lHash As Long
-        Dim sKey As String = ""
-        If TypeOf First Is Date Then
-            sText = CDate(First).ToString("yyyyMMdd")
-        Else
-            sText = UCase(Trim(CStr(First)))
-        End If
-        sText = sText & "|" & Expiry.ToString("yyyyMMdd") & "|" & Seed
-        lHash = 17
-        For Each c As Char In sText
-            lHash = (lHash * 131 + AscW(c) + m_lModulus) Mod 2147483647
+    ''' <summary>Four groups of three digits, each a part of the MD5 of name, expiry and product code taken modulo Modulus.</summary>
+    Public Function MakeKeyCode(ByVal Name As Object, ByVal Expiry As Date, ByVal ProductCode As String) As String
+        Dim text = KeyText(Name).ToUpperInvariant() & "|" & Expiry.ToString("yyyyMMdd", CultureInfo.InvariantCulture) & "|" & UCase(ProductCode)
+        Dim hash As Byte()
+        Using md5 = System.Security.Cryptography.MD5.Create()
+            hash = md5.ComputeHash(Encoding.UTF8.GetBytes(text))
+        End Using
+        Dim code As New StringBuilder()
+        For i = 0 To 3
+            code.Append((BitConverter.ToUInt32(hash, i * 4) Mod CUInt(Modulus)).ToString("D3"))
         Next
-        For i As Integer = 1 To 16
-            lHash = (lHash * 48271 + m_lModulus) Mod 2147483647
-            sKey = sKey & sDigits.Chars(CInt(lHash Mod sDigits.Length))
-            If i Mod 4 = 0 And i < 16 Then sKey = sKey & "-"
-        Next
-        Return sKey
+        Return code.ToString()
     End Function
 
-    ''' <summary>CDOkay for the key MakeKeyCode gives these inputs (dashes and case aside) before the expiry date,
-    ''' CDExpired for that key after it, CDInvalid for any other key.</summary>
-    Public Function Status(ByVal First As Object, ByVal Key As String, ByVal Expiry As Date, ByVal Seed As String) As CDStatus
-        Dim sKey As String = UCase(Replace(Trim(Key & ""), "-", ""))
-        If sKey = "" Or sKey <> Replace(MakeKeyCode(First, Expiry, Seed), "-", "") Then Return CDStatus.CDInvalid
-        If Expiry < Today Then Return CDStatus.CDExpired
+    ''' <summary>Invalid unless the key (dashes and case aside) is the code made from the same inputs; expired after the expiry day.</summary>
+    Public Function Status(ByVal Name As Object, ByVal Key As String, ByVal Expiry As Date, ByVal ProductCode As String) As CDStatus
+        If StrComp(Replace(If(Key, ""), "-", ""), MakeKeyCode(Name, Expiry, ProductCode), CompareMethod.Text) <> 0 Then Return CDStatus.CDInvalid
+        If Date.Today > Expiry.Date Then Return CDStatus.CDExpired
         Return CDStatus.CDOkay
+    End Function
+
+    Private Shared Function KeyText(ByVal value As Object) As String
+        If TypeOf value Is Date Then Return CDate(value).ToString("yyyyMMdd", CultureInfo.InvariantCulture)
+        Return CStr(value)
     End Function
 
 End Class
