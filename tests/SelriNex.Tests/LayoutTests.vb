@@ -158,7 +158,7 @@ Public Class LayoutTests
         Return docPath
     End Function
 
-    Private Shared Function LayoutStream(keyPrefix As String, names As String(), layouts As PageLayout()) As VariantStream
+    Friend Shared Function LayoutStream(keyPrefix As String, names As String(), layouts As PageLayout()) As VariantStream
         Dim stream As New VariantStream()
         stream.Write(1S)
         stream.Write(1S)

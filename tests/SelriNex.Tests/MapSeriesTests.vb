@@ -221,4 +221,31 @@ Public Class MapSeriesTests
         End Using
     End Sub
 
+    ''' <summary>A series template's pages are its map series frame's pages (BriteZa's store, the template held by
+    ''' a document that already has it), up to the last page the series reaches; its default page is the series'.</summary>
+    <Fact>
+    Public Sub SeriesTemplatePagesAreTheMapSeriesPages()
+        Using f As New Fixture()
+            Dim file As New DocumentFile() With {.PageLayout = CType(f.App.MxDocument.PageLayout, PageLayout), .FocusMap = f.Frame.Map}
+            file.Maps.Add(file.FocusMap)
+            file.Streams("FENDEVEXSeries") = LayoutTests.LayoutStream("SeriesLayout", {"Sheets"}, {file.PageLayout})
+            Dim doc = Path.Combine(f.Folder, "template.mxd")
+            file.Save(doc)
+            f.App.OpenDocument(doc)
+            Dim series As New BriteZa.FENDEVEXSeriesLayoutManager()
+            Dim frame = CType(series.Template("SeriesLayout1"), ViewBase).Elements.OfType(Of IMapFrame)().Single(Function(fr) New FENDEVEXMapSeriesManager().IsMapSeriesFrame(fr))
+            Dim props = CType(CType(CType(frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("MapSeriesProperties")
+            CType(props, IPropertySet).SetProperty("StartingPage", 3)
+
+            Assert.Equal(6, series.TemplatePageCount("SeriesLayout1"))
+            Assert.Equal({"Page 1", "Page 2"}, series.PartialTemplatePageNames("SeriesLayout1", 2).Cast(Of String)())
+            Assert.Equal(6, series.TemplatePageNames("SeriesLayout1").Count)
+            series.SetTemplateDefaultPage("SeriesLayout1", 4)
+            Assert.Equal(4, series.TemplateDefaultPage("SeriesLayout1"))
+            Dim manager As New FENDEVEXMapSeriesManager()
+            manager.SetMapFrame(frame)
+            Assert.Equal(4, manager.DefaultPage)
+        End Using
+    End Sub
+
 End Class
