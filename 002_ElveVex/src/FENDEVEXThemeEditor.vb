@@ -11,14 +11,12 @@ Imports ESRI.ArcGIS.Display
 Imports System
 
 <ComClass(FENDEVEXThemeEditor.ClassId, FENDEVEXThemeEditor.InterfaceId, FENDEVEXThemeEditor.EventsId)> _
-<Runtime.InteropServices.Guid("0BC1C981-39A8-4989-B886-A4189942924F")> _
-<Runtime.InteropServices.ClassInterface(Runtime.InteropServices.ClassInterfaceType.None)> _
 <Runtime.InteropServices.ProgId("FENDEVEXThematicSeriesFrame.FENDEVEXThemeEditor")> _
 Public Class FENDEVEXThemeEditor
 
 #Region "COM GUIDs"
     ''' <summary>
-    ''' This must equal the Guid attribute on the class.
+    ''' The ComClass attribute on the class takes its COM class ID from this.
     ''' </summary>
     Public Const ClassId As String = "0BC1C981-39A8-4989-B886-A4189942924F"
     Public Const InterfaceId As String = "E9ED0006-D5A5-4118-B0B5-B6558C23F14A"

@@ -3,7 +3,7 @@ Namespace ESRI.ArcGIS.esriSystem
 
     <Serializable>
     Public Class PropertySet
-        Implements IPropertySet, IClone
+        Implements IPropertySet, IClone, stdole.IUnknown
 
         Private ReadOnly m_names As New List(Of String)
         Private ReadOnly m_values As New List(Of Object)
