@@ -83,8 +83,8 @@ Public Class FENDEVEXExpressionEvaluator
 		m_pExpressionBuilder.ShowDialog()
 		Dim pExpress As String
 		Dim m_pExpression As String
-		' The text box is read once ShowDialog returns, whatever way the dialog was closed.
-		pExpress = m_pExpressionBuilder.TxtExpression.Text
+		' OK stores the edited text in m_sExpression; Cancel leaves the expression passed in.
+		pExpress = m_pExpressionBuilder.m_sExpression
 
 		m_pExpression = pExpress
 		If pExpress <> "" Then

@@ -12,8 +12,7 @@ Imports FENDEVEXExceptionHandler
 ''' bind to the class by these values, so changing any of them breaks existing callers.
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("FENDEVEXThematicSeriesFrame.FENDEVEXThematicSeriesManager"), _
-System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
-System.Runtime.InteropServices.Guid("3CDF7A96-40E8-457D-B8DF-10C4AC52FE30"), Microsoft.VisualBasic.ComClass("3CDF7A96-40E8-457D-B8DF-10C4AC52FE30", "32A15693-9788-4405-8901-151FFCC1EEF0", "16FC56E8-65CE-4311-811A-0D53B5AE44BE")> _
+Microsoft.VisualBasic.ComClass("3CDF7A96-40E8-457D-B8DF-10C4AC52FE30", "32A15693-9788-4405-8901-151FFCC1EEF0", "16FC56E8-65CE-4311-811A-0D53B5AE44BE")> _
 Public Class FENDEVEXThematicSeriesManager
 #Region "ComRegistration"
     ' Visual Basic projects do not need any registration, so these are supplied
@@ -481,8 +480,7 @@ Public Class FENDEVEXThematicSeriesManager
                 Err.Raise(vbObjectError + 513, "FENDEVEXThematicSeriesManager.SetMapToPageNumber", "Page number out of range.")
             End If
 
-            m_pThemes.GetAllProperties(vKey, vVal)
-            sTheme = vKey(lPage)
+            sTheme = ThemeID(lPage)
 
             DrawPage(sTheme)
         Catch ex As Exception

@@ -430,6 +430,8 @@ Partial Public Class ThematicSeriesPropertyPage
             txtAfterMacro.Visible = False
             cmdSampleMacro.Visible = False
             lblSampleMacro.Visible = False
+        ElseIf m_sMacroType = "VBA" Then
+            chkMacroTypeVBA.CheckState = System.Windows.Forms.CheckState.Checked
         End If
 
         Dim i As Object
@@ -593,8 +595,8 @@ Partial Public Class ThematicSeriesPropertyPage
         m_ThematicSeriesProperties.SetProperty("MacroAfterModule", txtAfterModule.Text)
         m_ThematicSeriesProperties.SetProperty("MacroAfterMacro", txtAfterMacro.Text)
 
-        ' chkMacroTypeVBA is disabled and hidden, and PopulateForm only ever unchecks it. The
-        ' "VBA" branch is reached only if something else checks it.
+        ' chkMacroTypeVBA is disabled and hidden; PopulateForm checks it for a stored "VBA" type,
+        ' so that type is kept.
         If chkMacroTypeVBA.CheckState = System.Windows.Forms.CheckState.Checked Then
             m_ThematicSeriesProperties.SetProperty("MacroType", "VBA")
         Else

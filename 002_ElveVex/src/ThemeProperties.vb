@@ -39,6 +39,14 @@ Friend Class ThemeProperties
         Call UpdateProperties()
 
     End Sub
+    Private Sub chkLayerVisibility_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkLayerVisibility.CheckStateChanged
+
+        'If checked the theme manages layer visibility
+        If m_bInitializing Then Exit Sub
+
+        Call UpdateProperties()
+
+    End Sub
     Private Sub cmbBookMarks_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbBookMarks.SelectedIndexChanged
 
         If m_bInitializing Then Exit Sub
@@ -112,10 +120,10 @@ Friend Class ThemeProperties
         Dim pEnv As IEnvelope
 
         pEnv = m_pMapFrame.MapBounds
-        txtStartCoordX.Text = String.Format(pEnv.XMin, "#,###,##0.00")
-        txtStartCoordY.Text = String.Format(pEnv.YMin, "#,###,##0.00")
-        txtEndCoordX.Text = String.Format(pEnv.XMax, "#,###,##0.00")
-        txtEndCoordY.Text = String.Format(pEnv.YMax, "#,###,##0.00")
+        txtStartCoordX.Text = Format(pEnv.XMin, "#,###,##0.00")
+        txtStartCoordY.Text = Format(pEnv.YMin, "#,###,##0.00")
+        txtEndCoordX.Text = Format(pEnv.XMax, "#,###,##0.00")
+        txtEndCoordY.Text = Format(pEnv.YMax, "#,###,##0.00")
 
     End Sub
     Private Sub cmdCurrentLayerOrder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCurrentLayerOrder.Click
@@ -293,10 +301,10 @@ Friend Class ThemeProperties
         ' Current Extent uses.
         pView = m_pMapFrame.Map
         pEnv = pView.FullExtent
-        txtStartCoordX.Text = String.Format(pEnv.XMin, "#,###,##0.00")
-        txtStartCoordY.Text = String.Format(pEnv.YMin, "#,###,##0.00")
-        txtEndCoordX.Text = String.Format(pEnv.XMax, "#,###,##0.00")
-        txtEndCoordY.Text = String.Format(pEnv.YMax, "#,###,##0.00")
+        txtStartCoordX.Text = Format(pEnv.XMin, "#,###,##0.00")
+        txtStartCoordY.Text = Format(pEnv.YMin, "#,###,##0.00")
+        txtEndCoordX.Text = Format(pEnv.XMax, "#,###,##0.00")
+        txtEndCoordY.Text = Format(pEnv.YMax, "#,###,##0.00")
 
     End Sub
     Private Sub cmdNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNext.Click
@@ -525,15 +533,15 @@ Friend Class ThemeProperties
         If pGeom.IsEmpty Then
             'New grouplayer
             pEnv = m_pMapFrame.MapBounds
-            txtStartCoordX.Text = String.Format(pEnv.XMin, "#,###,##0.00")
-            txtStartCoordY.Text = String.Format(pEnv.YMin, "#,###,##0.00")
-            txtEndCoordX.Text = String.Format(pEnv.XMax, "#,###,##0.00")
-            txtEndCoordY.Text = String.Format(pEnv.YMax, "#,###,##0.00")
+            txtStartCoordX.Text = Format(pEnv.XMin, "#,###,##0.00")
+            txtStartCoordY.Text = Format(pEnv.YMin, "#,###,##0.00")
+            txtEndCoordX.Text = Format(pEnv.XMax, "#,###,##0.00")
+            txtEndCoordY.Text = Format(pEnv.YMax, "#,###,##0.00")
         Else
-            txtStartCoordX.Text = String.Format(m_pExtent.XMin, "#,###,##0.00")
-            txtStartCoordY.Text = String.Format(m_pExtent.YMin, "#,###,##0.00")
-            txtEndCoordX.Text = String.Format(m_pExtent.XMax, "#,###,##0.00")
-            txtEndCoordY.Text = String.Format(m_pExtent.YMax, "#,###,##0.00")
+            txtStartCoordX.Text = Format(m_pExtent.XMin, "#,###,##0.00")
+            txtStartCoordY.Text = Format(m_pExtent.YMin, "#,###,##0.00")
+            txtEndCoordX.Text = Format(m_pExtent.XMax, "#,###,##0.00")
+            txtEndCoordY.Text = Format(m_pExtent.YMax, "#,###,##0.00")
         End If
 
         'Populate with any bookmarks
@@ -787,7 +795,7 @@ Friend Class ThemeProperties
         m_pExtent = Nothing
 
     End Sub
-    Private Sub optExtent_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub optExtent_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optExtentIgnore.CheckedChanged, optExtentManual.CheckedChanged, optExtentBookmark.CheckedChanged, optExtentMapSeries.CheckedChanged
 
         ' Only the radio button that becomes checked triggers an update, so switching options
         ' rebuilds the set once instead of twice.
@@ -797,7 +805,7 @@ Friend Class ThemeProperties
         End If
 
     End Sub
-    Private Sub optNewLayers_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub optNewLayers_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optNewLayersIgnore.CheckedChanged, optNewLayersOff.CheckedChanged, optNewLayersOn.CheckedChanged
 
         If eventSender.Checked Then
             If m_bInitializing Then Exit Sub
@@ -903,13 +911,16 @@ Friend Class ThemeProperties
 
         Dim keyascii As Short = Asc(eventArgs.KeyChar)
 
-        ' Only digits, the period and backspace get through, and a second period is dropped.
-        ' Example: with "12.5" in the box, a typed "." is rejected. A minus sign is also rejected,
-        ' so negative coordinates can only come from the extent buttons or from saved values.
-        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And Chr(keyascii) <> vbBack Then
+        ' Only digits, the period, a leading minus sign and backspace get through, and a second
+        ' period is dropped. Example: with "12.5" in the box, a typed "." is rejected.
+        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And keyascii <> 45 And Chr(keyascii) <> vbBack Then
             keyascii = 0
         ElseIf keyascii = 46 Then
             If InStr(txtEndCoordX.Text, ".") > 0 Then
+                keyascii = 0
+            End If
+        ElseIf keyascii = 45 Then
+            If InStr(txtEndCoordX.Text, "-") > 0 Or txtEndCoordX.SelectionStart > 0 Then
                 keyascii = 0
             End If
         End If
@@ -931,10 +942,14 @@ Friend Class ThemeProperties
 
         Dim keyascii As Short = Asc(eventArgs.KeyChar)
 
-        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And Chr(keyascii) <> vbBack Then
+        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And keyascii <> 45 And Chr(keyascii) <> vbBack Then
             keyascii = 0
         ElseIf keyascii = 46 Then
             If InStr(txtEndCoordY.Text, ".") > 0 Then
+                keyascii = 0
+            End If
+        ElseIf keyascii = 45 Then
+            If InStr(txtEndCoordY.Text, "-") > 0 Or txtEndCoordY.SelectionStart > 0 Then
                 keyascii = 0
             End If
         End If
@@ -956,10 +971,14 @@ Friend Class ThemeProperties
 
         Dim keyascii As Short = Asc(eventArgs.KeyChar)
 
-        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And Chr(keyascii) <> vbBack Then
+        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And keyascii <> 45 And Chr(keyascii) <> vbBack Then
             keyascii = 0
         ElseIf keyascii = 46 Then
             If InStr(txtStartCoordX.Text, ".") > 0 Then
+                keyascii = 0
+            End If
+        ElseIf keyascii = 45 Then
+            If InStr(txtStartCoordX.Text, "-") > 0 Or txtStartCoordX.SelectionStart > 0 Then
                 keyascii = 0
             End If
         End If
@@ -980,10 +999,14 @@ Friend Class ThemeProperties
 
         Dim keyascii As Short = Asc(eventArgs.KeyChar)
 
-        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And Chr(keyascii) <> vbBack Then
+        If (keyascii < 48 Or keyascii > 57) And keyascii <> 46 And keyascii <> 45 And Chr(keyascii) <> vbBack Then
             keyascii = 0
         ElseIf keyascii = 46 Then
             If InStr(txtStartCoordY.Text, ".") > 0 Then
+                keyascii = 0
+            End If
+        ElseIf keyascii = 45 Then
+            If InStr(txtStartCoordY.Text, "-") > 0 Or txtStartCoordY.SelectionStart > 0 Then
                 keyascii = 0
             End If
         End If
@@ -1079,27 +1102,27 @@ Friend Class ThemeProperties
         m_sBookMarkName = cmbBookMarks.Text
 
         'Current Extent
-        If Len(txtStartCoordX.Text) = 0 Then
+        If Len(txtStartCoordX.Text) = 0 Or txtStartCoordX.Text = "-" Then
             dXMin = 0
         Else
-            ' An empty box counts as 0. CDbl parses with the current culture, so group separators
+            ' An empty box, or one holding only the minus sign, counts as 0. CDbl parses with the current culture, so group separators
             ' are accepted.
             dXMin = CDbl(txtStartCoordX.Text)
         End If
 
-        If Len(txtStartCoordY.Text) = 0 Then
+        If Len(txtStartCoordY.Text) = 0 Or txtStartCoordY.Text = "-" Then
             dYMin = 0
         Else
             dYMin = CDbl(txtStartCoordY.Text)
         End If
 
-        If Len(txtEndCoordX.Text) = 0 Then
+        If Len(txtEndCoordX.Text) = 0 Or txtEndCoordX.Text = "-" Then
             dXMax = 0
         Else
             dXMax = CDbl(txtEndCoordX.Text)
         End If
 
-        If Len(txtEndCoordY.Text) = 0 Then
+        If Len(txtEndCoordY.Text) = 0 Or txtEndCoordY.Text = "-" Then
             dYMax = 0
         Else
             dYMax = CDbl(txtEndCoordY.Text)
