@@ -113,19 +113,25 @@ Public Class ThematicSeriesTests
         Return CType(names, Object()).Select(Function(n) CStr(n)).ToArray()
     End Function
 
-    ''' <summary>The Themes page as the host's property sheet gets it: from the ElementPropertyPages category, shown in a window.</summary>
-    Private Shared Function ShowPage(frame As IMapFrame, ByRef window As Form) As ThematicSeriesPropertyPage
-        Dim pageType = Components.InCategory("ElementPropertyPages").Single(Function(t) t Is GetType(ThematicSeriesPropertyPage))
-        Dim page = CType(Activator.CreateInstance(pageType), IComPropertyPage)
-        Dim objects As New SetClass()
-        objects.Add(frame)
-        Assert.True(page.Applies(objects))
-        page.SetObjects(objects)
-        page.Activate()
-        window = New Form() With {.ClientSize = CType(page, Control).Size}
-        window.Controls.Add(CType(page, Control))
-        window.Show()
-        Return CType(page, ThematicSeriesPropertyPage)
+    ''' <summary>Element Properties of the selected frame in the host: its property sheet is shown (without a modal loop)
+    ''' and the Themes page is worked on; the sheet then applies the pages (OK) or cancels them.</summary>
+    Private Shared Function EditInPropertySheet(app As MxApplication, frame As IMapFrame, work As Action(Of ThematicSeriesPropertyPage),
+                                                Optional answer As DialogResult = DialogResult.OK) As Boolean
+        Dim selection = CType(app.MxDocument.PageLayout, IGraphicsContainerSelect)
+        selection.UnselectAllElements()
+        selection.SelectElement(CType(frame, IElement))
+        ComPropertySheet.Answer = Function(sheet)
+                                      Dim page = sheet.Pages.OfType(Of ThematicSeriesPropertyPage)().Single()
+                                      Assert.Equal("Themes", CType(page, IComPropertyPage).Title)
+                                      page.FindForm().Show()
+                                      work(page)
+                                      Return answer
+                                  End Function
+        Try
+            Return app.EditSelectedElementProperties()
+        Finally
+            ComPropertySheet.Answer = Nothing
+        End Try
     End Function
 
     ''' <summary>The theme editor's dialog set up as FENDEVEXThemeEditor.EditTheme sets it up, shown without a modal loop.</summary>
@@ -208,6 +214,8 @@ Public Class ThematicSeriesTests
             Assert.False(mgr.IsThematicSeriesFrame(reopened))
             Dim custom = CType(CType(reopened, IElementProperties).CustomProperty, IPropertySet)
             Assert.Equal(0, CType(custom.GetProperty("SelriNexProperties"), IPropertySet).Count)
+            CType(app.MxDocument.PageLayout, IGraphicsContainerSelect).SelectElement(CType(reopened, IElement))
+            Assert.False(app.EditSelectedElementProperties())
         Finally
             app.Shutdown()
             Directory.Delete(folder, True)
@@ -260,28 +268,28 @@ Public Class ThematicSeriesTests
     End Sub
 
     <Fact>
-    Public Sub PropertyPageCopiesDisablesReordersAndActivatesThemesAndApplyStoresThem()
+    Public Sub PropertySheetThemesPageCopiesDisablesReordersAndActivatesThemesAndOKStoresThem()
         Dim folder = NewFolder()
         Dim app = MxApplication.Start()
-        Dim window As Form = Nothing
         Try
             Dim frame = FrameWithLayers(app, folder)
             Dim ids = GiveLayerIDs(frame.Map)
             StoreThemes(frame, ("THEME1", "Theme 1", True, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(0), True}}, customText1:="First")))
-            Dim page = ShowPage(frame, window)
-            Assert.Equal("Themes", CType(page, IComPropertyPage).Title)
-
-            page.tvwThemes.SelectedNode = page.tvwThemes.Nodes("THEME1")
-            page.cmdCopy.PerformClick()
-            Assert.Equal({"THEME1", "THEME2"}, page.tvwThemes.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
-            page.tvwThemes.Nodes("THEME1").Checked = False
-            ClickNode(page.tvwThemes, page.tvwThemes.Nodes("THEME2"))
-            page.cmdUp.PerformClick()
-            page.cmdActivate.PerformClick()
-            Assert.True(CType(page, IComPropertyPage).IsPageDirty)
+            Dim edit = Sub(page As ThematicSeriesPropertyPage)
+                           ClickNode(page.tvwThemes, page.tvwThemes.Nodes("THEME1"))
+                           page.cmdCopy.PerformClick()
+                           Assert.Equal({"THEME1", "THEME2"}, page.tvwThemes.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
+                           page.tvwThemes.Nodes("THEME1").Checked = False
+                           ClickNode(page.tvwThemes, page.tvwThemes.Nodes("THEME2"))
+                           page.cmdUp.PerformClick()
+                           page.cmdActivate.PerformClick()
+                           Assert.True(CType(page, IComPropertyPage).IsPageDirty)
+                           Assert.Equal({"THEME1"}, Keys(CType(Series(frame).GetProperty("Themes"), IPropertySet)))
+                       End Sub
+            Assert.False(EditInPropertySheet(app, frame, edit, DialogResult.Cancel))
             Assert.Equal({"THEME1"}, Keys(CType(Series(frame).GetProperty("Themes"), IPropertySet)))
 
-            CType(page, IComPropertyPage).Apply()
+            Assert.True(EditInPropertySheet(app, frame, edit))
             Dim stored = Series(frame)
             Assert.Equal({"THEME2", "THEME1"}, Keys(CType(stored.GetProperty("Themes"), IPropertySet)))
             Assert.Equal("Copy of Theme 1", CType(stored.GetProperty("Themes"), IPropertySet).GetProperty("THEME2"))
@@ -293,7 +301,6 @@ Public Class ThematicSeriesTests
             Assert.Equal("THEME2", CStr(mgr.ThemeID(1)))
             Assert.Equal("First", mgr.CustomTextByName("Custom Text 1", "THEME2"))
         Finally
-            window?.Dispose()
             app.Shutdown()
             Directory.Delete(folder, True)
         End Try
@@ -379,30 +386,26 @@ Public Class ThematicSeriesTests
     Public Sub PageKeepsTheActiveThemeOnlyWhileItIsCheckedAndCanDrawOnlyWithACheckedTheme()
         Dim folder = NewFolder()
         Dim app = MxApplication.Start()
-        Dim window As Form = Nothing
         Try
             Dim frame = FrameWithLayers(app, folder)
             StoreThemes(frame, ("THEME1", "One", True, MakeTheme(New Dictionary(Of String, Boolean))),
                                ("THEME2", "Two", True, MakeTheme(New Dictionary(Of String, Boolean))),
                                ("THEME3", "Three", True, MakeTheme(New Dictionary(Of String, Boolean))))
-            Dim page = ShowPage(frame, window)
-            page.tvwThemes.SelectedNode = page.tvwThemes.Nodes("THEME3")
-            page.cmdActivate.PerformClick()
-            page.tvwThemes.Nodes("THEME1").Checked = False
-            CType(page, IComPropertyPage).Apply()
+            EditInPropertySheet(app, frame, Sub(page)
+                                                ClickNode(page.tvwThemes, page.tvwThemes.Nodes("THEME3"))
+                                                page.cmdActivate.PerformClick()
+                                                page.tvwThemes.Nodes("THEME1").Checked = False
+                                            End Sub)
             Assert.Equal("THEME3", Series(frame).GetProperty("ActiveTheme"))
 
-            page.tvwThemes.Nodes("THEME3").Checked = False
-            CType(page, IComPropertyPage).Apply()
+            EditInPropertySheet(app, frame, Sub(page) page.tvwThemes.Nodes("THEME3").Checked = False)
             Assert.Equal("THEME2", Series(frame).GetProperty("ActiveTheme"))
             Assert.True(New FENDEVEXThematicSeriesManager().CanDrawThemes(frame))
 
-            page.tvwThemes.Nodes("THEME2").Checked = False
-            CType(page, IComPropertyPage).Apply()
+            EditInPropertySheet(app, frame, Sub(page) page.tvwThemes.Nodes("THEME2").Checked = False)
             Assert.Equal("", Series(frame).GetProperty("ActiveTheme"))
             Assert.False(New FENDEVEXThematicSeriesManager().CanDrawThemes(frame))
         Finally
-            window?.Dispose()
             app.Shutdown()
             Directory.Delete(folder, True)
         End Try
@@ -412,22 +415,20 @@ Public Class ThematicSeriesTests
     Public Sub StoredVbaMacroTypeIsKeptWhenThePageIsEdited()
         Dim folder = NewFolder()
         Dim app = MxApplication.Start()
-        Dim window As Form = Nothing
         Try
             Dim frame = FrameWithLayers(app, folder)
             StoreThemes(frame, ("THEME1", "One", True, MakeTheme(New Dictionary(Of String, Boolean))))
             Series(frame).SetProperty("MacroType", "VBA")
-            Dim page = ShowPage(frame, window)
-            page.sstabSeriesProperties.SelectedIndex = 1
-            page.chkRunMacroBefore.CheckState = CheckState.Checked
-            page.txtBeforeDocument.Text = "Maps.mxd"
-            CType(page, IComPropertyPage).Apply()
+            EditInPropertySheet(app, frame, Sub(page)
+                                                page.sstabSeriesProperties.SelectedIndex = 1
+                                                page.chkRunMacroBefore.CheckState = CheckState.Checked
+                                                page.txtBeforeDocument.Text = "Maps.mxd"
+                                            End Sub)
             Assert.Equal("VBA", Series(frame).GetProperty("MacroType"))
             Dim mgr As New FENDEVEXThematicSeriesManager()
             mgr.SetMapFrame(frame)
             Assert.Equal("VBA", mgr.MacroType())
         Finally
-            window?.Dispose()
             app.Shutdown()
             Directory.Delete(folder, True)
         End Try
