@@ -131,7 +131,7 @@ Public Class FENDEVEXGeoTextManager
                 End If
                 pFeature = pFeatureCursor.NextFeature
             Loop
-            pValues.Sort(System.Collections.Comparer.Default)
+            pValues.Sort(Function(x, y) System.Collections.Comparer.Default.Compare(x, y))
             m_pTextElement.Text = m_sPrefix & String.Join(m_sDelimiter, pValues.Select(Function(v) CStr(v)))
         Catch ex As Exception
             HandledExceptionManager.ShowDialog("An error has occured while attempting to update geo-text." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
