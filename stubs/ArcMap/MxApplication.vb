@@ -5,7 +5,7 @@ Imports ESRI.ArcGIS.DataSourcesFile
 Imports ESRI.ArcGIS.Geodatabase
 
 Public Class MxApplication
-    Implements IApplication, IMxApplication, ITemplates, IStatusBar
+    Implements IApplication, IMxApplication, IMxApplication2, ITemplates, IStatusBar
 
     Private ReadOnly m_commandBars As CommandBars
     Private ReadOnly m_document As MxDocument
@@ -15,6 +15,8 @@ Public Class MxApplication
     Private m_printer As IPrinter = New Printer()
     Private m_currentTool As ICommandItem
     Private m_documentPath As String = ""
+    Private m_pauseDrawing As Boolean
+    Private ReadOnly m_progressAnimation As New AnimationProgressor()
 
     ''' <summary>Starts the host in this process: loads and registers the product's assemblies, starts the extensions,
     ''' opens the document (or a new one) and builds the menus; shows the window when asked. No message loop is run.</summary>
@@ -38,7 +40,7 @@ Public Class MxApplication
         m_document = New MxDocument(Me, m_commandBars)
         SetNewContent()
         m_form = New MainForm(Me)
-        ViewBase.RefreshHandler = Sub(v) m_form.RefreshView()
+        ViewBase.RefreshHandler = Sub(v) If Not m_pauseDrawing Then m_form.RefreshView()
         ContentsView.RefreshHandler = Sub() m_form.RefreshContents()
     End Sub
 
@@ -281,6 +283,25 @@ Public Class MxApplication
         End Set
     End Property
 
+    ''' <summary>While True, the views are not redrawn.</summary>
+    Public Property PauseDrawing As Boolean Implements IMxApplication2.PauseDrawing
+        Get
+            Return m_pauseDrawing
+        End Get
+        Set(value As Boolean)
+            m_pauseDrawing = value
+        End Set
+    End Property
+
+    ''' <summary>The host's own dialogs (such as 8, page and print setup) are not there: none is shown.</summary>
+    Public Function IsDialogVisible(dialogID As Integer) As Boolean Implements IApplication.IsDialogVisible
+        Return False
+    End Function
+
+    Public Function ShowDialog(dialogID As Integer, params As Object) As Object Implements IApplication.ShowDialog
+        Return Nothing
+    End Function
+
     ''' <summary>Stops the extensions and closes the window.</summary>
     Public Sub Shutdown() Implements IApplication.Shutdown
         For Each ext In m_extensions
@@ -318,6 +339,12 @@ Public Class MxApplication
             m_statusMessages(pane) = value
             If pane = 0 Then m_form.ShowStatus(value)
         End Set
+    End Property
+
+    Public ReadOnly Property ProgressAnimation As IAnimationProgressor Implements IStatusBar.ProgressAnimation
+        Get
+            Return m_progressAnimation
+        End Get
     End Property
 #End Region
 

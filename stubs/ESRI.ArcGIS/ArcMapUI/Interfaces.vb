@@ -20,6 +20,10 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Property Printer As IPrinter
     End Interface
 
+    Public Interface IMxApplication2
+        Property PauseDrawing As Boolean
+    End Interface
+
     Public Interface IDocumentEvents_Event
         Event NewDocument()
         Event OpenDocument()

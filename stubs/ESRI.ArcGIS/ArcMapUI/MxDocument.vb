@@ -1,9 +1,9 @@
 ' Stands in for the host's MxDocument coclass (ArcMapUI): the open map document with its page layout and maps;
-' it raises the document events the host tells it of.
+' it raises the document events the host tells it of, knows whether it was changed, and lists its layers' datasets.
 Namespace ESRI.ArcGIS.ArcMapUI
 
     Public Class MxDocument
-        Implements IDocument, IMxDocument, IDocumentEvents_Event
+        Implements IDocument, IMxDocument, IDocumentEvents_Event, IDocumentDirty, CatalogUI.IDocumentDatasets
 
         Private ReadOnly m_parent As IApplication
         Private ReadOnly m_commandBars As ICommandBars
@@ -13,6 +13,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Private m_focusMap As IMap
         Private m_activeView As IActiveView
         Private m_contentsView As IContentsView = New ContentsView()
+        Private m_dirty As Boolean
 
         Public Event NewDocument() Implements IDocumentEvents_Event.NewDocument
         Public Event OpenDocument() Implements IDocumentEvents_Event.OpenDocument
@@ -36,6 +37,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
             CType(pageLayout, IActiveView).FocusMap = m_focusMap
             m_activeView = If(layoutView OrElse m_focusMap Is Nothing, CType(pageLayout, IActiveView), CType(m_focusMap, IActiveView))
             m_title = title
+            m_dirty = False
             RaiseEvent MapsChanged()
             RaiseEvent ActiveViewChanged()
         End Sub
@@ -155,6 +157,33 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public Sub UpdateContents() Implements IMxDocument.UpdateContents
             m_contentsView?.Refresh(Nothing)
         End Sub
+
+        ''' <summary>Whether the document was changed since it was opened or made.</summary>
+        Public ReadOnly Property Dirty As Boolean
+            Get
+                Return m_dirty
+            End Get
+        End Property
+
+        Public Sub SetDirty() Implements IDocumentDirty.SetDirty
+            m_dirty = True
+        End Sub
+
+        ''' <summary>The layers of every map (into group layers) that are datasets.</summary>
+        Public ReadOnly Property Datasets As IEnumDataset Implements CatalogUI.IDocumentDatasets.Datasets
+            Get
+                Dim list As New List(Of IDataset)
+                For i = 0 To m_maps.Count - 1
+                    Dim layers = m_maps.Item(i).Layers(Nothing, True)
+                    Dim l = layers.Next()
+                    While l IsNot Nothing
+                        If TypeOf l Is IDataset Then list.Add(CType(l, IDataset))
+                        l = layers.Next()
+                    End While
+                Next
+                Return New EnumDataset(list)
+            End Get
+        End Property
     End Class
 
     ''' <summary>The table of contents of the document's layers; Refresh tells the host to redraw it.</summary>

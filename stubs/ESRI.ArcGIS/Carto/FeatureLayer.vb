@@ -1,11 +1,11 @@
 ' Stands in for the host's FeatureLayer coclass (Carto): a feature class drawn with one symbol, filtered by its
-' definition expression. The feature class keeps only its data-source path when serialized.
+' definition expression, with its selected features. The feature class keeps only its data-source path when serialized.
 Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public Class FeatureLayer
         Inherits LayerBase
-        Implements IGeoFeatureLayer, IFeatureLayerDefinition, IDataLayer2
+        Implements IGeoFeatureLayer, IFeatureLayerDefinition, IDataLayer2, IFeatureSelection, IIdentify, IDataset
 
         Private m_featureClass As IFeatureClass
         Private m_dataSourceName As IName
@@ -13,6 +13,8 @@ Namespace ESRI.ArcGIS.Carto
         Private m_displayField As String = ""
         Private m_definition As String = ""
         Private m_symbol As ISymbol
+        Private m_renderer As IFeatureRenderer
+        Private m_selection As ISelectionSet = New SelectionSet()
 
         Public Property FeatureClass As IFeatureClass Implements IFeatureLayer.FeatureClass
             Get
@@ -108,6 +110,94 @@ Namespace ESRI.ArcGIS.Carto
                 m_symbol = value
             End Set
         End Property
+
+        ''' <summary>A simple renderer of the layer's symbol unless set; a simple renderer set gives its symbol to the layer.</summary>
+        Public Property Renderer As IFeatureRenderer Implements IGeoFeatureLayer.Renderer
+            Get
+                If m_renderer Is Nothing Then m_renderer = New SimpleRenderer() With {.Symbol = Symbol}
+                Return m_renderer
+            End Get
+            Set(value As IFeatureRenderer)
+                m_renderer = value
+                Dim simple = TryCast(value, ISimpleRenderer)
+                If simple IsNot Nothing AndAlso simple.Symbol IsNot Nothing Then m_symbol = simple.Symbol
+            End Set
+        End Property
+
+#Region "IFeatureSelection, IIdentify"
+        Public ReadOnly Property SelectionSet As ISelectionSet Implements IFeatureSelection.SelectionSet
+            Get
+                Return m_selection
+            End Get
+        End Property
+
+        Public Sub Clear() Implements IFeatureSelection.Clear
+            m_selection = New SelectionSet()
+        End Sub
+
+        Private Function SelectedIDs() As List(Of Integer)
+            Dim list As New List(Of Integer)
+            Dim ids = m_selection.IDs, id = ids.Next()
+            While id <> -1
+                list.Add(id)
+                id = ids.Next()
+            End While
+            Return list
+        End Function
+
+        ''' <summary>Selects the features that pass the filter (the first only when justOne), combined with the selection
+        ''' as the method says.</summary>
+        Public Sub SelectFeatures(Filter As IQueryFilter, Method As esriSelectionResultEnum, justOne As Boolean) Implements IFeatureSelection.SelectFeatures
+            Dim found As New List(Of Integer)
+            Dim cursor = m_featureClass.Search(Filter, False)
+            Dim f = cursor.NextFeature()
+            While f IsNot Nothing AndAlso Not (justOne AndAlso found.Count = 1)
+                found.Add(f.OID)
+                f = cursor.NextFeature()
+            End While
+            Dim current = SelectedIDs()
+            Select Case Method
+                Case esriSelectionResultEnum.esriSelectionResultAdd : found = current.Union(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultSubtract : found = current.Except(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultAnd : found = current.Intersect(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultXOR : found = current.Except(found).Union(found.Except(current)).ToList()
+            End Select
+            m_selection = New SelectionSet(found)
+        End Sub
+
+        ''' <summary>The features whose shapes meet the geometry, or Nothing when none does.</summary>
+        Public Function Identify(pGeom As IGeometry) As IArray Implements IIdentify.Identify
+            If m_featureClass Is Nothing OrElse pGeom Is Nothing Then Return Nothing
+            Dim result As New ArrayClass()
+            Dim cursor = m_featureClass.Search(New SpatialFilter() With {.Geometry = pGeom, .WhereClause = m_definition}, False)
+            Dim f = cursor.NextFeature()
+            While f IsNot Nothing
+                result.Add(New FeatureIdentifyObj() With {.Feature = f})
+                f = cursor.NextFeature()
+            End While
+            Return If(result.Count = 0, Nothing, result)
+        End Function
+#End Region
+
+#Region "IDataset (the layer's data)"
+        Private ReadOnly Property DatasetName As String Implements IDataset.Name
+            Get
+                Return Name
+            End Get
+        End Property
+
+        Private ReadOnly Property DatasetBrowseName As String Implements IDataset.BrowseName
+            Get
+                Return Name
+            End Get
+        End Property
+
+        Private ReadOnly Property DatasetWorkspace As IWorkspace Implements IDataset.Workspace
+            Get
+                Return TryCast(m_featureClass, IDataset)?.Workspace
+            End Get
+        End Property
+#End Region
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)
             Dim sym = TryCast(Symbol, SymbolBase)

@@ -17,6 +17,11 @@ Namespace ESRI.ArcGIS.Carto
             m_layers.Insert(0, Layer)
         End Sub
 
+        ''' <summary>Puts the layer at the index among the group's layers (0 on top).</summary>
+        Friend Sub InsertAt(index As Integer, Layer As ILayer)
+            m_layers.Insert(Math.Max(0, Math.Min(index, m_layers.Count)), Layer)
+        End Sub
+
         Public Sub Delete(Layer As ILayer) Implements IGroupLayer.Delete
             m_layers.Remove(Layer)
         End Sub

@@ -19,6 +19,12 @@ Namespace ESRI.ArcGIS.Carto
     Public Interface IGeoFeatureLayer
         Inherits IFeatureLayer
         Property DisplayField As String
+        Property Renderer As IFeatureRenderer
+    End Interface
+
+    Public Interface IRasterLayer
+        Inherits ILayer
+        ReadOnly Property FilePath As String
     End Interface
 
     Public Interface IFeatureLayerDefinition

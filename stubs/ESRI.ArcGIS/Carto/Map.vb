@@ -17,6 +17,7 @@ Namespace ESRI.ArcGIS.Carto
         Private m_referenceScale As Double
         Private m_fullExtent As IEnvelope
         Private m_frameWidthInches As Double
+        <NonSerialized> Private m_delayDrawing As Boolean
 
         Private ReadOnly Property Transformation As DisplayTransformation
             Get
@@ -92,6 +93,11 @@ Namespace ESRI.ArcGIS.Carto
                     Transformation.VisibleBounds = aoi
                 End If
             End If
+        End Sub
+
+        Public Sub InsertLayerInGroup(pGroupLayer As IGroupLayer, Layer As ILayer, autoArrange As Boolean, index As Integer) Implements IMapLayers.InsertLayerInGroup
+            Dim g = TryCast(pGroupLayer, GroupLayer)
+            If g Is Nothing Then pGroupLayer.Add(Layer) Else g.InsertAt(index, Layer)
         End Sub
 
         Public Sub DeleteLayer(Layer As ILayer) Implements IMap.DeleteLayer
@@ -229,6 +235,11 @@ Namespace ESRI.ArcGIS.Carto
         Public Overrides Sub PrinterChanged(printer As IPrinter)
         End Sub
 
+        ''' <summary>While True, the map's layers are not drawn.</summary>
+        Public Sub DelayDrawing(delay As Boolean) Implements IMap.DelayDrawing
+            m_delayDrawing = delay
+        End Sub
+
 #Region "Surrounds and bookmarks"
         Public ReadOnly Property MapSurroundCount As Integer Implements IMap.MapSurroundCount
             Get
@@ -270,6 +281,7 @@ Namespace ESRI.ArcGIS.Carto
         Public Sub DrawOn(g As Graphics, deviceRect As Rectangle)
             Dim t = Transformation
             t.DeviceFrame = New tagRECT With {.left = deviceRect.Left, .top = deviceRect.Top, .right = deviceRect.Right, .bottom = deviceRect.Bottom}
+            If m_delayDrawing Then Return
             For i = m_layers.Count - 1 To 0 Step -1
                 Dim l = TryCast(m_layers(i), LayerBase)
                 If l IsNot Nothing AndAlso l.Visible Then l.DrawOn(g, t)

@@ -115,6 +115,46 @@ Namespace ESRI.ArcGIS.Carto
             printer.Paper.QueryPaperSize(pw, ph)
             Return CShort(Math.Ceiling((w - overlap) / Math.Max(0.1, pw - overlap)) * Math.Ceiling((h - overlap) / Math.Max(0.1, ph - overlap)))
         End Function
+
+        ''' <summary>The page's size in inches (as it lies) and the part of it sheet n of the printer shows: the whole page
+        ''' unless tiled; tiles run row by row from the top left, a paper size each.</summary>
+        Private Function SheetPart(printer As IPrinter, currentPage As Short, overlap As Double) As Double()
+            Dim w, h, pw, ph As Double
+            QuerySize(w, h)
+            w *= InchesPer(m_units) : h *= InchesPer(m_units)
+            If m_mapping <> esriPageToPrinterMapping.esriPageMappingTile OrElse printer Is Nothing Then Return {w, h, 0, 0, w, h}
+            printer.Paper.QueryPaperSize(pw, ph)
+            Dim stepX = Math.Max(0.1, pw - overlap), stepY = Math.Max(0.1, ph - overlap)
+            Dim cols = CInt(Math.Max(1, Math.Ceiling((w - overlap) / stepX)))
+            Dim i = Math.Max(1, CInt(currentPage)) - 1
+            Dim x0 = (i Mod cols) * stepX, yTop = h - (i \ cols) * stepY
+            Return {w, h, x0, Math.Max(0, yTop - ph), Math.Min(w, x0 + pw), yTop}
+        End Function
+
+        ''' <summary>The pixels sheet n takes on the printer's paper at the resolution: the page scaled to the paper
+        ''' (Scale), or at its size cut to the paper (Crop, Tile).</summary>
+        Public Sub GetDeviceBounds(printer As IPrinter, currentPage As Short, overlap As Double, resolution As Short, deviceBounds As IEnvelope) Implements IPage.GetDeviceBounds
+            Dim part = SheetPart(printer, currentPage, overlap)
+            Dim pw = part(4) - part(2), ph = part(5) - part(3)
+            If printer IsNot Nothing Then
+                Dim paperW, paperH As Double
+                printer.Paper.QueryPaperSize(paperW, paperH)
+                If m_mapping = esriPageToPrinterMapping.esriPageMappingScale Then
+                    Dim f = Math.Min(paperW / pw, paperH / ph)
+                    pw *= f : ph *= f
+                Else
+                    pw = Math.Min(pw, paperW) : ph = Math.Min(ph, paperH)
+                End If
+            End If
+            deviceBounds.PutCoords(0, 0, pw * resolution, ph * resolution)
+        End Sub
+
+        ''' <summary>The part of the page (in page units) sheet n shows.</summary>
+        Public Sub GetPageBounds(printer As IPrinter, currentPage As Short, overlap As Double, pageBounds As IEnvelope) Implements IPage.GetPageBounds
+            Dim part = SheetPart(printer, currentPage, overlap)
+            Dim u = InchesPer(m_units)
+            pageBounds.PutCoords(part(2) / u, part(3) / u, part(4) / u, part(5) / u)
+        End Sub
     End Class
 
     <Serializable>

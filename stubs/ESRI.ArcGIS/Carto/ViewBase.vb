@@ -69,6 +69,18 @@ Namespace ESRI.ArcGIS.Carto
             RefreshHandler?.Invoke(Me)
         End Sub
 
+        ''' <summary>The device frame the view is shown in.</summary>
+        Public ReadOnly Property ExportFrame As tagRECT Implements IActiveView.ExportFrame
+            Get
+                Return m_screenDisplay.DisplayTransformation.DeviceFrame
+            End Get
+        End Property
+
+        ''' <summary>Draws the view into a device context. Plain and minimal: the exporters and printers here hand out no
+        ''' device context (0), so nothing is drawn.</summary>
+        Public Sub Output(hDC As Integer, Dpi As Integer, ByRef pixelBounds As tagRECT, visibleBounds As IEnvelope, trackCancel As ITrackCancel) Implements IActiveView.Output
+        End Sub
+
 #Region "IGraphicsContainer"
         ''' <summary>Adds the element on top (zorder is ignored, as by the host for 0).</summary>
         Public Sub AddElement(Element As IElement, zorder As Integer) Implements IGraphicsContainer.AddElement

@@ -53,11 +53,13 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property MapSurround(index As Integer) As IMapSurround
         Sub AddMapSurround(surround As IMapSurround)
         Property Description As String
+        Sub DelayDrawing(delay As Boolean)
     End Interface
 
     Public Interface IMapLayers
         Inherits IMap
         Sub InsertLayer(Layer As ILayer, autoArrange As Boolean, index As Integer)
+        Sub InsertLayerInGroup(pGroupLayer As IGroupLayer, Layer As ILayer, autoArrange As Boolean, index As Integer)
     End Interface
 
     Public Interface IMaps
@@ -82,6 +84,8 @@ Namespace ESRI.ArcGIS.Carto
         Sub Refresh()
         Sub PartialRefresh(phase As esriViewDrawPhase, data As Object, envelope As IEnvelope)
         Sub PrinterChanged(printer As IPrinter)
+        ReadOnly Property ExportFrame As tagRECT
+        Sub Output(hDC As Integer, Dpi As Integer, ByRef pixelBounds As tagRECT, visibleBounds As IEnvelope, trackCancel As ITrackCancel)
     End Interface
 
     Public Interface IEnumElement
@@ -123,6 +127,8 @@ Namespace ESRI.ArcGIS.Carto
         Sub QuerySize(ByRef Width As Double, ByRef Height As Double)
         Sub PutCustomSize(Width As Double, Height As Double)
         Function PrinterPageCount(printer As IPrinter, scale As Double, overlap As Double) As Short
+        Sub GetDeviceBounds(printer As IPrinter, currentPage As Short, overlap As Double, resolution As Short, deviceBounds As IEnvelope)
+        Sub GetPageBounds(printer As IPrinter, currentPage As Short, overlap As Double, pageBounds As IEnvelope)
     End Interface
 
     Public Interface IPageLayout
@@ -137,6 +143,11 @@ Namespace ESRI.ArcGIS.Carto
         Property Map As IMap
         Sub Refresh()
         Sub QueryBounds(Display As IDisplay, oldBounds As IEnvelope, newBounds As IEnvelope)
+    End Interface
+
+    ''' <summary>A legend surround; it refreshes and sizes itself through IMapSurround.</summary>
+    Public Interface ILegend
+        Inherits IMapSurround
     End Interface
 
     Public Interface ISpatialBookmark

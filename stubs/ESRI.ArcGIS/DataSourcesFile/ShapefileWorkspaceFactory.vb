@@ -1,14 +1,21 @@
 ' Stands in for the host's ShapefileWorkspaceFactory coclass and its workspace (DataSourcesFile): a folder of shapefiles.
 Imports ESRI.ArcGIS.Geodatabase
+Imports NetTopologySuite.IO.Esri
+Imports NetTopologySuite.IO.Esri.Shapefiles.Writers
 
 Namespace ESRI.ArcGIS.DataSourcesFile
 
     Public Class ShapefileWorkspaceFactory
-        Implements IWorkspaceFactory
+        Implements IWorkspaceFactory, IWorkspaceFactory2
 
         Public Function OpenFromFile(fileName As String, hWnd As Integer) As IWorkspace Implements IWorkspaceFactory.OpenFromFile
             If Not IO.Directory.Exists(fileName) Then Throw New COMException("Workspace not found: " & fileName, &H80040228)
             Return New ShapefileWorkspace(fileName)
+        End Function
+
+        ''' <summary>Any existing folder is a shapefile workspace.</summary>
+        Public Function IsWorkspace(fileName As String) As Boolean Implements IWorkspaceFactory2.IsWorkspace
+            Return IO.Directory.Exists(fileName)
         End Function
     End Class
 
@@ -45,6 +52,40 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             If IO.File.Exists(bare & ".shp") Then Return New FeatureClass(bare & ".shp", Me)
             If IO.File.Exists(bare & ".dbf") Then Return New FeatureClass(bare & ".dbf", Me)
             Throw New COMException("Table not found: " & Name, &H80040351)
+        End Function
+
+        ''' <summary>A folder of shapefiles holds no feature datasets.</summary>
+        Public Function OpenFeatureDataset(Name As String) As IFeatureDataset Implements IFeatureWorkspace.OpenFeatureDataset
+            Throw New COMException("Shapefile workspaces have no feature datasets: " & Name, &H80040351)
+        End Function
+
+        ''' <summary>Writes an empty shapefile NAME.shp of the geometry field's shape with the other fields as its dBASE
+        ''' columns, and opens it.</summary>
+        Public Function CreateFeatureClass(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, FeatureType As esriFeatureType, ShapeFieldName As String, ConfigKeyword As String) As IFeatureClass Implements IFeatureWorkspace.CreateFeatureClass
+            Dim file = IO.Path.Combine(m_folder, IO.Path.GetFileNameWithoutExtension(Name) & ".shp")
+            If IO.File.Exists(file) Then Throw New COMException("Feature class already exists: " & Name, &H80040352)
+            Dim shape = ShapeType.Polygon
+            For i = 0 To Fields.FieldCount - 1
+                Dim def = TryCast(Fields.Field(i), Field)?.GeometryDef
+                If Fields.Field(i).Type <> esriFieldType.esriFieldTypeGeometry OrElse def Is Nothing Then Continue For
+                Select Case def.GeometryType
+                    Case esriGeometryType.esriGeometryPoint : shape = ShapeType.Point
+                    Case esriGeometryType.esriGeometryMultipoint : shape = ShapeType.MultiPoint
+                    Case esriGeometryType.esriGeometryPolyline : shape = ShapeType.PolyLine
+                End Select
+            Next
+            Dim options As New ShapefileWriterOptions(shape)
+            For i = 0 To Fields.FieldCount - 1
+                Dim f = Fields.Field(i)
+                Select Case f.Type
+                    Case esriFieldType.esriFieldTypeSmallInteger, esriFieldType.esriFieldTypeInteger : options.AddNumericInt32Field(f.Name)
+                    Case esriFieldType.esriFieldTypeSingle, esriFieldType.esriFieldTypeDouble : options.AddNumericDoubleField(f.Name)
+                    Case esriFieldType.esriFieldTypeDate : options.AddDateField(f.Name)
+                    Case esriFieldType.esriFieldTypeString : options.AddCharacterField(f.Name, If(f.Length > 0, f.Length, 50))
+                End Select
+            Next
+            Shapefile.OpenWrite(file, options).Dispose()
+            Return New FeatureClass(file, Me)
         End Function
     End Class
 

@@ -3,13 +3,15 @@ Namespace ESRI.ArcGIS.Display
 
     <Serializable>
     Public Class DisplayTransformation
-        Implements IDisplayTransformation
+        Implements IDisplayTransformation, IOutputRasterSettings
 
         Private m_visible As IEnvelope = New Envelope()
         Private m_bounds As IEnvelope = New Envelope()
         Private m_frame As tagRECT
         Private m_resolution As Double = 96
         Private m_units As esriUnits = esriUnits.esriUnknownUnits
+        Private m_rotation As Double
+        Private m_resampleRatio As Integer = 1
 
         Public Property VisibleBounds As IEnvelope Implements IDisplayTransformation.VisibleBounds
             Get
@@ -124,6 +126,37 @@ Namespace ESRI.ArcGIS.Display
         Public Function FromPoints(points As Double) As Double Implements IDisplayTransformation.FromPoints
             Return points * PixelsPerPoint / Scale
         End Function
+
+        ''' <summary>The angle in degrees the view is turned by (kept; the drawing here is not turned).</summary>
+        Public Property Rotation As Double Implements IDisplayTransformation.Rotation
+            Get
+                Return m_rotation
+            End Get
+            Set(value As Double)
+                m_rotation = value
+            End Set
+        End Property
+
+        ''' <summary>Flags 8 (to device): the device rectangle of the envelope; flags 4 (to map): the envelope of the
+        ''' device rectangle.</summary>
+        Public Sub TransformRect(mapRect As IEnvelope, ByRef deviceRect As tagRECT, flags As Integer) Implements IDisplayTransformation.TransformRect
+            If (flags And 8) <> 0 Then
+                Dim a = ToDevice(mapRect.XMin, mapRect.YMax), b = ToDevice(mapRect.XMax, mapRect.YMin)
+                deviceRect = New tagRECT With {.left = CInt(Math.Round(a.X)), .top = CInt(Math.Round(a.Y)), .right = CInt(Math.Round(b.X)), .bottom = CInt(Math.Round(b.Y))}
+            ElseIf (flags And 4) <> 0 Then
+                Dim a = ToMapPoint(deviceRect.left, deviceRect.bottom), b = ToMapPoint(deviceRect.right, deviceRect.top)
+                mapRect.PutCoords(a.X, a.Y, b.X, b.Y)
+            End If
+        End Sub
+
+        Public Property ResampleRatio As Integer Implements IOutputRasterSettings.ResampleRatio
+            Get
+                Return m_resampleRatio
+            End Get
+            Set(value As Integer)
+                m_resampleRatio = value
+            End Set
+        End Property
     End Class
 
 End Namespace

@@ -119,6 +119,8 @@ Namespace ESRI.ArcGIS.Display
         Sub FromMapPoint(mapPoint As IPoint, ByRef x As Integer, ByRef y As Integer)
         Function ToPoints(mapDistance As Double) As Double
         Function FromPoints(points As Double) As Double
+        Property Rotation As Double
+        Sub TransformRect(mapRect As IEnvelope, ByRef deviceRect As tagRECT, flags As Integer)
     End Interface
 
     Public Interface IDisplay
@@ -126,9 +128,22 @@ Namespace ESRI.ArcGIS.Display
         ReadOnly Property hDC As Integer
     End Interface
 
+    Public Enum esriScreenCache
+        esriNoScreenCache = -1
+    End Enum
+
     Public Interface IScreenDisplay
         Inherits IDisplay
         Property hWnd As Integer
+        Sub StartDrawing(hDC As Integer, cacheID As Short)
+        Sub SetSymbol(sym As ISymbol)
+        Sub DrawPolygon(polygon As IGeometry)
+        Sub FinishDrawing()
+    End Interface
+
+    ''' <summary>The quality of raster output: 1 draws every pixel, higher ratios resample coarser.</summary>
+    Public Interface IOutputRasterSettings
+        Property ResampleRatio As Integer
     End Interface
 
 End Namespace

@@ -3,7 +3,7 @@ Namespace ESRI.ArcGIS.Framework
 
     <ProgId("esriFramework.AppRef")>
     Public Class AppRef
-        Implements IApplication, IMxApplication
+        Implements IApplication, IMxApplication, IMxApplication2
 
         ''' <summary>The running application; the host sets it at start.</summary>
         Public Shared Property Running As IApplication
@@ -90,6 +90,23 @@ Namespace ESRI.ArcGIS.Framework
         Public Sub Shutdown() Implements IApplication.Shutdown
             App.Shutdown()
         End Sub
+
+        Public Function IsDialogVisible(dialogID As Integer) As Boolean Implements IApplication.IsDialogVisible
+            Return App.IsDialogVisible(dialogID)
+        End Function
+
+        Public Function ShowDialog(dialogID As Integer, params As Object) As Object Implements IApplication.ShowDialog
+            Return App.ShowDialog(dialogID, params)
+        End Function
+
+        Public Property PauseDrawing As Boolean Implements IMxApplication2.PauseDrawing
+            Get
+                Return CType(App, IMxApplication2).PauseDrawing
+            End Get
+            Set(value As Boolean)
+                CType(App, IMxApplication2).PauseDrawing = value
+            End Set
+        End Property
 
         Public Property Printer As IPrinter Implements IMxApplication.Printer
             Get

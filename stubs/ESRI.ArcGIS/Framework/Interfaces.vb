@@ -15,6 +15,7 @@ Namespace ESRI.ArcGIS.Framework
 
     Public Interface IStatusBar
         Property Message(pane As Integer) As String
+        ReadOnly Property ProgressAnimation As IAnimationProgressor
     End Interface
 
     Public Interface ICommandItem
@@ -56,6 +57,8 @@ Namespace ESRI.ArcGIS.Framework
         Sub SaveDocument(Optional saveAsPath As String = "")
         Sub SaveAsDocument(saveAsPath As String, Optional saveAsCopy As Boolean = False)
         Sub Shutdown()
+        Function IsDialogVisible(dialogID As Integer) As Boolean
+        Function ShowDialog(dialogID As Integer, params As Object) As Object
     End Interface
 
     Public Interface IMouseCursor

@@ -27,6 +27,16 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Set
         End Property
 
+        ''' <summary>The shapefile workspace (folder) the file is in; setting it moves the name to that folder.</summary>
+        Public Property WorkspaceName As IWorkspaceName Implements IDatasetName.WorkspaceName
+            Get
+                Return New WorkspaceName() With {.PathName = If(IO.Path.GetDirectoryName(m_path), ""), .WorkspaceFactoryProgID = "esriDataSourcesFile.ShapefileWorkspaceFactory"}
+            End Get
+            Set(value As IWorkspaceName)
+                m_path = IO.Path.Combine(value.PathName, IO.Path.GetFileName(m_path))
+            End Set
+        End Property
+
         Public Function Open() As Object Implements IName.Open
             Return New FeatureClass(m_path, New DataSourcesFile.ShapefileWorkspace(IO.Path.GetDirectoryName(m_path)))
         End Function

@@ -181,6 +181,13 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return m_rows(ID)
         End Function
 
+        ''' <summary>Shapefiles are in no feature dataset.</summary>
+        Public ReadOnly Property FeatureDataset As IFeatureDataset Implements IFeatureClass.FeatureDataset
+            Get
+                Return Nothing
+            End Get
+        End Property
+
         Public Function RowCount(QueryFilter As IQueryFilter) As Integer Implements ITable.RowCount
             Return Query(QueryFilter).Count
         End Function

@@ -110,6 +110,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function FeatureCount(QueryFilter As IQueryFilter) As Integer
         Function Search(filter As IQueryFilter, Recycling As Boolean) As IFeatureCursor
         Function GetFeature(ID As Integer) As IFeature
+        ReadOnly Property FeatureDataset As IFeatureDataset
     End Interface
 
     Public Interface IGeoDataset
@@ -130,6 +131,8 @@ Namespace ESRI.ArcGIS.Geodatabase
     Public Interface IFeatureWorkspace
         Function OpenFeatureClass(Name As String) As IFeatureClass
         Function OpenTable(Name As String) As ITable
+        Function OpenFeatureDataset(Name As String) As IFeatureDataset
+        Function CreateFeatureClass(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, FeatureType As esriFeatureType, ShapeFieldName As String, ConfigKeyword As String) As IFeatureClass
     End Interface
 
     Public Interface IWorkspaceFactory
@@ -142,6 +145,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IDatasetName
         Property Name As String
+        Property WorkspaceName As IWorkspaceName
     End Interface
 
 End Namespace

@@ -30,6 +30,18 @@ Namespace ESRI.ArcGIS.Geometry
             MapCoords(Function(c) New Double() {Origin.X + (c(0) - Origin.X) * sx, Origin.Y + (c(1) - Origin.Y) * sy})
         End Sub
 
+        ''' <summary>Turns the geometry counter-clockwise by the angle (radians) about the origin.</summary>
+        Public Sub Rotate(Origin As IPoint, rotationAngle As Double) Implements ITransform2D.Rotate
+            Dim c = Math.Cos(rotationAngle), s = Math.Sin(rotationAngle)
+            MapCoords(Function(p) New Double() {Origin.X + (p(0) - Origin.X) * c - (p(1) - Origin.Y) * s, Origin.Y + (p(0) - Origin.X) * s + (p(1) - Origin.Y) * c})
+        End Sub
+
+        ''' <summary>There is no projection engine here: the coordinates stay and the geometry takes the new
+        ''' spatial reference (right when both are the same system or the geometry had none).</summary>
+        Public Sub Project(newReferenceSystem As ISpatialReference) Implements IGeometry.Project
+            m_spatialReference = newReferenceSystem
+        End Sub
+
         Public Overridable ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
             Get
                 Dim e As New Envelope()

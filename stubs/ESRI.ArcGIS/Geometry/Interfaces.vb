@@ -23,6 +23,7 @@ Namespace ESRI.ArcGIS.Geometry
 
     Public Interface ISpatialReference
         Property Name As String
+        Sub GetDomain(ByRef XMin As Double, ByRef XMax As Double, ByRef YMin As Double, ByRef YMax As Double)
     End Interface
 
     ''' <summary>A transformation between two coordinate spaces (IDisplayTransformation is one).</summary>
@@ -36,6 +37,7 @@ Namespace ESRI.ArcGIS.Geometry
         Sub SetEmpty()
         Sub QueryEnvelope(outEnvelope As IEnvelope)
         Property SpatialReference As ISpatialReference
+        Sub Project(newReferenceSystem As ISpatialReference)
     End Interface
 
     Public Interface IPoint
@@ -139,6 +141,11 @@ Namespace ESRI.ArcGIS.Geometry
     Public Interface ITransform2D
         Sub Move(dx As Double, dy As Double)
         Sub Scale(Origin As IPoint, sx As Double, sy As Double)
+        Sub Rotate(Origin As IPoint, rotationAngle As Double)
+    End Interface
+
+    Public Interface ISegmentCollection
+        Sub SetRectangle(inEnvelope As IEnvelope)
     End Interface
 
 End Namespace

@@ -6,7 +6,7 @@ Namespace ESRI.ArcGIS.Geometry
     <Serializable>
     Public Class Polygon
         Inherits PolyBase
-        Implements IPolygon, IArea, IGeometryCollection
+        Implements IPolygon, IArea, IGeometryCollection, ISegmentCollection
 
         Public Overrides ReadOnly Property GeometryType As esriGeometryType
             Get
@@ -76,6 +76,16 @@ Namespace ESRI.ArcGIS.Geometry
                 Return r
             End Get
         End Property
+
+        ''' <summary>Makes the polygon the envelope's rectangle (one clockwise ring).</summary>
+        Public Sub SetRectangle(inEnvelope As IEnvelope) Implements ISegmentCollection.SetRectangle
+            m_parts.Clear()
+            If inEnvelope Is Nothing OrElse inEnvelope.IsEmpty Then Return
+            m_parts.Add(New List(Of Double()) From {
+                New Double() {inEnvelope.XMin, inEnvelope.YMin}, New Double() {inEnvelope.XMin, inEnvelope.YMax},
+                New Double() {inEnvelope.XMax, inEnvelope.YMax}, New Double() {inEnvelope.XMax, inEnvelope.YMin},
+                New Double() {inEnvelope.XMin, inEnvelope.YMin}})
+        End Sub
 
         ''' <summary>Adds the rings of a ring, polygon or envelope.</summary>
         Public Sub AddGeometry(inGeometry As IGeometry, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements IGeometryCollection.AddGeometry

@@ -12,6 +12,18 @@ Namespace ESRI.ArcGIS.Output
         Property Paper As IPaper
         ReadOnly Property DriverName As String
         Property FileName As String
+        Property SpoolFileName As String
+        Property PrintToFile As String
+        Property Resolution As Short
+        Function StartPrinting(pixelBounds As IEnvelope, hDcPrinter As Integer) As Integer
+        Sub FinishPrinting()
+        Sub QueryPaperSize(ByRef Width As Double, ByRef Height As Double)
+    End Interface
+
+    Public Interface IPsPrinter
+    End Interface
+
+    Public Interface IEmfPrinter
     End Interface
 
 End Namespace

@@ -1,4 +1,6 @@
 ' Stands in for the host's printer and paper (Output): the application's current printer with its paper size in inches.
+' Plain and minimal: the printer keeps its spool name, print-to-file name and resolution; it has no device to print on
+' (StartPrinting answers no device context) and prints nothing.
 Namespace ESRI.ArcGIS.Output
 
     <Serializable>
@@ -44,6 +46,9 @@ Namespace ESRI.ArcGIS.Output
 
         Private m_paper As IPaper = New Paper()
         Private m_fileName As String = ""
+        Private m_spoolFileName As String = ""
+        Private m_printToFile As String = ""
+        Private m_resolution As Short = 300
 
         Public Property Paper As IPaper Implements IPrinter.Paper
             Get
@@ -68,6 +73,49 @@ Namespace ESRI.ArcGIS.Output
                 m_fileName = value
             End Set
         End Property
+
+        ''' <summary>The job's name in the print queue.</summary>
+        Public Property SpoolFileName As String Implements IPrinter.SpoolFileName
+            Get
+                Return m_spoolFileName
+            End Get
+            Set(value As String)
+                m_spoolFileName = value
+            End Set
+        End Property
+
+        ''' <summary>The file the job goes to instead of the printer ("" for the printer).</summary>
+        Public Property PrintToFile As String Implements IPrinter.PrintToFile
+            Get
+                Return m_printToFile
+            End Get
+            Set(value As String)
+                m_printToFile = value
+            End Set
+        End Property
+
+        ''' <summary>Dots per inch.</summary>
+        Public Property Resolution As Short Implements IPrinter.Resolution
+            Get
+                Return m_resolution
+            End Get
+            Set(value As Short)
+                m_resolution = value
+            End Set
+        End Property
+
+        ''' <summary>No device context: 0.</summary>
+        Public Function StartPrinting(pixelBounds As IEnvelope, hDcPrinter As Integer) As Integer Implements IPrinter.StartPrinting
+            Return 0
+        End Function
+
+        Public Sub FinishPrinting() Implements IPrinter.FinishPrinting
+        End Sub
+
+        ''' <summary>The paper's size in inches as it lies.</summary>
+        Public Sub QueryPaperSize(ByRef Width As Double, ByRef Height As Double) Implements IPrinter.QueryPaperSize
+            m_paper.QueryPaperSize(Width, Height)
+        End Sub
     End Class
 
 End Namespace

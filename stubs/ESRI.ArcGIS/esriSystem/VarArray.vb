@@ -1,9 +1,9 @@
-' Stands in for the host's VarArray coclass (esriSystem IVarArray): a list of values.
+' Stands in for the host's VarArray coclass (esriSystem IVarArray, IVariantArray): a list of values.
 Namespace ESRI.ArcGIS.esriSystem
 
     <Serializable>
     Public Class VarArray
-        Implements IVarArray
+        Implements IVarArray, IVariantArray
 
         Private ReadOnly m_items As New List(Of Object)
 
@@ -19,7 +19,7 @@ Namespace ESRI.ArcGIS.esriSystem
             End Get
         End Property
 
-        Public Sub Add(element As Object) Implements IVarArray.Add
+        Public Sub Add(element As Object) Implements IVarArray.Add, IVariantArray.Add
             m_items.Add(element)
         End Sub
 

@@ -1,0 +1,13 @@
+' Stands in for the host's ExportTIFF coclass (Output): the TIFF exporter (see ExportBase).
+Namespace ESRI.ArcGIS.Output
+
+    Public Class ExportTIFF
+        Inherits ExportBase
+        Implements IExportTIFF
+    End Class
+
+    Public Class ExportTIFFClass
+        Inherits ExportTIFF
+    End Class
+
+End Namespace
