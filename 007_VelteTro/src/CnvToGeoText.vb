@@ -4,8 +4,7 @@ Imports FENDEVEXExceptionHandler.HandledExceptionManager
 ''' Command button that attaches geo-text properties to the one selected text element on the page
 ''' layout. Any geo-text or series text properties already on that element are removed first.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None), _
- Guid("981C1721-85A7-46A3-8EE6-E1BCA5D66EC6"), ComVisible(True), _
+<ComVisible(True), _
  ComClass(CnvToGeoText.ClassId, CnvToGeoText.InterfaceId, CnvToGeoText.EventsId), ProgId("VelteTro.CnvToGeoText")> _
 Public NotInheritable Class CnvToGeoText
     Inherits ESRI.ArcGIS.ADF.BaseClasses.BaseCommand
@@ -42,8 +41,7 @@ Public NotInheritable Class CnvToGeoText
 #End Region
 
     ''' <summary>
-    ''' Must stay equal to the Guid attribute on the class, since both give the COM class id that
-    ''' registration uses.
+    ''' The COM class id that registration uses; ComClass above takes it.
     ''' </summary>
     Public Const ClassId As String = "981C1721-85A7-46A3-8EE6-E1BCA5D66EC6"
     Public Const InterfaceId As String = "AE5E20E8-D6A4-4891-B953-CDE20ED940A0"

@@ -4,8 +4,7 @@ Imports FENDEVEXExceptionHandler.HandledExceptionManager
 ''' Command button that turns the one selected map frame on a book layout into a series key map
 ''' frame. It first removes any map series or series locator properties from that frame.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None), _
- Guid("97C6EEE6-E4B4-499E-8A64-B12061422BED"), ComVisible(True), _
+<ComVisible(True), _
  ComClass(CnvToKeyMap.ClassId, CnvToKeyMap.InterfaceId, CnvToKeyMap.EventsId), _
  ProgId("VelteTro.CnvToKeyMap")> _
 Public NotInheritable Class CnvToKeyMap
@@ -39,8 +38,7 @@ Public NotInheritable Class CnvToKeyMap
 #End Region
 #End Region
     ''' <summary>
-    ''' Must stay equal to the Guid attribute on the class, since both give the COM class id that
-    ''' registration uses.
+    ''' The COM class id that registration uses; ComClass above takes it.
     ''' </summary>
     Public Const ClassId As String = "97C6EEE6-E4B4-499E-8A64-B12061422BED"
     Public Const InterfaceId As String = "AA959D76-C6D3-4E80-B513-51539351BDAB"

@@ -4,8 +4,7 @@ Imports FENDEVEXExceptionHandler.HandledExceptionManager
 ''' Command button that turns the one selected map frame into a series locator frame. It first
 ''' removes any map series or series key properties from that frame.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None), _
- Guid("1A70DB2E-23B9-467F-AD80-900D3B9E5FEC"), ComVisible(True), _
+<ComVisible(True), _
  ComClass(CnvToLocatorMap.ClassId, CnvToLocatorMap.InterfaceId, CnvToLocatorMap.EventsId), _
  ProgId("VelteTro.CnvToLocatorMap")> _
 Public NotInheritable Class CnvToLocatorMap
@@ -40,8 +39,7 @@ Public NotInheritable Class CnvToLocatorMap
 #End Region
 
     ''' <summary>
-    ''' Must stay equal to the Guid attribute on the class, since both give the COM class id that
-    ''' registration uses.
+    ''' The COM class id that registration uses; ComClass above takes it.
     ''' </summary>
     Public Const ClassId As String = "1A70DB2E-23B9-467F-AD80-900D3B9E5FEC"
     Public Const InterfaceId As String = "43DC3A68-2102-49FB-A4F6-817AA134233F"

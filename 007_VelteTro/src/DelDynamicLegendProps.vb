@@ -15,7 +15,6 @@ Imports FENDEVEXExceptionHandler
 ''' </summary>
 <ComClass(DelDynamicLegendProps.ClassId, DelDynamicLegendProps.InterfaceId, DelDynamicLegendProps.EventsId), _
  ProgId("VelteTro.DelDynamicLegendProps")> _
-<ClassInterface(ClassInterfaceType.None)> _
 Public NotInheritable Class DelDynamicLegendProps
     Inherits BaseCommand
 

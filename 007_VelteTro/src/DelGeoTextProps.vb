@@ -15,7 +15,6 @@ Imports FENDEVEXExceptionHandler
 ''' </summary>
 <ComClass(DelGeoTextProps.ClassId, DelGeoTextProps.InterfaceId, DelGeoTextProps.EventsId), _
  ProgId("VelteTro.DelGeoTextProps")> _
-<ClassInterface(ClassInterfaceType.None)> _
 Public NotInheritable Class DelGeoTextProps
     Inherits BaseCommand
 

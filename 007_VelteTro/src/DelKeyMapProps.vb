@@ -15,7 +15,6 @@ Imports FENDEVEXExceptionHandler
 ''' </summary>
 <ComClass(DelKeyMapProps.ClassId, DelKeyMapProps.InterfaceId, DelKeyMapProps.EventsId), _
  ProgId("VelteTro.DelKeyMapProps")> _
-<ClassInterface(ClassInterfaceType.None)> _
 Public NotInheritable Class DelKeyMapProps
     Inherits BaseCommand
 

@@ -15,8 +15,6 @@ Imports FENDEVEXExceptionHandler
 Imports FENDEVEXLocator
 
 <ComClass(DelLocatorMapProps.ClassId, DelLocatorMapProps.InterfaceId, DelLocatorMapProps.EventsId)> _
-<Guid("BF6FE2FF-7760-4BD1-8AEB-21DE126D7160")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.DelLocatorMapProps")> _
 Public NotInheritable Class DelLocatorMapProps
     Inherits BaseCommand

@@ -16,8 +16,6 @@ Imports FENDEVEXExceptionHandler
 
 
 <ComClass(DelPageIndexProps.ClassId, DelPageIndexProps.InterfaceId, DelPageIndexProps.EventsId)> _
-<Guid("72AF1869-3632-435F-8F18-0C259AEA7570")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.DelPageIndexProps")> _
 Public NotInheritable Class DelPageIndexProps
     Inherits BaseCommand

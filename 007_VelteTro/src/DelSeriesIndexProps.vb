@@ -15,8 +15,6 @@ Imports EvnoLor
 Imports FENDEVEXExceptionHandler
 
 <ComClass(DelSeriesIndexProps.ClassId, DelSeriesIndexProps.InterfaceId, DelSeriesIndexProps.EventsId)> _
-<Guid("7EFBD533-A5EC-4E8F-A72A-C130800A7679")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.DelSeriesIndexProps")> _
 Public NotInheritable Class DelSeriesIndexProps
     Inherits BaseCommand

@@ -744,11 +744,11 @@ Partial Module General_Functions
 
         ' Timer counts seconds since midnight, so the wait is measured on that scale.
         iEnd = Seconds
-        iStart = Timer
+        iStart = DateAndTime.Timer
 
         ' DoEvents keeps the interface responsive during the wait, which also lets other events
         ' run before Pause returns.
-        Do While Timer < iStart + iEnd
+        Do While DateAndTime.Timer < iStart + iEnd
             Application.DoEvents()
         Loop
 

@@ -18,8 +18,7 @@ Imports FENDEVEXExceptionHandler
 ''' ArcMap command that opens the product's CHM help file. It keeps no state apart from the
 ''' application reference.
 ''' </summary>
-<Guid(Help.ClassId), _
-ComClass(Help.ClassId, Help.InterfaceId, Help.EventsId), _
+<ComClass(Help.ClassId, Help.InterfaceId, Help.EventsId), _
 ProgId("VelteTro.Help")> _
 Public NotInheritable Class Help
 	Inherits BaseCommand

@@ -28,8 +28,7 @@ Imports FENDEVEXExceptionHandler
 ''' ArcMap command that opens a reusable PDF merge window. Unlike the element browser, it does not
 ''' require layout view.
 ''' </summary>
-<Guid(MergePDFs.ClassId), _
- ComClass(MergePDFs.ClassId, MergePDFs.InterfaceId, MergePDFs.EventsId), _
+<ComClass(MergePDFs.ClassId, MergePDFs.InterfaceId, MergePDFs.EventsId), _
  ProgId("VelteTro.MergePDFs")> _
 Public NotInheritable Class MergePDFs
 	Inherits BaseCommand

@@ -22,9 +22,7 @@ Imports FENDEVEXExceptionHandler
 ''' COM-visible ArcMap command that places a geo-text element at the centre of the visible page. It
 ''' needs the arcinfo licence level.
 ''' </summary>
-<Guid("D24FA154-9D61-4AF4-B328-B0C09D454029")> _
 <ComClass("D24FA154-9D61-4AF4-B328-B0C09D454029", "07C88D3E-B390-4C85-84E5-655F69ED0AAF", "C5B68878-0F92-4F3D-87AF-DB835C4A1A05")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.NewGeoText")> _
 Public NotInheritable Class NewGeoText
     Inherits BaseCommand
@@ -53,7 +51,7 @@ Public NotInheritable Class NewGeoText
 
 #Region "Class Constants"
     ''' <summary>
-    ''' These constants must match the Guid and ComClass attribute values above, or registration and
+    ''' These constants must match the ComClass attribute values above, or registration and
     ''' the interface IDs fall out of step.
     ''' </summary>
     Public Const ClassId As String = "D24FA154-9D61-4AF4-B328-B0C09D454029"

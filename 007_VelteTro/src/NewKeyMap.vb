@@ -21,7 +21,7 @@ Imports FENDEVEXExceptionHandler
 ''' COM-visible ArcMap command that inserts a series key data frame. It needs arceditor or higher
 ''' and an active book layout.
 ''' </summary>
-<Guid("796FAA16-0F5B-4796-A9DC-E51BDD91EBD3"), ClassInterface(ClassInterfaceType.None), ProgId("VelteTro.NewKeyMap"), ComClass("796FAA16-0F5B-4796-A9DC-E51BDD91EBD3", "625CA5B4-04D4-4C25-9394-E7AF68E7658B", "A311B0BC-FDA1-4B21-8FBC-089B967B4D62")> _
+<ProgId("VelteTro.NewKeyMap"), ComClass("796FAA16-0F5B-4796-A9DC-E51BDD91EBD3", "625CA5B4-04D4-4C25-9394-E7AF68E7658B", "A311B0BC-FDA1-4B21-8FBC-089B967B4D62")> _
 Public NotInheritable Class NewKeyMap
     Inherits BaseCommand
 

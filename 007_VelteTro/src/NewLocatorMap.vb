@@ -22,7 +22,7 @@ Imports FENDEVEXExceptionHandler
 ''' layout view. The three GUIDs here must stay equal to the ClassId, InterfaceId and EventsId
 ''' constants below.
 ''' </summary>
-<Guid("CA969DE8-D69C-47BB-AFDA-FFAD2877F164"), ClassInterface(ClassInterfaceType.None), ProgId("VelteTro.NewLocatorMap"), ComClass("CA969DE8-D69C-47BB-AFDA-FFAD2877F164", "85326FB6-A0C5-4032-88FA-D29720A673E1", "9070CFE5-8339-4655-B41C-33FB0BC2CCCE")> _
+<ProgId("VelteTro.NewLocatorMap"), ComClass("CA969DE8-D69C-47BB-AFDA-FFAD2877F164", "85326FB6-A0C5-4032-88FA-D29720A673E1", "9070CFE5-8339-4655-B41C-33FB0BC2CCCE")> _
 Public NotInheritable Class NewLocatorMap
     Inherits BaseCommand
 

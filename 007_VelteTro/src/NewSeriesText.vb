@@ -24,16 +24,13 @@ Imports FENDEVEXExceptionHandler
 ''' at the centre of the visible layout.
 ''' </summary>
 <ComClass(NewSeriesText.ClassId, NewSeriesText.InterfaceId, NewSeriesText.EventsId)> _
-<Guid("4F717AC5-18C4-409F-96AF-1127CC5AABBE")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.NewSeriesText")> _
 Public NotInheritable Class NewSeriesText
     Inherits BaseCommand
 
 #Region "COM GUIDs"
     ''' <summary>
-    ''' Must stay equal to the Guid attribute above, because registration builds its key from the
-    ''' type's GUID.
+    ''' ComClass above takes it as the type's GUID, from which registration builds its key.
     ''' </summary>
     Public Const ClassId As String = "4F717AC5-18C4-409F-96AF-1127CC5AABBE"
     Public Const InterfaceId As String = "5F74297F-848C-452D-8796-B32AB79911C6"

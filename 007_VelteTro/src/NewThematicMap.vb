@@ -27,16 +27,13 @@ Imports FENDEVEXExceptionHandler
 ''' centred on the visible layout.
 ''' </summary>
 <ComClass(NewThematicMap.ClassId, NewThematicMap.InterfaceId, NewThematicMap.EventsId)> _
-<Guid("5A632121-FE16-4258-8220-2BAB37FF24FB")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.NewThematicMap")> _
 Public NotInheritable Class NewThematicMap
     Inherits BaseCommand
 
 #Region "COM GUIDs"
     ''' <summary>
-    ''' Must stay equal to the Guid attribute above, because registration builds its key from the
-    ''' type's GUID.
+    ''' ComClass above takes it as the type's GUID, from which registration builds its key.
     ''' </summary>
     Public Const ClassId As String = "5A632121-FE16-4258-8220-2BAB37FF24FB"
     Public Const InterfaceId As String = "6C8E3210-8696-41AD-9ACD-CE5E9E811488"

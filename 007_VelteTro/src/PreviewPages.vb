@@ -26,16 +26,13 @@ Imports FENDEVEXExceptionHandler
 ''' COM-visible ArcMap command that opens the modal page preview dialog. It checks no licence level.
 ''' </summary>
 <ComClass(PreviewPages.ClassId, PreviewPages.InterfaceId, PreviewPages.EventsId)> _
-<Guid("93C1B876-34ED-4A5A-8094-512CF3D3CAE7")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.PreviewPages")> _
 Public NotInheritable Class PreviewPages
     Inherits BaseCommand
 
 #Region "COM GUIDs"
     ''' <summary>
-    ''' Must stay equal to the Guid attribute above, because registration builds its key from the
-    ''' type's GUID.
+    ''' ComClass above takes it as the type's GUID, from which registration builds its key.
     ''' </summary>
     Public Const ClassId As String = "93C1B876-34ED-4A5A-8094-512CF3D3CAE7"
     Public Const InterfaceId As String = "7008719E-BB9A-4FFC-B4E5-FED7C3A36C0B"

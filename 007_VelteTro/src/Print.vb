@@ -27,16 +27,13 @@ Imports FENDEVEXExceptionHandler
 ''' licence level 1 or above.
 ''' </summary>
 <ComClass(Print.ClassId, Print.InterfaceId, Print.EventsId)> _
-<Guid("C1B60EFE-F594-40B0-99B2-1A837B4D7300")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("VelteTro.Print")> _
 Public NotInheritable Class Print
     Inherits BaseCommand
 
 #Region "COM GUIDs"
     ''' <summary>
-    ''' Must stay equal to the Guid attribute above, because registration builds its key from the
-    ''' type's GUID.
+    ''' ComClass above takes it as the type's GUID, from which registration builds its key.
     ''' </summary>
     Public Const ClassId As String = "C1B60EFE-F594-40B0-99B2-1A837B4D7300"
     Public Const InterfaceId As String = "752390B6-9ADB-461F-BF51-D78644F38CBD"

@@ -29,9 +29,8 @@ Imports System.Diagnostics
 ''' The Guid here must equal ClassId below. Unlike the other two commands, this one overrides no
 ''' Enabled property and checks no license level in OnCreate.
 ''' </summary>
-<Guid("71F5A058-6C16-4EC6-B2F3-35CD2E86EF90"), ComClass(RemoveAllObjects.ClassId, RemoveAllObjects.InterfaceId, RemoveAllObjects.EventsId), _
-    ProgId("VelteTro.RemoveAllObjects"), _
-    ClassInterface(ClassInterfaceType.None)> _
+<ComClass(RemoveAllObjects.ClassId, RemoveAllObjects.InterfaceId, RemoveAllObjects.EventsId), _
+    ProgId("VelteTro.RemoveAllObjects")> _
 Public NotInheritable Class RemoveAllObjects
     Inherits BaseCommand
 

@@ -22,9 +22,8 @@ Imports System.Diagnostics
 ''' <summary>
 ''' The Guid here must equal ClassId below, because both identify this COM class.
 ''' </summary>
-<Guid("A7225BE6-5CCB-43D8-BD6E-ADDD18739622"), ComClass(ReplacePathsInLayouts.ClassId, ReplacePathsInLayouts.InterfaceId, ReplacePathsInLayouts.EventsId), _
- ProgId("VelteTro.ReplacePathsInLayouts"), _
-    ClassInterface(ClassInterfaceType.None)> _
+<ComClass(ReplacePathsInLayouts.ClassId, ReplacePathsInLayouts.InterfaceId, ReplacePathsInLayouts.EventsId), _
+ ProgId("VelteTro.ReplacePathsInLayouts")> _
 Public NotInheritable Class ReplacePathsInLayouts
     Inherits BaseCommand
 

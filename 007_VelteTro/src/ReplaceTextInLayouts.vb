@@ -22,8 +22,7 @@ Imports FENDEVEXExceptionHandler
 ''' The Guid here must equal ClassId below, because both name the same COM class. ProgId is the name
 ''' COM clients use to create this command.
 ''' </summary>
-<Guid("7C9C1A8B-FDBF-4186-BF0E-AF0D0A0E5653"), ComClass(ReplaceTextInLayouts.ClassId, ReplaceTextInLayouts.InterfaceId, ReplaceTextInLayouts.EventsId), _
-    ClassInterface(ClassInterfaceType.None), _
+<ComClass(ReplaceTextInLayouts.ClassId, ReplaceTextInLayouts.InterfaceId, ReplaceTextInLayouts.EventsId), _
     ProgId("VelteTro.ReplaceTextInLayouts")> _
 Public NotInheritable Class ReplaceTextInLayouts
     Inherits BaseCommand

@@ -47,8 +47,7 @@ Imports FENDEVEXExceptionHandler
 ''' ArcMap command that opens one modeless element browser per command instance and reuses it across
 ''' clicks until it is closed.
 ''' </summary>
-<Guid(SelriNexObjectBrowser.ClassId), _
-ComClass(SelriNexObjectBrowser.ClassId, SelriNexObjectBrowser.InterfaceId, SelriNexObjectBrowser.EventsId), _
+<ComClass(SelriNexObjectBrowser.ClassId, SelriNexObjectBrowser.InterfaceId, SelriNexObjectBrowser.EventsId), _
 ProgId("VelteTro.SelriNexObjectBrowser")> _
 Public NotInheritable Class SelriNexObjectBrowser
 	Inherits BaseCommand
