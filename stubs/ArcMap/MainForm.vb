@@ -16,6 +16,9 @@ Public Class MainForm
     ''' <summary>Where the dockable windows (the product's TOC window) are to be docked; empty until they come.</summary>
     Public ReadOnly DockArea As New Panel() With {.Dock = DockStyle.Left, .Width = 0}
 
+    ''' <summary>The status bar's progress animation; hidden until the product shows it.</summary>
+    Public ReadOnly StatusProgress As New ToolStripProgressBar() With {.Visible = False}
+
     Public Sub New(app As MxApplication)
         m_app = app
         Text = "ArcMap"
@@ -27,6 +30,7 @@ Public Class MainForm
         split.Panel2.Controls.Add(m_view)
         Dim status As New StatusStrip()
         status.Items.Add(m_status)
+        status.Items.Add(StatusProgress)
         Controls.Add(split)
         Controls.Add(DockArea)
         Controls.Add(status)
@@ -35,6 +39,9 @@ Public Class MainForm
         BuildHostMenus()
         AddHandler m_toc.AfterCheck, AddressOf TocAfterCheck
         AddHandler m_toc.AfterSelect, AddressOf TocAfterSelect
+        ' A page layout put into the document (IMxDocument.PageLayout) is shown with its maps.
+        AddHandler app.MxDocument.ActiveViewChanged, AddressOf RefreshView
+        AddHandler app.MxDocument.MapsChanged, AddressOf RefreshContents
         DocumentChanged()
     End Sub
 
@@ -110,6 +117,7 @@ Public Class MainForm
         map.DropDownItems.Add(New ToolStripSeparator())
         AddItem(map, "Insert Data &Frame", Sub() m_app.InsertDataFrame())
         AddItem(map, "Insert &Text", Sub() m_app.InsertText("Text"))
+        AddItem(map, "Element &Properties...", Sub() m_app.EditSelectedElementProperties())
         AddHandler map.DropDownOpening, Sub()
                                             m_layoutViewItem.Checked = m_app.MxDocument.ActiveView Is m_app.MxDocument.PageLayout
                                             m_dataViewItem.Checked = Not m_layoutViewItem.Checked
@@ -288,6 +296,18 @@ Public Class ViewPanel
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         If App IsNot Nothing AndAlso e.Button = MouseButtons.Left Then ClickAt(e.X, e.Y, (ModifierKeys And Keys.Shift) = Keys.Shift)
+    End Sub
+
+    ''' <summary>A double-click on an element selects it and opens its properties.</summary>
+    Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
+        MyBase.OnMouseDoubleClick(e)
+        If App Is Nothing OrElse e.Button <> MouseButtons.Left Then Return
+        ClickAt(e.X, e.Y, False)
+        Try
+            If CType(App.MxDocument.PageLayout, IGraphicsContainerSelect).ElementSelectionCount > 0 Then App.EditSelectedElementProperties()
+        Catch ex As Exception
+            MessageBox.Show(Me, ex.ToString(), "ArcMap", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     ''' <summary>Selects the topmost element under the pixel (none when there is none); with Shift, toggles it in the selection.</summary>

@@ -197,6 +197,11 @@ Namespace ESRI.ArcGIS.Carto
                 Return TryCast(m_featureClass, IDataset)?.Workspace
             End Get
         End Property
+
+        ''' <summary>A layer is not deleted as a dataset; its data stay.</summary>
+        Private Sub DatasetDelete() Implements IDataset.Delete
+            Throw New COMException("A layer cannot be deleted as a dataset: " & Name, &H80040219)
+        End Sub
 #End Region
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)

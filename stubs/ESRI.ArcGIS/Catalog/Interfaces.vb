@@ -1,8 +1,5 @@
-' Stands in for the host's ESRI.ArcGIS.Catalog interfaces (catalog items).
+' Stands in for the host's ESRI.ArcGIS.Catalog dataset item interface.
 Namespace ESRI.ArcGIS.Catalog
-
-    Public Interface IGxObject
-    End Interface
 
     Public Interface IGxDataset
         ReadOnly Property Dataset As IDataset

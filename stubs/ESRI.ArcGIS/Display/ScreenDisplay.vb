@@ -1,5 +1,5 @@
-' Stands in for the host's ScreenDisplay (Display): a view's window and its transformation; StartDrawing to
-' FinishDrawing draw straight onto the window with the symbol set.
+' Stands in for the host's ScreenDisplay (Display): a view's window and its transformation; DrawPolygon draws straight
+' onto the window with the symbol set.
 Namespace ESRI.ArcGIS.Display
 
     <Serializable>
@@ -8,7 +8,6 @@ Namespace ESRI.ArcGIS.Display
 
         Private ReadOnly m_transformation As New DisplayTransformation()
         <NonSerialized> Private m_hWnd As Integer
-        <NonSerialized> Private m_graphics As Graphics
         <NonSerialized> Private m_symbol As ISymbol
 
         Public ReadOnly Property DisplayTransformation As IDisplayTransformation Implements IDisplay.DisplayTransformation
@@ -33,25 +32,26 @@ Namespace ESRI.ArcGIS.Display
             End Set
         End Property
 
-        ''' <summary>Draws onto the view's window (when it has one) until FinishDrawing.</summary>
-        Public Sub StartDrawing(hDC As Integer, cacheID As Short) Implements IScreenDisplay.StartDrawing
-            Dim window = If(m_hWnd = 0, Nothing, Control.FromHandle(New IntPtr(m_hWnd)))
-            m_graphics = window?.CreateGraphics()
+        ''' <summary>The views draw on their own Graphics and text is measured without a device context, so there is
+        ''' nothing to prepare or release.</summary>
+        Public Sub StartDrawing(hDC As Integer, cacheID As Short) Implements IDisplay.StartDrawing
+        End Sub
+
+        Public Sub FinishDrawing() Implements IDisplay.FinishDrawing
         End Sub
 
         Public Sub SetSymbol(sym As ISymbol) Implements IScreenDisplay.SetSymbol
             m_symbol = sym
         End Sub
 
+        ''' <summary>Draws the polygon with the symbol set onto the view's window, when it has one.</summary>
         Public Sub DrawPolygon(polygon As IGeometry) Implements IScreenDisplay.DrawPolygon
             Dim sym = TryCast(m_symbol, SymbolBase)
-            If m_graphics Is Nothing OrElse sym Is Nothing Then Return
-            sym.DrawOn(m_graphics, polygon, m_transformation)
-        End Sub
-
-        Public Sub FinishDrawing() Implements IScreenDisplay.FinishDrawing
-            m_graphics?.Dispose()
-            m_graphics = Nothing
+            Dim window = If(m_hWnd = 0, Nothing, Control.FromHandle(New IntPtr(m_hWnd)))
+            If sym Is Nothing OrElse window Is Nothing Then Return
+            Using g = window.CreateGraphics()
+                sym.DrawOn(g, polygon, m_transformation)
+            End Using
         End Sub
     End Class
 

@@ -1,14 +1,25 @@
-' Stands in for the host's ComPropertySheet coclass (Framework): a modal sheet of the property pages that apply to the
-' objects. Plain and minimal: each page's window is shown on a tab, OK applies the pages, Cancel cancels them.
+' Stands in for the host's ComPropertySheet coclass (Framework): a modal sheet with one tab per property page that
+' applies to the objects (pages added, and pages of the component categories added by name), with OK, Cancel and
+' Apply calling the pages' Apply or Cancel.
 Namespace ESRI.ArcGIS.Framework
 
     Public Class ComPropertySheet
-        Implements IComPropertySheet
+        Implements IComPropertySheet, IComPropertyPageSite
 
-        Private ReadOnly m_pages As New List(Of IComPropertyPage)
-        Private ReadOnly m_categories As New List(Of UID)
-        Private m_title As String = ""
+        ''' <summary>Creates a registered class by its GUID (the host sets it); needed for the category pages.</summary>
+        Public Shared Property ClassFactory As Func(Of Guid, Object)
+
+        ''' <summary>Where set, it is given the sheet (pages set up and activated) in place of the modal window, and
+        ''' its answer (OK or Cancel) is acted on.</summary>
+        Public Shared Property Answer As Func(Of ComPropertySheet, DialogResult)
+
+        Private m_title As String = "Properties"
         Private m_hideHelp As Boolean
+        Private ReadOnly m_categories As New List(Of String)
+        Private ReadOnly m_added As New List(Of IComPropertyPage)
+        Private m_candidates As List(Of IComPropertyPage)
+        Private m_pages As New List(Of IComPropertyPage)
+        Private m_applyButton As Button
 
         Public Property Title As String Implements IComPropertySheet.Title
             Get
@@ -28,60 +39,110 @@ Namespace ESRI.ArcGIS.Framework
             End Set
         End Property
 
-        ''' <summary>The categories are kept; only the pages given with AddPage are shown.</summary>
+        ''' <summary>The pages of the sheet being edited, in tab order.</summary>
+        Public ReadOnly Property Pages As IList(Of IComPropertyPage)
+            Get
+                Return m_pages.AsReadOnly()
+            End Get
+        End Property
+
         Public Sub ClearCategoryIDs() Implements IComPropertySheet.ClearCategoryIDs
             m_categories.Clear()
+            m_candidates = Nothing
         End Sub
 
+        ''' <summary>A component category by its name (e.g. "ElementPropertyPages"); an empty UID adds none.</summary>
         Public Sub AddCategoryID(categoryID As UID) Implements IComPropertySheet.AddCategoryID
-            m_categories.Add(categoryID)
+            Dim name = If(categoryID Is Nothing, "", CStr(categoryID.Value))
+            If name <> "" AndAlso Not m_categories.Contains(name) Then m_categories.Add(name)
+            m_candidates = Nothing
         End Sub
 
         Public Sub AddPage(page As Object) Implements IComPropertySheet.AddPage
-            Dim p = TryCast(page, IComPropertyPage)
-            If p IsNot Nothing Then m_pages.Add(p)
+            m_added.Add(CType(page, IComPropertyPage))
+            m_candidates = Nothing
         End Sub
 
-        Private Function Applying(objects As ISet) As List(Of IComPropertyPage)
-            Return m_pages.Where(Function(p) p.Applies(objects)).OrderByDescending(Function(p) p.Priority).ToList()
+        Private Function PagesFor(objects As ISet) As List(Of IComPropertyPage)
+            If m_candidates Is Nothing Then
+                m_candidates = New List(Of IComPropertyPage)(m_added)
+                For Each category In m_categories
+                    For Each g In ESRI.ArcGIS.ADF.CATIDs.ComponentCategories.Members(category)
+                        Dim page = TryCast(ClassFactory?.Invoke(g), IComPropertyPage)
+                        If page IsNot Nothing Then m_candidates.Add(page)
+                    Next
+                Next
+            End If
+            Return m_candidates.Where(Function(p) p.Applies(objects)).ToList()
         End Function
 
         Public Function CanEdit(objects As ISet) As Boolean Implements IComPropertySheet.CanEdit
-            Return Applying(objects).Count > 0
+            Return PagesFor(objects).Count > 0
         End Function
 
-        ''' <summary>Shows the applying pages; True when OK was pressed.</summary>
+        ''' <summary>Shows the pages that apply to the objects; True when closed with OK.</summary>
         Public Function EditProperties(objects As ISet, parentWindow As Integer) As Boolean Implements IComPropertySheet.EditProperties
-            Dim pages = Applying(objects)
-            If pages.Count = 0 Then Return False
-            Using form As New Form() With {.Text = m_title, .FormBorderStyle = FormBorderStyle.FixedDialog, .MinimizeBox = False, .MaximizeBox = False, .StartPosition = FormStartPosition.CenterParent}
-                Dim tabs As New TabControl() With {.Dock = DockStyle.Fill}
-                Dim ok As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK}
-                Dim cancel As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
-                Dim buttons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}
-                buttons.Controls.AddRange({cancel, ok})
-                Dim w = 0, h = 0
-                For Each p In pages
-                    p.SetObjects(objects)
-                    Dim c = Control.FromHandle(New IntPtr(p.Activate()))
-                    Dim tab As New TabPage(p.Title)
-                    If c IsNot Nothing Then tab.Controls.Add(c) : c.Location = New Drawing.Point(0, 0)
-                    w = Math.Max(w, p.Width) : h = Math.Max(h, p.Height)
-                    tabs.TabPages.Add(tab)
+            m_pages = PagesFor(objects)
+            If m_pages.Count = 0 Then Return False
+            Using form = BuildForm(objects)
+                Dim result As DialogResult
+                If Answer IsNot Nothing Then
+                    result = Answer(Me)
+                Else
+                    Dim owner = Control.FromHandle(New IntPtr(parentWindow))
+                    result = If(owner Is Nothing, form.ShowDialog(), form.ShowDialog(owner))
+                End If
+                For Each page In m_pages
+                    If result = DialogResult.OK Then page.Apply() Else page.Cancel()
                 Next
-                form.Controls.Add(tabs)
-                form.Controls.Add(buttons)
-                form.AcceptButton = ok : form.CancelButton = cancel
-                form.ClientSize = New Drawing.Size(Math.Max(w, 300) + 8, Math.Max(h, 200) + 60)
-                Dim owner = Control.FromHandle(New IntPtr(parentWindow))
-                Dim answer = If(owner Is Nothing, form.ShowDialog(), form.ShowDialog(owner))
-                For Each p In pages
-                    If answer = DialogResult.OK Then p.Apply() Else p.Cancel()
-                    p.Deactivate()
+                For Each page In m_pages
+                    page.Deactivate()
                 Next
-                Return answer = DialogResult.OK
+                Return result = DialogResult.OK
             End Using
         End Function
+
+        Private Function BuildForm(objects As ISet) As Form
+            Dim form As New Form() With {.Text = m_title, .FormBorderStyle = FormBorderStyle.FixedDialog, .MinimizeBox = False,
+                .MaximizeBox = False, .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterParent}
+            Dim tabs As New TabControl() With {.Dock = DockStyle.Fill}
+            Dim width = 300, height = 200
+            For Each page In m_pages
+                page.PageSite = Me
+                page.SetObjects(objects)
+                page.Activate()
+                width = Math.Max(width, page.Width) : height = Math.Max(height, page.Height)
+                Dim tab As New TabPage(page.Title)
+                Dim c = TryCast(page, Control)
+                If c IsNot Nothing Then
+                    c.Dock = DockStyle.Fill
+                    tab.Controls.Add(c)
+                End If
+                tabs.TabPages.Add(tab)
+            Next
+            Dim buttons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36}
+            m_applyButton = New Button() With {.Text = "Apply", .Enabled = False}
+            AddHandler m_applyButton.Click, Sub()
+                                                For Each page In m_pages
+                                                    If page.IsPageDirty Then page.Apply()
+                                                Next
+                                                PageChanged()
+                                            End Sub
+            Dim cancel As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
+            Dim ok As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK}
+            buttons.Controls.AddRange({m_applyButton, cancel, ok})
+            form.Controls.Add(tabs)
+            form.Controls.Add(buttons)
+            form.AcceptButton = ok
+            form.CancelButton = cancel
+            form.ClientSize = New Size(width + 12, height + 36 + 30)
+            Return form
+        End Function
+
+        ''' <summary>A page tells that it changed: Apply is offered while any page is dirty.</summary>
+        Public Sub PageChanged() Implements IComPropertyPageSite.PageChanged
+            If m_applyButton IsNot Nothing Then m_applyButton.Enabled = m_pages.Any(Function(p) p.IsPageDirty)
+        End Sub
     End Class
 
     Public Class ComPropertySheetClass

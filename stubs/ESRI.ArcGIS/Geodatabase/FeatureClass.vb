@@ -181,13 +181,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return m_rows(ID)
         End Function
 
-        ''' <summary>Shapefiles are in no feature dataset.</summary>
-        Public ReadOnly Property FeatureDataset As IFeatureDataset Implements IFeatureClass.FeatureDataset
-            Get
-                Return Nothing
-            End Get
-        End Property
-
         Public Function RowCount(QueryFilter As IQueryFilter) As Integer Implements ITable.RowCount
             Return Query(QueryFilter).Count
         End Function
@@ -199,6 +192,29 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Function GetRow(OID As Integer) As IRow Implements ITable.GetRow
             Return GetFeature(OID)
         End Function
+
+        ''' <summary>Shapefiles are in no feature dataset.</summary>
+        Public ReadOnly Property FeatureDataset As IFeatureDataset Implements IFeatureClass.FeatureDataset
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        ''' <summary>Shapefiles and dBASE tables are only read here.</summary>
+        Public Function Insert(useBuffering As Boolean) As ICursor Implements ITable.Insert
+            Throw New COMException("The table is read-only: " & m_path, &H80040219)
+        End Function
+
+        Public Function CreateRowBuffer() As IRowBuffer Implements ITable.CreateRowBuffer
+            Throw New COMException("The table is read-only: " & m_path, &H80040219)
+        End Function
+
+        ''' <summary>Deletes the files of the shapefile or dBASE table.</summary>
+        Public Sub Delete() Implements IDataset.Delete
+            For Each ext In {".shp", ".shx", ".dbf", ".prj", ".cpg"}
+                IO.File.Delete(IO.Path.ChangeExtension(m_path, ext))
+            Next
+        End Sub
 
         Public ReadOnly Property Name As String Implements IDataset.Name
             Get

@@ -13,10 +13,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function IsWorkspace(fileName As String) As Boolean
     End Interface
 
-    Public Interface IEnumDataset
-        Function [Next]() As IDataset
-    End Interface
-
     Public Interface IEnumIDs
         Function [Next]() As Integer
     End Interface

@@ -20,18 +20,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         WriteOnly Property AvgNumPoints As Integer
     End Interface
 
-    Public Interface IFieldEdit
-        WriteOnly Property Name As String
-        WriteOnly Property Type As esriFieldType
-        WriteOnly Property GeometryDef As IGeometryDef
-        WriteOnly Property IsNullable As Boolean
-        WriteOnly Property Editable As Boolean
-    End Interface
-
-    Public Interface IFieldsEdit
-        Sub AddField(Field As IField)
-    End Interface
-
     Public Interface IEnumFieldError
     End Interface
 

@@ -14,7 +14,7 @@ Namespace ESRI.ArcGIS.esriSystem
     Public Interface IAnimationProgressor
         Inherits IProgressor
         Property Animation As esriAnimations
-        Sub Play(Optional delay As Integer = 0, Optional firstFrame As Integer = -1, Optional lastFrame As Integer = -1)
+        Sub Play(startFrame As Integer, endFrame As Integer, repeatCount As Integer)
         Sub [Stop]()
     End Interface
 

@@ -1,40 +1,11 @@
-/* Stands in for the Win32 functions the product declares from user32, shell32 and hhctrl.ocx, which Linux lacks:
-   Mono's dllmap (Win32.dll.config, copied beside each assembly that imports Win32.targets) points those DLL names
-   at this library, built by the same build. */
+/* Stands in for the Windows shell32.dll call the product declares (007: ShellExecuteA for the About box's mail and
+   web links). Built as libshell32.so beside the assemblies, where Mono looks for "shell32.dll". */
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
 #include <unistd.h>
 #include <sys/types.h>
 #include <sys/wait.h>
-
-/* user32 SetWindowLongA(hWnd, GWL_HWNDPARENT = -8, owner): makes a window owned by another. The windows here are
-   Mono's, which take no owner from outside, so the window stays as it is (shown, not owned); answers 0, no
-   previous value. */
-int SetWindowLongA(int hWnd, int nIndex, int dwNewLong)
-{
-    (void)hWnd; (void)nIndex; (void)dwNewLong;
-    return 0;
-}
-
-/* user32 SystemParametersInfo for the font smoothing switch (SPI_GETFONTSMOOTHING 0x4A, SPI_SETFONTSMOOTHING 0x4B):
-   the setting is kept here for the process; other actions are not known and answer FALSE. */
-static unsigned int font_smoothing = 1;
-
-int SystemParametersInfo(unsigned int uiAction, unsigned int uiParam, unsigned int *pvParam, unsigned int fWinIni)
-{
-    (void)fWinIni;
-    if (uiAction == 0x4A && pvParam) { *pvParam = font_smoothing; return 1; }
-    if (uiAction == 0x4B) { font_smoothing = uiParam ? 1 : 0; return 1; }
-    return 0;
-}
-
-/* hhctrl.ocx HtmlHelpA: there is no HTML Help viewer here, so no help window opens; answers 0 (no window). */
-int HtmlHelpA(int hwndCaller, const char *pszFile, int uCommand, int dwData)
-{
-    (void)hwndCaller; (void)pszFile; (void)uCommand; (void)dwData;
-    return 0;
-}
 
 static int on_path(const char *name)
 {
