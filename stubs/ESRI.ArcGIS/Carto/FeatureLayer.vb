@@ -13,6 +13,7 @@ Namespace ESRI.ArcGIS.Carto
         Private m_displayField As String = ""
         Private m_definition As String = ""
         Private m_symbol As ISymbol
+        Private m_renderer As IFeatureRenderer
 
         Public Property FeatureClass As IFeatureClass Implements IFeatureLayer.FeatureClass
             Get
@@ -106,6 +107,19 @@ Namespace ESRI.ArcGIS.Carto
             End Get
             Set(value As ISymbol)
                 m_symbol = value
+            End Set
+        End Property
+
+        ''' <summary>A simple renderer of the layer's symbol unless set; a simple renderer set gives its symbol to the layer.</summary>
+        Public Property Renderer As IFeatureRenderer Implements IGeoFeatureLayer.Renderer
+            Get
+                If m_renderer Is Nothing Then m_renderer = New SimpleRenderer() With {.Symbol = Symbol}
+                Return m_renderer
+            End Get
+            Set(value As IFeatureRenderer)
+                m_renderer = value
+                Dim simple = TryCast(value, ISimpleRenderer)
+                If simple IsNot Nothing AndAlso simple.Symbol IsNot Nothing Then m_symbol = simple.Symbol
             End Set
         End Property
 

@@ -19,6 +19,7 @@ Namespace ESRI.ArcGIS.Carto
     Public Interface IGeoFeatureLayer
         Inherits IFeatureLayer
         Property DisplayField As String
+        Property Renderer As IFeatureRenderer
     End Interface
 
     Public Interface IFeatureLayerDefinition
