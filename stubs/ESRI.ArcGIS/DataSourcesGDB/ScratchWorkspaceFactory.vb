@@ -55,6 +55,14 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
             Throw New COMException("Feature class not found: " & Name, &H80040351)
         End Function
 
+        Public Function OpenFeatureDataset(Name As String) As IFeatureDataset Implements IFeatureWorkspace.OpenFeatureDataset
+            Throw New COMException("Feature dataset not found: " & Name, &H80040351)
+        End Function
+
+        Public Function CreateFeatureClass(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, FeatureType As esriFeatureType, ShapeFieldName As String, ConfigKeyword As String) As IFeatureClass Implements IFeatureWorkspace.CreateFeatureClass
+            Throw New COMException("The scratch workspace holds tables only: " & Name, &H80040219)
+        End Function
+
         Friend Sub Remove(table As MemoryTable)
             m_tables.Remove(table)
         End Sub

@@ -18,13 +18,6 @@ Namespace ESRI.ArcGIS.Framework
         ReadOnly Property ProgressAnimation As IAnimationProgressor
     End Interface
 
-    Public Interface IAnimationProgressor
-        Sub Show()
-        Sub Hide()
-        Sub Play(startFrame As Integer, endFrame As Integer, repeatCount As Integer)
-        Sub [Stop]()
-    End Interface
-
     Public Interface ICommandItem
         Sub Execute()
         Property Caption As String
@@ -64,6 +57,8 @@ Namespace ESRI.ArcGIS.Framework
         Sub SaveDocument(Optional saveAsPath As String = "")
         Sub SaveAsDocument(saveAsPath As String, Optional saveAsCopy As Boolean = False)
         Sub Shutdown()
+        Function IsDialogVisible(dialogID As Integer) As Boolean
+        Function ShowDialog(dialogID As Integer, params As Object) As Object
     End Interface
 
     Public Interface IMouseCursor
