@@ -52,7 +52,7 @@ Public NotInheritable Class CnvToAnchoredElement
 
   
     Dim m_application As IApplication
-    Dim m_pAnchorManager As MLCAnchor.MLCAnchorManager
+    Dim m_pAnchorManager As FENDEVEXAnchor.FENDEVEXAnchorManager
 
     Public Sub New()
         MyBase.New()
@@ -75,7 +75,7 @@ Public NotInheritable Class CnvToAnchoredElement
     Public Overrides Sub OnCreate(ByVal hook As Object)
         If hook Is Nothing = False Then
             m_application = CType(hook, IApplication)
-            m_pAnchorManager = New MLCAnchor.MLCAnchorManager
+            m_pAnchorManager = New FENDEVEXAnchor.FENDEVEXAnchorManager
 
             'Disable if it is not ArcMAP
             If TypeOf hook Is IMxApplication Then

@@ -1,0 +1,142 @@
+''' <summary>
+''' Drives a series key frame: a key map of the whole series, its map showing every page of the
+''' index layer it names.
+''' </summary>
+<ComClass(FENDEVEXSeriesKeyManager.ClassId, FENDEVEXSeriesKeyManager.InterfaceId, FENDEVEXSeriesKeyManager.EventsId), _
+ProgId("FENDEVEXKey.FENDEVEXSeriesKeyManager")> _
+Public Class FENDEVEXSeriesKeyManager
+
+#Region "COM GUIDs"
+    Public Const ClassId As String = "9CEE1148-007B-4B5A-AC25-1C56980EA5BC"
+    Public Const InterfaceId As String = "69D1ABF0-BD00-4709-B614-A5414E4B7512"
+    Public Const EventsId As String = "A99BD895-05BB-4212-9AF1-6170D341007B"
+#End Region
+
+    Private m_bKeyFrameSet As Boolean
+    Private m_pMapFrame As IMapFrame
+    Private m_pIndexLayer As IFeatureLayer
+    Private m_bAutoRefresh As Boolean
+
+    Public Sub New()
+        MyBase.New()
+        m_bKeyFrameSet = False
+    End Sub
+
+    Public Sub Reset()
+        m_pMapFrame = Nothing
+        m_pIndexLayer = Nothing
+        m_bKeyFrameSet = False
+    End Sub
+
+    ''' <summary>
+    ''' Reads the frame's key properties and finds its index layer. A failure is shown in a dialog,
+    ''' not raised; the guarded members then raise until a SetKeyFrame succeeds.
+    ''' </summary>
+    Public Sub SetKeyFrame(ByRef MapFrame As IMapFrame)
+        Dim pProperties As IPropertySet
+        Dim sIndexLayerName As String
+
+        Try
+            m_bKeyFrameSet = False
+            If HasKeyProperties(MapFrame) = False Then
+                Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.SetKeyFrame", "MapFrame has no series key properties.")
+            End If
+            pProperties = GetKeyProperties(MapFrame)
+            m_pMapFrame = MapFrame
+            sIndexLayerName = pProperties.GetProperty("IndexLayerName")
+            m_bAutoRefresh = pProperties.GetProperty("AutoRefresh")
+            m_pIndexLayer = FindFeatureLayer(sIndexLayerName, MapFrame.Map)
+            If m_pIndexLayer Is Nothing Then
+                Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.SetKeyFrame", "Index layer '" & sIndexLayerName & "' not found in the map.")
+            End If
+            m_bKeyFrameSet = True
+        Catch ex As Exception
+            HandledExceptionManager.ShowDialog("An error has occured while attempting to initialize series key properties." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
+        End Try
+    End Sub
+
+    Public Function IsSeriesKeyFrame(ByRef MapFrame As IMapFrame) As Boolean
+        IsSeriesKeyFrame = HasKeyProperties(MapFrame)
+    End Function
+
+    ''' <summary>
+    ''' Works without SetKeyFrame: the frame has key properties and its map holds the index layer
+    ''' with at least one feature.
+    ''' </summary>
+    Public Function CanDrawKeyMap(ByRef MapFrame As IMapFrame) As Boolean
+        Dim pIndexLayer As IFeatureLayer
+
+        CanDrawKeyMap = False
+        If HasKeyProperties(MapFrame) = False Then Exit Function
+        Try
+            pIndexLayer = FindFeatureLayer(CStr(GetKeyProperties(MapFrame).GetProperty("IndexLayerName")), MapFrame.Map)
+            If pIndexLayer Is Nothing Then Exit Function
+            If pIndexLayer.FeatureClass Is Nothing Then Exit Function
+            CanDrawKeyMap = pIndexLayer.FeatureClass.FeatureCount(LayerFilter(pIndexLayer)) > 0
+        Catch ex As Exception
+            CanDrawKeyMap = False
+        End Try
+    End Function
+
+    Public Function MakeKeyProperties() As IPropertySet
+        MakeKeyProperties = NewKeyProperties()
+    End Function
+
+    Public Sub AddKeyProperties(ByRef MapFrame As IMapFrame, ByRef KeyProperties As IPropertySet)
+        SetKeyProperties(MapFrame, KeyProperties)
+    End Sub
+
+    Public Sub RemoveKeyProperties(ByRef MapFrame As IMapFrame)
+        DeleteKeyProperties(MapFrame)
+    End Sub
+
+    Private Sub CheckKeyFrameSet(ByVal sMember As String)
+        If m_bKeyFrameSet = False Then
+            Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager." & sMember, "Key frame has not been set.")
+        End If
+    End Sub
+
+    ''' <summary>The layer's definition query as a filter.</summary>
+    Private Function LayerFilter(ByVal pLayer As IFeatureLayer) As IQueryFilter
+        LayerFilter = New QueryFilter
+        If TypeOf pLayer Is IFeatureLayerDefinition Then
+            LayerFilter.WhereClause = CType(pLayer, IFeatureLayerDefinition).DefinitionExpression
+        End If
+    End Function
+
+    ''' <summary>True when the key map follows every page the renderer draws.</summary>
+    Public ReadOnly Property AutoRefresh() As Boolean
+        Get
+            CheckKeyFrameSet("AutoRefresh")
+            AutoRefresh = m_bAutoRefresh
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Zooms the key map to the full extent of its index layer: the envelope of all the layer's
+    ''' features (its definition query applied). A failure changes nothing and is reported in a dialog.
+    ''' </summary>
+    Public Sub RefreshMap()
+        Dim pFeatureCursor As IFeatureCursor
+        Dim pFeature As IFeature
+        Dim pExtent As IEnvelope
+
+        Try
+            CheckKeyFrameSet("RefreshMap")
+            pExtent = New Envelope
+            pFeatureCursor = m_pIndexLayer.FeatureClass.Search(LayerFilter(m_pIndexLayer), False)
+            pFeature = pFeatureCursor.NextFeature
+            Do Until pFeature Is Nothing
+                pExtent.Union(pFeature.ShapeCopy.Envelope)
+                pFeature = pFeatureCursor.NextFeature
+            Loop
+            If pExtent.IsEmpty Then
+                Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.RefreshMap", "Index layer '" & m_pIndexLayer.Name & "' has no features.")
+            End If
+            CType(m_pMapFrame.Map, IActiveView).Extent = pExtent
+        Catch ex As Exception
+            HandledExceptionManager.ShowDialog("An error has occured while attempting to refresh the series key map." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,177 @@
+''' <summary>
+''' An element property page that edits one "&lt;Kind&gt;Properties" set of an element in a
+''' PropertySetGrid, the way MapSeriesPropertyPage does: the last element of the set the page
+''' applies to is edited on a copy of its properties, written back on Apply, then the layout and
+''' the TOC are refreshed through their commands. A page names its kind through the three
+''' members it overrides.
+''' </summary>
+Public MustInherit Class PropertySetPage
+    Inherits System.Windows.Forms.UserControl
+    Implements ESRI.ArcGIS.Framework.IComPropertyPage
+
+    Private WithEvents m_grdProperties As PropertySetGrid
+
+    Dim m_Element As Object
+    Dim m_Properties As IPropertySet
+    Dim m_dirtyFlag As Boolean = False
+    Dim m_pageTitle As String
+    Dim m_pageSite As IComPropertyPageSite
+
+    Protected Sub New(ByVal PageTitle As String)
+        MyBase.New()
+        m_grdProperties = New PropertySetGrid
+        m_grdProperties.Dock = DockStyle.Fill
+        Me.Controls.Add(m_grdProperties)
+        Me.Size = New System.Drawing.Size(420, 460)
+        m_pageTitle = PageTitle
+    End Sub
+
+    ''' <summary>True for an object of the page's element type that holds the page's properties.</summary>
+    Protected MustOverride Function HasProperties(ByVal obj As Object) As Boolean
+    Protected MustOverride Function ReadProperties(ByVal obj As Object) As IPropertySet
+    Protected MustOverride Sub WriteProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+
+    Private Sub SetPageDirty(ByVal dirty As Boolean)
+        If m_dirtyFlag <> dirty Then
+            m_dirtyFlag = dirty
+            If Not m_pageSite Is Nothing Then
+                m_pageSite.PageChanged()
+            End If
+        End If
+    End Sub
+
+    Private Sub m_grdProperties_PropertiesChanged(ByVal sender As Object, ByVal e As EventArgs) Handles m_grdProperties.PropertiesChanged
+        SetPageDirty(True)
+    End Sub
+
+    Public Function Activate() As Integer Implements IComPropertyPage.Activate
+        m_grdProperties.ShowProperties(m_Properties)
+        SetPageDirty(False)
+        Activate = Me.Handle.ToInt32
+    End Function
+
+    Public Function Applies(ByVal objects As ISet) As Boolean Implements IComPropertyPage.Applies
+        Dim obj As Object
+        If objects Is Nothing Then Return False
+        objects.Reset()
+        obj = objects.Next
+        Do Until obj Is Nothing
+            If HasProperties(obj) = True Then Return True
+            obj = objects.Next
+        Loop
+        Return False
+    End Function
+
+    Public Sub SetObjects(ByVal objects As ISet) Implements IComPropertyPage.SetObjects
+        Dim obj As Object
+        Dim pObjectCopy As IObjectCopy
+        If objects Is Nothing Then Exit Sub
+        objects.Reset()
+        obj = objects.Next
+        Do Until obj Is Nothing
+            If HasProperties(obj) = True Then
+                m_Element = obj
+                pObjectCopy = New ObjectCopy
+                m_Properties = pObjectCopy.Copy(ReadProperties(obj))
+            End If
+            obj = objects.Next
+        Loop
+    End Sub
+
+    Public Sub Apply() Implements IComPropertyPage.Apply
+        Dim pObjectCopy As IObjectCopy
+        Dim pApp As IApplication
+        Dim pUID As IUID
+        Dim pCommandItem As ICommandItem
+
+        If m_dirtyFlag = False Then Exit Sub
+        Try
+            m_grdProperties.WriteTo(m_Properties)
+        Catch ex As Exception
+            HandledExceptionManager.ShowDialog("The " & LCase(m_pageTitle) & " properties could not be applied." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
+            Exit Sub
+        End Try
+        pObjectCopy = New ObjectCopy
+        WriteProperties(m_Element, pObjectCopy.Copy(m_Properties))
+
+        pApp = CreateObject("esriFramework.AppRef")
+        pUID = New UID
+        pUID.Value = "VelteTro.RefreshLayout"
+        pCommandItem = pApp.Document.CommandBars.Find(pUID, False, False)
+        If Not pCommandItem Is Nothing Then pCommandItem.Execute()
+        pUID.Value = "VelteTro.RefreshTOC"
+        pCommandItem = pApp.Document.CommandBars.Find(pUID, False, False)
+        If Not pCommandItem Is Nothing Then pCommandItem.Execute()
+
+        SetPageDirty(False)
+    End Sub
+
+    Public Sub Cancel() Implements IComPropertyPage.Cancel
+        SetPageDirty(False)
+    End Sub
+
+    Public Sub Deactivate() Implements IComPropertyPage.Deactivate
+        m_Element = Nothing
+        m_Properties = Nothing
+        Dispose(True)
+    End Sub
+
+    Public ReadOnly Property Height1() As Integer Implements IComPropertyPage.Height
+        Get
+            Return Me.Height
+        End Get
+    End Property
+
+    Public ReadOnly Property Width1() As Integer Implements IComPropertyPage.Width
+        Get
+            Return Me.Width
+        End Get
+    End Property
+
+    Public ReadOnly Property HelpContextID(ByVal controlID As Integer) As Integer Implements IComPropertyPage.HelpContextID
+        Get
+            Return 0
+        End Get
+    End Property
+
+    Public ReadOnly Property HelpFile() As String Implements IComPropertyPage.HelpFile
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public Sub Hide1() Implements IComPropertyPage.Hide
+    End Sub
+
+    Public Sub Show1() Implements IComPropertyPage.Show
+    End Sub
+
+    Public ReadOnly Property IsPageDirty() As Boolean Implements IComPropertyPage.IsPageDirty
+        Get
+            Return m_dirtyFlag
+        End Get
+    End Property
+
+    Public WriteOnly Property PageSite() As IComPropertyPageSite Implements IComPropertyPage.PageSite
+        Set(ByVal value As IComPropertyPageSite)
+            m_pageSite = value
+        End Set
+    End Property
+
+    Public Property Priority() As Integer Implements IComPropertyPage.Priority
+        Get
+            Return 0
+        End Get
+        Set(ByVal Value As Integer)
+        End Set
+    End Property
+
+    Public Property Title() As String Implements IComPropertyPage.Title
+        Get
+            Return m_pageTitle
+        End Get
+        Set(ByVal Value As String)
+        End Set
+    End Property
+
+End Class
