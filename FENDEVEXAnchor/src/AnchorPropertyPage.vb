@@ -31,15 +31,12 @@ Public Class AnchorPropertyPage
         MyBase.New("Anchor")
     End Sub
 
-    Protected Overrides Function HasProperties(ByVal obj As Object) As Boolean
-        Return HasAnchorProperties(obj)
-    End Function
-
-    Protected Overrides Function ReadProperties(ByVal obj As Object) As IPropertySet
+    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
+        If Not HasAnchorProperties(obj) Then Return Nothing
         Return GetAnchorProperties(obj)
     End Function
 
-    Protected Overrides Sub WriteProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
         SetAnchorProperties(obj, Properties)
     End Sub
 

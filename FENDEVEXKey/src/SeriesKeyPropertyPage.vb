@@ -31,15 +31,12 @@ Public Class SeriesKeyPropertyPage
         MyBase.New("Series Key Map")
     End Sub
 
-    Protected Overrides Function HasProperties(ByVal obj As Object) As Boolean
-        Return HasKeyProperties(obj)
-    End Function
-
-    Protected Overrides Function ReadProperties(ByVal obj As Object) As IPropertySet
+    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
+        If Not HasKeyProperties(obj) Then Return Nothing
         Return GetKeyProperties(obj)
     End Function
 
-    Protected Overrides Sub WriteProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
         SetKeyProperties(obj, Properties)
     End Sub
 

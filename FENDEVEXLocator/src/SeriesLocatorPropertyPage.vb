@@ -31,15 +31,12 @@ Public Class SeriesLocatorPropertyPage
         MyBase.New("Series Locator")
     End Sub
 
-    Protected Overrides Function HasProperties(ByVal obj As Object) As Boolean
-        Return HasLocatorProperties(obj)
-    End Function
-
-    Protected Overrides Function ReadProperties(ByVal obj As Object) As IPropertySet
+    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
+        If Not HasLocatorProperties(obj) Then Return Nothing
         Return GetLocatorProperties(obj)
     End Function
 
-    Protected Overrides Sub WriteProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
         SetLocatorProperties(obj, Properties)
     End Sub
 

@@ -1,9 +1,7 @@
 ''' <summary>
-''' An element property page that edits one "&lt;Kind&gt;Properties" set of an element in a
-''' PropertySetGrid, the way MapSeriesPropertyPage does: the last element of the set the page
-''' applies to is edited on a copy of its properties, written back on Apply, then the layout and
-''' the TOC are refreshed through their commands. A page names its kind through the three
-''' members it overrides.
+''' An element property page that edits one engine's property set in a PropertySetGrid, on a copy
+''' stored back on Apply. An engine's page names the set an object carries (PropertiesOf) and
+''' stores an edited set (StoreProperties).
 ''' </summary>
 Public MustInherit Class PropertySetPage
     Inherits System.Windows.Forms.UserControl
@@ -11,25 +9,25 @@ Public MustInherit Class PropertySetPage
 
     Private WithEvents m_grdProperties As PropertySetGrid
 
-    Dim m_Element As Object
-    Dim m_Properties As IPropertySet
-    Dim m_dirtyFlag As Boolean = False
-    Dim m_pageTitle As String
-    Dim m_pageSite As IComPropertyPageSite
+    Private m_pObject As Object
+    Private m_pProperties As IPropertySet
+    Private m_dirtyFlag As Boolean = False
+    Private m_pageTitle As String
+    Private m_pageSite As IComPropertyPageSite
 
-    Protected Sub New(ByVal PageTitle As String)
+    Protected Sub New(ByVal sTitle As String)
         MyBase.New()
         m_grdProperties = New PropertySetGrid
         m_grdProperties.Dock = DockStyle.Fill
         Me.Controls.Add(m_grdProperties)
-        Me.Size = New System.Drawing.Size(420, 460)
-        m_pageTitle = PageTitle
+        Me.Size = New System.Drawing.Size(420, 300)
+        m_pageTitle = sTitle
     End Sub
 
-    ''' <summary>True for an object of the page's element type that holds the page's properties.</summary>
-    Protected MustOverride Function HasProperties(ByVal obj As Object) As Boolean
-    Protected MustOverride Function ReadProperties(ByVal obj As Object) As IPropertySet
-    Protected MustOverride Sub WriteProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+    ''' <summary>The page's property set on the object; Nothing where it has none.</summary>
+    Protected MustOverride Function PropertiesOf(ByVal obj As Object) As IPropertySet
+
+    Protected MustOverride Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
 
     Private Sub SetPageDirty(ByVal dirty As Boolean)
         If m_dirtyFlag <> dirty Then
@@ -45,7 +43,7 @@ Public MustInherit Class PropertySetPage
     End Sub
 
     Public Function Activate() As Integer Implements IComPropertyPage.Activate
-        m_grdProperties.ShowProperties(m_Properties)
+        m_grdProperties.ShowProperties(m_pProperties)
         SetPageDirty(False)
         Activate = Me.Handle.ToInt32
     End Function
@@ -56,43 +54,46 @@ Public MustInherit Class PropertySetPage
         objects.Reset()
         obj = objects.Next
         Do Until obj Is Nothing
-            If HasProperties(obj) = True Then Return True
+            If Not PropertiesOf(obj) Is Nothing Then Return True
             obj = objects.Next
         Loop
         Return False
     End Function
 
+    ''' <summary>The last object of the set that carries the page's properties is edited, on a copy of them.</summary>
     Public Sub SetObjects(ByVal objects As ISet) Implements IComPropertyPage.SetObjects
         Dim obj As Object
-        Dim pObjectCopy As IObjectCopy
+        Dim pProperties As IPropertySet
         If objects Is Nothing Then Exit Sub
         objects.Reset()
         obj = objects.Next
         Do Until obj Is Nothing
-            If HasProperties(obj) = True Then
-                m_Element = obj
-                pObjectCopy = New ObjectCopy
-                m_Properties = pObjectCopy.Copy(ReadProperties(obj))
+            pProperties = PropertiesOf(obj)
+            If Not pProperties Is Nothing Then
+                m_pObject = obj
+                m_pProperties = New ObjectCopy().Copy(pProperties)
             End If
             obj = objects.Next
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Stores the rows on the object, then refreshes the layout and the TOC through their commands;
+    ''' a command the host does not find is skipped.
+    ''' </summary>
     Public Sub Apply() Implements IComPropertyPage.Apply
-        Dim pObjectCopy As IObjectCopy
         Dim pApp As IApplication
         Dim pUID As IUID
         Dim pCommandItem As ICommandItem
 
         If m_dirtyFlag = False Then Exit Sub
         Try
-            m_grdProperties.WriteTo(m_Properties)
+            m_grdProperties.WriteTo(m_pProperties)
         Catch ex As Exception
             HandledExceptionManager.ShowDialog("The " & LCase(m_pageTitle) & " properties could not be applied." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
             Exit Sub
         End Try
-        pObjectCopy = New ObjectCopy
-        WriteProperties(m_Element, pObjectCopy.Copy(m_Properties))
+        StoreProperties(m_pObject, New ObjectCopy().Copy(m_pProperties))
 
         pApp = CreateObject("esriFramework.AppRef")
         pUID = New UID
@@ -111,8 +112,8 @@ Public MustInherit Class PropertySetPage
     End Sub
 
     Public Sub Deactivate() Implements IComPropertyPage.Deactivate
-        m_Element = Nothing
-        m_Properties = Nothing
+        m_pObject = Nothing
+        m_pProperties = Nothing
         Dispose(True)
     End Sub
 
