@@ -1,5 +1,5 @@
 ' The status bar's progress animation of the host stand-in (IStatusBar.ProgressAnimation, IAnimationProgressor): a
-' marquee bar in the main window's status strip, shown while the product says it plays.
+' marquee bar in the main window's status strip, shown while the product says it plays; it keeps its animation.
 Partial Public Class MxApplication
 
     Private m_animation As StatusAnimation
@@ -17,16 +17,26 @@ Public Class StatusAnimation
     Implements IAnimationProgressor
 
     Private ReadOnly m_bar As ToolStripProgressBar
+    Private m_animation As esriAnimations
 
     Public Sub New(bar As ToolStripProgressBar)
         m_bar = bar
     End Sub
 
-    Public Sub Show() Implements IAnimationProgressor.Show
+    Public Property Animation As esriAnimations Implements IAnimationProgressor.Animation
+        Get
+            Return m_animation
+        End Get
+        Set(value As esriAnimations)
+            m_animation = value
+        End Set
+    End Property
+
+    Public Sub Show() Implements IProgressor.Show
         m_bar.Visible = True
     End Sub
 
-    Public Sub Hide() Implements IAnimationProgressor.Hide
+    Public Sub Hide() Implements IProgressor.Hide
         m_bar.Visible = False
     End Sub
 

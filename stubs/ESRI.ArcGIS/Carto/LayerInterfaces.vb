@@ -22,6 +22,11 @@ Namespace ESRI.ArcGIS.Carto
         Property Renderer As IFeatureRenderer
     End Interface
 
+    Public Interface IRasterLayer
+        Inherits ILayer
+        ReadOnly Property FilePath As String
+    End Interface
+
     Public Interface IFeatureLayerDefinition
         Property DefinitionExpression As String
     End Interface

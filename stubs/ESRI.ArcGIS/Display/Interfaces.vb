@@ -128,6 +128,8 @@ Namespace ESRI.ArcGIS.Display
         Sub FromMapPoint(mapPoint As IPoint, ByRef x As Integer, ByRef y As Integer)
         Function ToPoints(mapDistance As Double) As Double
         Function FromPoints(points As Double) As Double
+        Property Rotation As Double
+        Sub TransformRect(mapRect As IEnvelope, ByRef deviceRect As tagRECT, flags As Integer)
     End Interface
 
     Public Enum esriScreenCache
@@ -145,6 +147,13 @@ Namespace ESRI.ArcGIS.Display
     Public Interface IScreenDisplay
         Inherits IDisplay
         Property hWnd As Integer
+        Sub SetSymbol(sym As ISymbol)
+        Sub DrawPolygon(polygon As IGeometry)
+    End Interface
+
+    ''' <summary>The quality of raster output: 1 draws every pixel, higher ratios resample coarser.</summary>
+    Public Interface IOutputRasterSettings
+        Property ResampleRatio As Integer
     End Interface
 
 End Namespace

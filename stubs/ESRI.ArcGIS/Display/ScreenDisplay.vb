@@ -1,4 +1,5 @@
-' Stands in for the host's ScreenDisplay (Display): a view's window and its transformation.
+' Stands in for the host's ScreenDisplay (Display): a view's window and its transformation; DrawPolygon draws straight
+' onto the window with the symbol set.
 Namespace ESRI.ArcGIS.Display
 
     <Serializable>
@@ -7,6 +8,7 @@ Namespace ESRI.ArcGIS.Display
 
         Private ReadOnly m_transformation As New DisplayTransformation()
         <NonSerialized> Private m_hWnd As Integer
+        <NonSerialized> Private m_symbol As ISymbol
 
         Public ReadOnly Property DisplayTransformation As IDisplayTransformation Implements IDisplay.DisplayTransformation
             Get
@@ -36,6 +38,20 @@ Namespace ESRI.ArcGIS.Display
         End Sub
 
         Public Sub FinishDrawing() Implements IDisplay.FinishDrawing
+        End Sub
+
+        Public Sub SetSymbol(sym As ISymbol) Implements IScreenDisplay.SetSymbol
+            m_symbol = sym
+        End Sub
+
+        ''' <summary>Draws the polygon with the symbol set onto the view's window, when it has one.</summary>
+        Public Sub DrawPolygon(polygon As IGeometry) Implements IScreenDisplay.DrawPolygon
+            Dim sym = TryCast(m_symbol, SymbolBase)
+            Dim window = If(m_hWnd = 0, Nothing, Control.FromHandle(New IntPtr(m_hWnd)))
+            If sym Is Nothing OrElse window Is Nothing Then Return
+            Using g = window.CreateGraphics()
+                sym.DrawOn(g, polygon, m_transformation)
+            End Using
         End Sub
     End Class
 

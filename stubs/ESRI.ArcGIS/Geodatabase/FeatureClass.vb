@@ -193,6 +193,13 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return GetFeature(OID)
         End Function
 
+        ''' <summary>Shapefiles are in no feature dataset.</summary>
+        Public ReadOnly Property FeatureDataset As IFeatureDataset Implements IFeatureClass.FeatureDataset
+            Get
+                Return Nothing
+            End Get
+        End Property
+
         ''' <summary>Shapefiles and dBASE tables are only read here.</summary>
         Public Function Insert(useBuffering As Boolean) As ICursor Implements ITable.Insert
             Throw New COMException("The table is read-only: " & m_path, &H80040219)

@@ -114,6 +114,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function FeatureCount(QueryFilter As IQueryFilter) As Integer
         Function Search(filter As IQueryFilter, Recycling As Boolean) As IFeatureCursor
         Function GetFeature(ID As Integer) As IFeature
+        ReadOnly Property FeatureDataset As IFeatureDataset
     End Interface
 
     Public Interface IGeoDataset
@@ -137,6 +138,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function OpenFeatureClass(Name As String) As IFeatureClass
         Function OpenTable(Name As String) As ITable
         Function CreateTable(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, ConfigKeyword As String) As ITable
+        Function OpenFeatureDataset(Name As String) As IFeatureDataset
+        Function CreateFeatureClass(Name As String, Fields As IFields, CLSID As UID, EXTCLSID As UID, FeatureType As esriFeatureType, ShapeFieldName As String, ConfigKeyword As String) As IFeatureClass
     End Interface
 
     Public Interface IWorkspaceFactory
@@ -149,6 +152,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IDatasetName
         Property Name As String
+        Property WorkspaceName As IWorkspaceName
     End Interface
 
     Public Enum esriDatasetType
@@ -170,11 +174,15 @@ Namespace ESRI.ArcGIS.Geodatabase
         Property Name As String
         Property Type As esriFieldType
         Property Length As Integer
+        Property GeometryDef As IGeometryDef
+        Property IsNullable As Boolean
+        Property Editable As Boolean
     End Interface
 
     Public Interface IFieldsEdit
         Property FieldCount As Integer
         Property Field(index As Integer) As IField
+        Sub AddField(Field As IField)
     End Interface
 
     ''' <summary>Orders two values of a sort field: negative, zero or positive.</summary>
