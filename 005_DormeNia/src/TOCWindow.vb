@@ -22,10 +22,418 @@ Imports FENDEVEXDetailFrame.FENDEVEXDetailFrames
 Imports FENDEVEXMages.FENDEVEXMapSeries
 Imports FENDEVEXBooks.FENDEVEXBookLayouts
 
-<System.Runtime.InteropServices.ProgId("DormeNia.TOCWindow")> _
-<ComClass("F5B05993-4898-461E-BD8C-DC3A3B13E47C", "2B928374-2ED8-4843-8980-8BD02CCE0ACD", "C0917A74-02D3-4F17-BC2D-2887027FE28D")> _
 Partial Public Class TOCWindow
     Inherits System.Windows.Forms.UserControl
     Implements ESRI.ArcGIS.Framework.IDockableWindowDef
+
+    Private m_application As IApplication
+    ''' <summary>
+    ''' True from a Rename menu item until the label edit ends: only these edits rename.
+    ''' </summary>
+    Private m_bRenaming As Boolean
+    ''' <summary>
+    ''' The popup of the node's kind whose items the context menu shows while it is open.
+    ''' </summary>
+    Private m_pPopup As System.Windows.Forms.ToolStripMenuItem
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+#Region "COM Registration Function(s)"
+    <ComRegisterFunction(), ComVisible(False)> _
+    Public Shared Sub RegisterFunction(ByVal registerType As Type)
+        ESRI.ArcGIS.ADF.CATIDs.MxDockableWindows.Register(String.Format("HKEY_CLASSES_ROOT\CLSID\{{{0}}}", registerType.GUID))
+    End Sub
+
+    <ComUnregisterFunction(), ComVisible(False)> _
+    Public Shared Sub UnregisterFunction(ByVal registerType As Type)
+        ESRI.ArcGIS.ADF.CATIDs.MxDockableWindows.Unregister(String.Format("HKEY_CLASSES_ROOT\CLSID\{{{0}}}", registerType.GUID))
+    End Sub
+#End Region
+
+#Region "IDockableWindowDef"
+    Public ReadOnly Property Caption() As String Implements IDockableWindowDef.Caption
+        Get
+            Return "Layouts"
+        End Get
+    End Property
+
+    Public ReadOnly Property ChildHWND() As Integer Implements IDockableWindowDef.ChildHWND
+        Get
+            Return Me.Handle.ToInt32()
+        End Get
+    End Property
+
+    Private ReadOnly Property DockableWindowName() As String Implements IDockableWindowDef.Name
+        Get
+            Return "SelriNex_TOCWindow"
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The window's tree becomes the table of contents and is filled from the stores.
+    ''' </summary>
+    Public Sub OnCreate(ByVal hook As Object) Implements IDockableWindowDef.OnCreate
+        m_application = CType(hook, IApplication)
+        TOCLayouts.SetTree(tvwLayouts)
+    End Sub
+
+    Public Sub OnDestroy() Implements IDockableWindowDef.OnDestroy
+        m_application = Nothing
+    End Sub
+
+    Public ReadOnly Property UserData() As Object Implements IDockableWindowDef.UserData
+        Get
+            Return Me
+        End Get
+    End Property
+#End Region
+
+#Region "Tree"
+    Private Sub tvwLayouts_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwLayouts.NodeMouseClick
+        ' The right button selects too, so the context menu acts on the node clicked.
+        tvwLayouts.SelectedNode = e.Node
+        TOCLayouts.SetCurrent(e.Node.Name)
+    End Sub
+
+    Private Sub tvwLayouts_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwLayouts.AfterSelect
+        TOCLayouts.SetCurrent(e.Node.Name)
+    End Sub
+
+    Private Sub tvwLayouts_NodeMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwLayouts.NodeMouseDoubleClick
+        TOCLayouts.SetCurrent(e.Node.Name)
+        ActivateCurrent()
+    End Sub
+
+    Private Sub tvwLayouts_BeforeLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvwLayouts.BeforeLabelEdit
+        If Not m_bRenaming Then e.CancelEdit = True
+    End Sub
+
+    ''' <summary>
+    ''' Renames the node's layout, book or section in its store; an empty name is refused.
+    ''' </summary>
+    Private Sub tvwLayouts_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvwLayouts.AfterLabelEdit
+        Dim sKey As String
+        Dim sName As String
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        m_bRenaming = False
+        tvwLayouts.LabelEdit = False
+        e.CancelEdit = True
+        sKey = e.Node.Name
+        If Not e.Label Is Nothing AndAlso Trim(e.Label) <> "" Then
+            sName = Trim(e.Label)
+            Select Case TOCLayouts.KeyType(sKey)
+                Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Rename(sKey, sName)
+                Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Rename(sKey, sName)
+                Case "Book" : pBookLayouts.RenameBook(sKey, sName)
+                Case "Section" : pBookLayouts.RenameSection(sKey, sName)
+                Case "SectionTemplate" : pBookLayouts.RenameTemplate(sKey, sName)
+            End Select
+        End If
+        TOCLayouts.MarkNode(sKey)
+    End Sub
+#End Region
+
+#Region "Context menu"
+    ''' <summary>
+    ''' Shows the popup of the current node's kind in the context menu, its items enabled for what they can do.
+    ''' </summary>
+    Private Sub mnuTreeViewContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuTreeViewContextMenu.Opening
+        Select Case TOCLayouts.CurrentType()
+            Case TOCLayouts.c_PageLayoutsKey : m_pPopup = mnuPageLayouts
+            Case "PageLayout" : m_pPopup = mnuPageLayout
+            Case TOCLayouts.c_SeriesLayoutsKey : m_pPopup = mnuSeriesLayouts
+            Case "SeriesLayout" : m_pPopup = mnuSeriesTemplate
+            Case "SeriesLayoutPage" : m_pPopup = mnuSeriesLayoutPage
+            Case TOCLayouts.c_BookLayoutsKey : m_pPopup = mnuBookLayouts
+            Case "Book" : m_pPopup = mnuBookLayout
+            Case "Section" : m_pPopup = mnuSection
+            Case "SectionTemplate" : m_pPopup = mnuTemplate
+            Case "TemplatePage" : m_pPopup = mnuTemplatePage
+            Case Else : m_pPopup = Nothing
+        End Select
+        If m_pPopup Is Nothing Then
+            e.Cancel = True
+            Exit Sub
+        End If
+
+        mnuPageLayoutsPaste.Enabled = CanPaste()
+        mnuPastePageLayout.Enabled = CanPaste()
+        mnuSeriesLayoutsPaste.Enabled = CanPaste()
+        mnuSeriesTemplatePaste.Enabled = CanPaste()
+        mnuBookLayoutPaste.Enabled = CanPaste()
+        mnuSectionPaste.Enabled = CanPaste()
+        mnuTemplatePaste.Enabled = CanPaste()
+        mnuRemovePageLayout.Enabled = CanRemove()
+        mnuSeriesTemplateRemove.Enabled = CanRemove()
+        mnuRemoveBookLayout.Enabled = CanRemove()
+        mnuRemoveSection.Enabled = CanRemove()
+        mnuRemoveTemplate.Enabled = CanRemove()
+        mnuHideShowPages.Text = IIf(TOCLayouts.SeriesPagesDisplayed, "Hide Pages", "Show Pages")
+        mnuShowToolbar.Checked = ToolStrip1.Visible
+
+        mnuTreeViewContextMenu.Items.Clear()
+        mnuTreeViewContextMenu.Items.AddRange(ItemsOf(m_pPopup.DropDownItems))
+    End Sub
+
+    Private Sub mnuTreeViewContextMenu_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles mnuTreeViewContextMenu.Closed
+        If m_pPopup Is Nothing Then Exit Sub
+        m_pPopup.DropDownItems.AddRange(ItemsOf(mnuTreeViewContextMenu.Items))
+        m_pPopup = Nothing
+    End Sub
+
+    Private Function ItemsOf(ByVal pItems As System.Windows.Forms.ToolStripItemCollection) As System.Windows.Forms.ToolStripItem()
+        Dim pArray(pItems.Count - 1) As System.Windows.Forms.ToolStripItem
+
+        pItems.CopyTo(pArray, 0)
+        ItemsOf = pArray
+    End Function
+
+    ''' <summary>
+    ''' The copied item fits here: a layout into the page layouts, the series layouts or a section (on a
+    ''' template: into its section), a section into a book (on a section: into its book), a book among the
+    ''' books.
+    ''' </summary>
+    Private Function CanPaste() As Boolean
+        Select Case TOCLayouts.CurrentType()
+            Case TOCLayouts.c_PageLayoutsKey, "PageLayout", TOCLayouts.c_SeriesLayoutsKey, "SeriesLayout", "SectionTemplate"
+                CanPaste = TOCLayouts.CopiedKind = "Layout"
+            Case "Book"
+                CanPaste = TOCLayouts.CopiedKind = "Section" Or TOCLayouts.CopiedKind = "Book"
+            Case "Section"
+                CanPaste = TOCLayouts.CopiedKind = "Layout" Or TOCLayouts.CopiedKind = "Section"
+            Case Else
+                CanPaste = False
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' The layout the document shows stays, and so do the section and book holding it.
+    ''' </summary>
+    Private Function CanRemove() As Boolean
+        Dim sActiveKey As String
+        Dim sCurrentKey As String
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        sActiveKey = TOCLayouts.ActiveKey()
+        sCurrentKey = TOCLayouts.CurrentKey()
+        CanRemove = sCurrentKey <> sActiveKey
+        If TOCLayouts.ActiveType() = "SectionTemplate" Then
+            If pBookLayouts.ParentSectionKey(sActiveKey) = sCurrentKey Then CanRemove = False
+            If pBookLayouts.ParentBookKey(pBookLayouts.ParentSectionKey(sActiveKey)) = sCurrentKey Then CanRemove = False
+        End If
+    End Function
+#End Region
+
+#Region "Menu items"
+    Private Sub ActivateCurrent()
+        Try
+            TOCLayouts.Activate()
+        Catch ex As Exception
+            HandledExceptionManager.ShowDialog("An error has occured while attempting to activate the layout." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
+        End Try
+    End Sub
+
+    Private Sub mnuActivate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageLayoutActivate.Click, mnuSeriesTemplateActivate.Click, mnuActivateTemplate.Click
+        ActivateCurrent()
+    End Sub
+
+    Private Sub mnuNewPageLayout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNewPageLayout.Click
+        ' The store adds nothing below its licence level.
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        pPageLayouts.AddNew()
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuNewSeriesTemplate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNewSeriesTemplate.Click
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
+        pSeriesLayouts.AddNew()
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuNewBookLayout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNewBookLayout.Click
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+        pBookLayouts.AddNewBook()
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuNewSection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNewSection.Click
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+        pBookLayouts.AddNewSection(TOCLayouts.CurrentKey())
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuSectionNewTemplate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSectionNewTemplate.Click
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+        pBookLayouts.AddNewTemplate(TOCLayouts.CurrentKey())
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    ''' <summary>
+    ''' Edits the node's label; the end of the edit renames (AfterLabelEdit).
+    ''' </summary>
+    Private Sub mnuRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRenamePageLayout.Click, mnuSeriesTemplateRename.Click, mnuRenameBookLayout.Click, mnuRenameSection.Click, mnuRenameTemplate.Click
+        Dim pNode As System.Windows.Forms.TreeNode
+
+        pNode = TOCLayouts.FindNode(TOCLayouts.CurrentKey())
+        If pNode Is Nothing Then Exit Sub
+        pNode.Text = TOCLayouts.KeyName(pNode.Name)
+        m_bRenaming = True
+        tvwLayouts.LabelEdit = True
+        pNode.BeginEdit()
+    End Sub
+
+    Private Sub mnuMove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
+            mnuMovePageLayoutUp.Click, mnuMovePageLayoutDown.Click, mnuMovePageLayoutTop.Click, mnuMovePageLayoutBottom.Click, _
+            mnuSeriesTemplateMoveUp.Click, mnuSeriesTemplateMoveDown.Click, mnuSeriesTemplateMoveTop.Click, mnuSeriesTemplateMoveBottom.Click, _
+            mnuBookLayoutMoveUp.Click, mnuBookLayoutMoveDown.Click, mnuBookLayoutMoveTop.Click, mnuBookLayoutMoveBottom.Click, _
+            mnuSectionMoveUp.Click, mnuSectionMoveDown.Click, mnuSectionMoveTop.Click, mnuSectionMoveBottom.Click, _
+            mnuTemplateMoveUp.Click, mnuTemplateMoveDown.Click, mnuTemplateMoveTop.Click, mnuTemplateMoveBottom.Click
+        Dim sKey As String
+        Dim lMove As Integer
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        ' Up, Down, Top and Bottom stand in this order in each Move submenu: the stores' move values 1 to 4.
+        lMove = CType(sender, System.Windows.Forms.ToolStripMenuItem).OwnerItem.DropDownItems.IndexOf(sender) + 1
+        sKey = TOCLayouts.CurrentKey()
+        Select Case TOCLayouts.CurrentType()
+            Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).MoveLayout(sKey, lMove)
+            Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).MoveTemplate(sKey, lMove)
+            Case "Book" : pBookLayouts.MoveBook(sKey, lMove)
+            Case "Section" : pBookLayouts.MoveSection(sKey, lMove)
+            Case "SectionTemplate" : pBookLayouts.MoveTemplate(sKey, lMove)
+        End Select
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopyPageLayout.Click, mnuSeriesTemplateCopy.Click, mnuBookLayoutCopy.Click, mnuSectionCopy.Click, mnuTemplateCopy.Click
+        Dim sKey As String
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        sKey = TOCLayouts.CurrentKey()
+        TOCLayouts.CopiedName = TOCLayouts.KeyName(sKey)
+        TOCLayouts.CopiedKind = "Layout"
+        Select Case TOCLayouts.CurrentType()
+            Case "PageLayout" : TOCLayouts.CopiedItem = CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Copy(sKey)
+            Case "SeriesLayout" : TOCLayouts.CopiedItem = CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Copy(sKey)
+            Case "SectionTemplate" : TOCLayouts.CopiedItem = pBookLayouts.CopyTemplate(sKey)
+            Case "Section"
+                TOCLayouts.CopiedItem = pBookLayouts.CopySection(sKey)
+                TOCLayouts.CopiedKind = "Section"
+            Case "Book"
+                TOCLayouts.CopiedItem = pBookLayouts.CopyBook(sKey)
+                TOCLayouts.CopiedKind = "Book"
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Adds a copy of the copied item where it fits (CanPaste); the stores name it "Copy of ..." where the
+    ''' name is taken.
+    ''' </summary>
+    Private Sub mnuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageLayoutsPaste.Click, mnuPastePageLayout.Click, mnuSeriesLayoutsPaste.Click, mnuSeriesTemplatePaste.Click, mnuBookLayoutPaste.Click, mnuSectionPaste.Click, mnuTemplatePaste.Click
+        Dim sKey As String
+        Dim pObjCopy As IObjectCopy
+        Dim pCopy As Object
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        If Not CanPaste() Then Exit Sub
+        sKey = TOCLayouts.CurrentKey()
+        pObjCopy = New ObjectCopyClass
+        pCopy = pObjCopy.Copy(TOCLayouts.CopiedItem)
+        Select Case TOCLayouts.CurrentType()
+            Case TOCLayouts.c_PageLayoutsKey, "PageLayout"
+                CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Add(pCopy, TOCLayouts.CopiedName)
+            Case TOCLayouts.c_SeriesLayoutsKey, "SeriesLayout"
+                CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Add(pCopy, TOCLayouts.CopiedName)
+            Case "SectionTemplate"
+                pBookLayouts.AddTemplate(pBookLayouts.ParentSectionKey(sKey), pCopy, TOCLayouts.CopiedName)
+            Case "Section"
+                If TOCLayouts.CopiedKind = "Layout" Then
+                    pBookLayouts.AddTemplate(sKey, pCopy, TOCLayouts.CopiedName)
+                Else
+                    pBookLayouts.PasteSection(pBookLayouts.ParentBookKey(sKey), pCopy)
+                End If
+            Case "Book"
+                If TOCLayouts.CopiedKind = "Section" Then
+                    pBookLayouts.PasteSection(sKey, pCopy)
+                Else
+                    pBookLayouts.PasteBook(pCopy)
+                End If
+        End Select
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRemovePageLayout.Click, mnuSeriesTemplateRemove.Click, mnuRemoveBookLayout.Click, mnuRemoveSection.Click, mnuRemoveTemplate.Click
+        Dim sKey As String
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
+
+        If Not CanRemove() Then Exit Sub
+        sKey = TOCLayouts.CurrentKey()
+        Select Case TOCLayouts.CurrentType()
+            Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Remove(sKey)
+            Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Remove(sKey)
+            Case "Book" : pBookLayouts.RemoveBook(sKey)
+            Case "Section" : pBookLayouts.RemoveSection(sKey)
+            Case "SectionTemplate" : pBookLayouts.RemoveTemplate(sKey)
+        End Select
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    ''' <summary>
+    ''' A page node's key is its layout's key, "Page" and the page number.
+    ''' </summary>
+    Private Sub mnuSetDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSeriesLayoutPageSetDefault.Click, mnuTemplatePageSetDefault.Click
+        Dim sKey As String
+        Dim sLayoutKey As String
+        Dim lPage As Integer
+
+        sKey = TOCLayouts.CurrentKey()
+        sLayoutKey = Left(sKey, InStrRev(sKey, "Page") - 1)
+        lPage = CInt(Mid(sKey, InStrRev(sKey, "Page") + 4))
+        Select Case TOCLayouts.CurrentType()
+            Case "SeriesLayoutPage" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).SetTemplateDefaultPage(sLayoutKey, lPage)
+            Case "TemplatePage" : CType(New FENDEVEXBookLayoutManager, FENDEVEXBookLayoutManager).SetTemplateDefaultPage(sLayoutKey, lPage)
+        End Select
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuHideShowPages_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHideShowPages.Click
+        TOCLayouts.SeriesPagesDisplayed = Not TOCLayouts.SeriesPagesDisplayed
+        TOCLayouts.RefreshTree()
+    End Sub
+
+    Private Sub mnuShowToolbar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowToolbar.Click
+        ToolStrip1.Visible = Not ToolStrip1.Visible
+        mnuShowToolbar.Checked = ToolStrip1.Visible
+    End Sub
+
+    Private Sub mnuSectionProperties_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSectionProperties.Click
+        RunCommand("VelteTro.EditSectionProperties")
+    End Sub
+
+    Private Sub tsbtnRefreshTOC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnRefreshTOC.Click
+        RunCommand("VelteTro.RefreshTOC")
+    End Sub
+
+    Private Sub tsbtnRefreshLayout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbtnRefreshLayout.Click
+        RunCommand("VelteTro.RefreshLayout")
+    End Sub
+
+    ''' <summary>
+    ''' Runs a VelteTro command by its ProgID (DormeNia can not reference VelteTro); nothing where the host
+    ''' has no such command.
+    ''' </summary>
+    Private Sub RunCommand(ByVal ProgID As String)
+        Dim pUID As New UID
+        Dim pCommandItem As ICommandItem
+
+        pUID.Value = ProgID
+        pCommandItem = m_application.Document.CommandBars.Find(pUID, False, False)
+        If Not pCommandItem Is Nothing Then pCommandItem.Execute()
+    End Sub
+#End Region
 
 End Class
