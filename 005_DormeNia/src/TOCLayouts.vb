@@ -241,6 +241,7 @@ Friend Module TOCLayouts
         Dim pSectionNode As System.Windows.Forms.TreeNode
         Dim pPageNames As Collection
         Dim pPages As Collection
+        Dim pDefaultPages As Collection
         Dim lDefaultPage As Integer
         Dim lStartingPage As Integer
         Dim sPart() As String
@@ -281,8 +282,10 @@ Friend Module TOCLayouts
             pBookNode = pRoot.Nodes.Add(sBookKey, pBookLayouts.BookName(sBookKey), 6, 6)
             For Each sSectionKey As String In pBookLayouts.SectionKeys(sBookKey)
                 pSectionNode = pBookNode.Nodes.Add(sSectionKey, pBookLayouts.SectionName(sSectionKey), 7, 7)
+                pDefaultPages = New Collection
                 For Each sKey As String In pBookLayouts.TemplateKeys(sSectionKey)
                     pSectionNode.Nodes.Add(sKey, pBookLayouts.TemplateName(sKey), 8, 8)
+                    If SeriesPagesDisplayed Then pDefaultPages.Add(pBookLayouts.TemplateDefaultPage(sKey), sKey)
                 Next
                 If SeriesPagesDisplayed Then
                     ' Each book page under its template: "Page n (book page)".
@@ -293,7 +296,7 @@ Friend Module TOCLayouts
                         pNode = pSectionNode.Nodes.Item(sPart(0))
                         If pNode.Nodes.Count < c_MaxSeriesPagesDisplayed Then
                             AddPageNode(pNode, sPart(0) & "Page" & sPart(1), "Page " & sPart(1) & " (" & (lStartingPage + i - 1) & ")", 10, _
-                                CInt(sPart(1)) = pBookLayouts.TemplateDefaultPage(sPart(0)))
+                                CInt(sPart(1)) = pDefaultPages.Item(sPart(0)))
                         End If
                     Next
                 End If

@@ -297,7 +297,7 @@ Partial Public Class TOCWindow
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         ' Up, Down, Top and Bottom stand in this order in each Move submenu: the stores' move values 1 to 4.
-        lMove = CType(sender, System.Windows.Forms.ToolStripMenuItem).OwnerItem.DropDownItems.IndexOf(sender) + 1
+        lMove = CType(sender, System.Windows.Forms.ToolStripItem).Owner.Items.IndexOf(sender) + 1
         sKey = TOCLayouts.CurrentKey()
         Select Case TOCLayouts.CurrentType()
             Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).MoveLayout(sKey, lMove)
@@ -391,7 +391,7 @@ Partial Public Class TOCWindow
         Dim lPage As Integer
 
         sKey = TOCLayouts.CurrentKey()
-        sLayoutKey = Left(sKey, InStrRev(sKey, "Page") - 1)
+        sLayoutKey = Strings.Left(sKey, InStrRev(sKey, "Page") - 1)
         lPage = CInt(Mid(sKey, InStrRev(sKey, "Page") + 4))
         Select Case TOCLayouts.CurrentType()
             Case "SeriesLayoutPage" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).SetTemplateDefaultPage(sLayoutKey, lPage)

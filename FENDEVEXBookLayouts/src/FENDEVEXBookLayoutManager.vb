@@ -70,8 +70,7 @@ Public Class FENDEVEXBookLayoutManager
         AddNewBook = ""
         If LicenseLevel(False) < FENDEVEXLicense.FENDEVEXBasic Then Exit Function
 
-        AddNewBook = MakeKey("BookLayout", BookCollection.GetBookKeys())
-        BookCollection.AddBook(AddNewBook, MakeNewName("Book Layout", BookNames()))
+        AddNewBook = NewBook()
     End Function
 
     ''' <summary>
@@ -100,17 +99,10 @@ Public Class FENDEVEXBookLayoutManager
     ''' Gated as AddNewBook.
     ''' </summary>
     Public Function PasteBook(ByRef Book As IPropertySet) As String
-        Dim sBookKey As String
-
         PasteBook = ""
         If LicenseLevel(False) < FENDEVEXLicense.FENDEVEXBasic Then Exit Function
 
-        sBookKey = MakeKey("BookLayout", BookCollection.GetBookKeys())
-        BookCollection.AddBook(sBookKey, MakeName(CStr(Book.GetProperty("Name")), BookNames()))
-        For Each pSection As IPropertySet In Book.GetProperty("Sections")
-            AddCopiedSection(sBookKey, pSection)
-        Next
-        PasteBook = sBookKey
+        PasteBook = AddCopiedBook(Book)
     End Function
 
     Public Sub RemoveBook(ByRef BookKey As String)
@@ -275,19 +267,11 @@ Public Class FENDEVEXBookLayoutManager
     ''' page numbers continuing. Gated as AddNewBook; "" when nothing was added.
     ''' </summary>
     Public Function AddNewSection(ByRef BookKey As String) As String
-        Dim pProps As IPropertySet
-
         AddNewSection = ""
         If LicenseLevel(False) < FENDEVEXLicense.FENDEVEXBasic Then Exit Function
         If Not BookCollection.IsBook(BookKey) Then Exit Function
 
-        pProps = New PropertySet
-        pProps.SetProperty("ContinuePageNumbers", True)
-        pProps.SetProperty("NewPageNumber", 1)
-        pProps.SetProperty("MasterTemplate", "")
-        pProps.SetProperty("Version", 1)
-        AddNewSection = MakeKey(BookKey & "Section", AllSectionKeys())
-        BookCollection.AddSection(BookKey, AddNewSection, MakeNewName("Section", SectionNames(BookKey)), pProps)
+        AddNewSection = NewSection(BookKey)
     End Function
 
     ''' <summary>
@@ -412,29 +396,53 @@ Public Class FENDEVEXBookLayoutManager
     End Property
 
     ''' <summary>
+    ''' The default page of the template's first map series frame (the page the layout shows when it is
+    ''' refreshed), else 1.
+    ''' </summary>
+    Public ReadOnly Property TemplateDefaultPage(ByVal TemplateKey As String) As Integer
+        Get
+            Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
+
+            TemplateDefaultPage = 1
+            If Not BookCollection.IsTemplate(TemplateKey) Then Exit Property
+            For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
+                pMapSeriesManager.SetMapFrame(pMapFrame)
+                Try
+                    Return pMapSeriesManager.DefaultPage
+                Catch ex As Exception
+                    ' A series that can not be read (SetMapFrame has said why) keeps page 1.
+                End Try
+            Next
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Makes the page the default page of each map series frame of the template.
+    ''' </summary>
+    Public Sub SetTemplateDefaultPage(ByRef TemplateKey As String, ByRef PageNumber As Integer)
+        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
+        Dim pProps As IPropertySet
+
+        If Not BookCollection.IsTemplate(TemplateKey) Then Exit Sub
+        For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
+            pProps = CType(CType(pMapFrame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties")
+            pProps = pProps.GetProperty("MapSeriesProperties")
+            pProps.SetProperty("DefaultPage", PageNumber)
+            pMapSeriesManager.AddSeriesProperties(pMapFrame, pProps)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Adds a template made, as the stores' AddNew, from a copy of the document's page layout matched to the
     ''' printer, zoomed to the whole page and cleared; "Template 1" or the first free "Template n" of the
     ''' section. Gated as AddNewBook.
     ''' </summary>
     Public Function AddNewTemplate(ByRef SectionKey As String) As String
-        Dim pApp As IApplication
-        Dim pDoc As IMxDocument
-        Dim pObjCopy As IObjectCopy
-        Dim pPageLayout As IPageLayout
-
         AddNewTemplate = ""
         If LicenseLevel(False) < FENDEVEXLicense.FENDEVEXBasic Then Exit Function
         If Not BookCollection.IsSection(SectionKey) Then Exit Function
 
-        pApp = CType(CreateObject("esriFramework.AppRef"), IApplication)
-        pDoc = CType(pApp.Document, IMxDocument)
-        pObjCopy = New ObjectCopyClass
-        pPageLayout = CType(pObjCopy.Copy(pDoc.PageLayout), IPageLayout)
-        CType(pPageLayout, IActiveView).PrinterChanged(CType(pApp, IMxApplication).Printer)
-        pPageLayout.ZoomToWhole()
-        CType(pPageLayout, IGraphicsContainer).DeleteAllElements()
-
-        AddNewTemplate = AddSectionTemplate(SectionKey, MakeNewName("Template", TemplateNames(SectionKey)), pPageLayout)
+        AddNewTemplate = NewTemplate(SectionKey)
     End Function
 
     ''' <summary>
@@ -512,6 +520,45 @@ Public Class FENDEVEXBookLayoutManager
 #End Region
 
 #Region "Private Methods"
+    Private Function NewBook() As String
+        NewBook = MakeKey("BookLayout", BookCollection.GetBookKeys())
+        BookCollection.AddBook(NewBook, MakeNewName("Book Layout", BookNames()))
+    End Function
+
+    Private Function AddCopiedBook(ByVal Book As IPropertySet) As String
+        AddCopiedBook = MakeKey("BookLayout", BookCollection.GetBookKeys())
+        BookCollection.AddBook(AddCopiedBook, MakeName(CStr(Book.GetProperty("Name")), BookNames()))
+        For Each pSection As IPropertySet In Book.GetProperty("Sections")
+            AddCopiedSection(AddCopiedBook, pSection)
+        Next
+    End Function
+
+    Private Function NewSection(ByVal BookKey As String) As String
+        Dim pProps As IPropertySet
+
+        pProps = New PropertySet
+        pProps.SetProperty("ContinuePageNumbers", True)
+        pProps.SetProperty("NewPageNumber", 1)
+        pProps.SetProperty("MasterTemplate", "")
+        pProps.SetProperty("Version", 1)
+        NewSection = MakeKey(BookKey & "Section", AllSectionKeys())
+        BookCollection.AddSection(BookKey, NewSection, MakeNewName("Section", SectionNames(BookKey)), pProps)
+    End Function
+
+    Private Function NewTemplate(ByVal SectionKey As String) As String
+        Dim pApp As IApplication
+        Dim pObjCopy As IObjectCopy
+        Dim pPageLayout As IPageLayout
+
+        pApp = CType(CreateObject("esriFramework.AppRef"), IApplication)
+        pObjCopy = New ObjectCopyClass
+        pPageLayout = CType(pObjCopy.Copy(CType(pApp.Document, IMxDocument).PageLayout), IPageLayout)
+        CType(pPageLayout, IActiveView).PrinterChanged(CType(pApp, IMxApplication).Printer)
+        pPageLayout.ZoomToWhole()
+        CType(pPageLayout, IGraphicsContainer).DeleteAllElements()
+        NewTemplate = AddSectionTemplate(SectionKey, MakeNewName("Template", TemplateNames(SectionKey)), pPageLayout)
+    End Function
+
     ''' <summary>
     ''' Adds a template with its alternate-template set (added at the end) in the section's properties.
     ''' </summary>
@@ -573,28 +620,37 @@ Public Class FENDEVEXBookLayoutManager
     ''' else one.
     ''' </summary>
     Private Function CountTemplatePages(ByVal TemplateKey As String) As Integer
-        Dim pGraphicsContainer As IGraphicsContainer
-        Dim pElement As IElement
-        Dim pMapSeriesManager As FENDEVEXMapSeriesManager
+        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
         Dim lLastPage As Integer
 
         CountTemplatePages = 1
-        pMapSeriesManager = New FENDEVEXMapSeriesManager
+        For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
+            pMapSeriesManager.Reset()
+            pMapSeriesManager.SetMapFrame(pMapFrame)
+            Try
+                lLastPage = pMapSeriesManager.StartingPage + pMapSeriesManager.PageCount - 1
+                If lLastPage > CountTemplatePages Then CountTemplatePages = lLastPage
+            Catch ex As Exception
+                ' A series that can not be read (SetMapFrame has said why) adds no pages.
+            End Try
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The map frames on the template's page that are map series frames.
+    ''' </summary>
+    Private Function MapSeriesFrames(ByVal TemplateKey As String) As List(Of IMapFrame)
+        Dim pGraphicsContainer As IGraphicsContainer
+        Dim pElement As IElement
+        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
+
+        MapSeriesFrames = New List(Of IMapFrame)
         pGraphicsContainer = CType(BookCollection.GetTemplateLayout(TemplateKey), IGraphicsContainer)
         pGraphicsContainer.Reset()
         pElement = pGraphicsContainer.Next
         Do While Not pElement Is Nothing
             If TypeOf pElement Is IMapFrame Then
-                If pMapSeriesManager.IsMapSeriesFrame(pElement) Then
-                    Try
-                        pMapSeriesManager.Reset()
-                        pMapSeriesManager.SetMapFrame(pElement)
-                        lLastPage = pMapSeriesManager.StartingPage + pMapSeriesManager.PageCount - 1
-                        If lLastPage > CountTemplatePages Then CountTemplatePages = lLastPage
-                    Catch ex As Exception
-                        ' A series that can not be read (SetMapFrame has shown why) adds no pages.
-                    End Try
-                End If
+                If pMapSeriesManager.IsMapSeriesFrame(pElement) Then MapSeriesFrames.Add(pElement)
             End If
             pElement = pGraphicsContainer.Next
         Loop

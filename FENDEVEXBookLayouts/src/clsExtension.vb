@@ -60,7 +60,7 @@ Public Class clsExtension
         BookCollection.InitializeBookCollection()
     End Sub
 
-    Public ReadOnly Property ID() As UID Implements IPersistVariant.ID
+    Public ReadOnly Property ID() As UID Implements IExtension.ID, IPersistVariant.ID
         Get
             ID = New UID
             ID.Value = "{" & ClassId & "}"

@@ -30,6 +30,7 @@ Public Class MxApplication
             app.m_document.RaiseNewDocument()
         End If
         app.m_form.BuildMenus()
+        app.StartDockableWindows()
         If showWindow Then app.m_form.Show()
         Return app
     End Function
@@ -311,6 +312,7 @@ Public Class MxApplication
             End Try
         Next
         m_extensions.Clear()
+        StopDockableWindows()
         If AppRef.Running Is Me Then AppRef.Running = Nothing
         m_form.Dispose()
     End Sub
