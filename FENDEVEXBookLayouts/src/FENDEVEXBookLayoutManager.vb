@@ -190,19 +190,21 @@ Public Class FENDEVEXBookLayoutManager
 
     ''' <summary>
     ''' The section's pages in book-page order, each "templateKey$layoutPage". The master template's pages
-    ''' come first; each alternate template (in template order) then substitutes master pages (every second
-    ''' page, or the page listed), and after that each alternate adding pages puts its pages at the end,
-    ''' alternating with the pages there, or from a page on. A substituted or alternating page n of the
-    ''' section is the alternate's page n, counted round its own pages.
+    ''' come first. Each alternate template (in template order) then substitutes master pages: every second
+    ''' page, or the page listed. After that each alternate adding pages puts its pages at the end, from the
+    ''' page given on, or one after each master page (after the last master page, the rest at the end). An
+    ''' alternate's pages are used in turn, starting again from its first where it has fewer.
     ''' </summary>
     Public ReadOnly Property SectionPageTemplateKeys(ByVal SectionKey As String) As Collection
         Get
             Dim pPages As New List(Of String)
+            Dim pMasterPages As New List(Of Boolean)
             Dim pProps As IPropertySet
             Dim pAlternate As IPropertySet
             Dim sMaster As String
             Dim lCount As Integer
             Dim lPage As Integer
+            Dim lMasterPage As Integer
 
             SectionPageTemplateKeys = New Collection
             If Not BookCollection.IsSection(SectionKey) Then Exit Property
@@ -215,6 +217,7 @@ Public Class FENDEVEXBookLayoutManager
             End If
             For i As Integer = 1 To CountTemplatePages(sMaster)
                 pPages.Add(sMaster & "$" & i)
+                pMasterPages.Add(True)
             Next
 
             For Each sMethod As String In New String() {"Substitute", "Add"}
@@ -235,10 +238,19 @@ Public Class FENDEVEXBookLayoutManager
                     Else
                         Select Case CStr(pAlternate.GetProperty("AddMethod"))
                             Case "AddAlternating"
-                                For i As Integer = 1 To lCount
-                                    lPage = 2 * i
-                                    If lPage > pPages.Count + 1 Then lPage = pPages.Count + 1
-                                    pPages.Insert(lPage - 1, sKey & "$" & i)
+                                For i As Integer = 1 To Math.Max(lCount, pMasterPages.FindAll(Function(bMaster) bMaster).Count)
+                                    ' After the i-th master page, else at the end.
+                                    lPage = pPages.Count
+                                    lMasterPage = 0
+                                    For j As Integer = 0 To pMasterPages.Count - 1
+                                        If pMasterPages(j) Then lMasterPage = lMasterPage + 1
+                                        If pMasterPages(j) And lMasterPage = i Then
+                                            lPage = j + 1
+                                            Exit For
+                                        End If
+                                    Next
+                                    pPages.Insert(lPage, sKey & "$" & (((i - 1) Mod lCount) + 1))
+                                    pMasterPages.Insert(lPage, False)
                                 Next
                             Case "AddAtPage"
                                 lPage = CInt(pAlternate.GetProperty("AddPageNumber"))
@@ -246,10 +258,12 @@ Public Class FENDEVEXBookLayoutManager
                                 If lPage > pPages.Count + 1 Then lPage = pPages.Count + 1
                                 For i As Integer = 1 To lCount
                                     pPages.Insert(lPage + i - 2, sKey & "$" & i)
+                                    pMasterPages.Insert(lPage + i - 2, False)
                                 Next
                             Case Else  'AddToEnd
                                 For i As Integer = 1 To lCount
                                     pPages.Add(sKey & "$" & i)
+                                    pMasterPages.Add(False)
                                 Next
                         End Select
                     End If

@@ -27,7 +27,9 @@ Public Class LayoutTests
             app.SaveDocument(saved)
 
             app.NewDocument()
-            Assert.Equal(0, CInt(pages.Count))
+            ' The new document has only its own page, which the Layouts TOC keeps as its first page layout.
+            Assert.Equal({"PageLayout1"}, pages.Keys.Cast(Of String)())
+            Assert.Same(app.MxDocument.PageLayout, pages.Layout("PageLayout1"))
             Assert.Equal(0, CInt(series.Count))
 
             app.OpenDocument(saved)

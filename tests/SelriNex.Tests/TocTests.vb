@@ -57,6 +57,13 @@ Public Class TocTests
             item.PerformClick()
         End Sub
 
+        ''' <summary>Renames through the menu item: the node's label is edited and the edit ended.</summary>
+        Public Sub Rename(key As String, item As ToolStripMenuItem, name As String)
+            Click(key, item)
+            Tree.Controls.OfType(Of TextBox)().Single().Text = name
+            Node(key).EndEdit(False)
+        End Sub
+
         Public Function Children(key As String) As String()
             Return Node(key).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name & "=" & n.Text).ToArray()
         End Function
@@ -243,6 +250,8 @@ Public Class TocTests
             Assert.Equal("Overview", f.Node("PageLayout1").Text)
             Assert.Equal({"PageLayout2", "PageLayout"}, {f.Toc.ActiveKey, f.Toc.ActiveType})
 
+            ' The store keeps a copy from here on, the document its own layout, which gets a north arrow.
+            f.Pages.Update("PageLayout2")
             f.App.InsertText("North arrow")
             f.Click("SeriesLayout2", f.Window.mnuSeriesTemplateActivate)
             Assert.Same(f.Series.Template("SeriesLayout2"), f.App.MxDocument.PageLayout)
@@ -269,6 +278,75 @@ Public Class TocTests
             other.SetCurrent("BookLayout1")
             other.Activate()
             Assert.Equal("PageLayout1", f.Toc.ActiveKey)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenameMoveCopyPasteAndRemoveThroughTheMenus()
+        Using f As New Fixture()
+            Dim w = f.Window
+            f.Rename("PageLayout2", w.mnuRenamePageLayout, "Detail North")
+            f.Rename("PageLayout1", w.mnuRenamePageLayout, "Town")
+            f.Rename("SeriesLayout1", w.mnuSeriesTemplateRename, "Town Sheets")
+            f.Rename("BookLayout2", w.mnuRenameBookLayout, "Field Guide")
+            f.Rename("BookLayout1Section2", w.mnuRenameSection, "Annex")
+            f.Rename("BookLayout1Section1Template2", w.mnuRenameTemplate, "Title Page")
+            f.Rename("BookLayout1Section1Template3", w.mnuRenameTemplate, "  ")
+            Assert.Equal({"Town", "Detail North", "Town Sheets", "Field Guide", "Annex", "Title Page", "Key"},
+                         {f.Pages.Name("PageLayout1"), f.Pages.Name("PageLayout2"), f.Series.Name("SeriesLayout1"), f.Books.BookName("BookLayout2"),
+                          f.Books.SectionName("BookLayout1Section2"), f.Books.TemplateName("BookLayout1Section1Template2"), f.Books.TemplateName("BookLayout1Section1Template3")})
+            Assert.Equal({"PageLayout1=Town (Active)", "PageLayout2=Detail North", "PageLayout3=Index"}, f.Children("PageLayouts"))
+
+            f.Click("PageLayout1", w.mnuMovePageLayoutDown)
+            f.Click("PageLayout3", w.mnuMovePageLayoutTop)
+            f.Click("SeriesLayout2", w.mnuSeriesTemplateMoveUp)
+            f.Click("BookLayout1", w.mnuBookLayoutMoveBottom)
+            f.Click("BookLayout1Section2", w.mnuSectionMoveTop)
+            f.Click("BookLayout1Section1Template1", w.mnuTemplateMoveBottom)
+            Assert.Equal({"PageLayout3", "PageLayout2", "PageLayout1"}, f.Pages.Keys.Cast(Of String)())
+            Assert.Equal({"SeriesLayout2", "SeriesLayout1"}, f.Series.Keys.Cast(Of String)())
+            Assert.Equal({"BookLayout2", "BookLayout1"}, f.Books.BookKeys.Cast(Of String)())
+            Assert.Equal({"BookLayout1Section2", "BookLayout1Section1"}, f.Books.SectionKeys("BookLayout1").Cast(Of String)())
+            Assert.Equal({"BookLayout1Section1Template2", "BookLayout1Section1Template3", "BookLayout1Section1Template1"}, f.Books.TemplateKeys("BookLayout1Section1").Cast(Of String)())
+            Assert.Equal({"PageLayout3=Index", "PageLayout2=Detail North", "PageLayout1=Town (Active)"}, f.Children("PageLayouts"))
+            Assert.Equal({"BookLayout2=Field Guide", "BookLayout1=Atlas"}, f.Children("BookLayouts"))
+            Assert.Same(f.Node("BookLayout1Section1Template1"), f.Tree.SelectedNode)
+
+            ' Pasting adds, which is behind the licence check: without a licence nothing is added.
+            f.Click("PageLayout2", w.mnuCopyPageLayout)
+            f.Click("PageLayouts", w.mnuPageLayoutsPaste)
+            f.Click("SeriesLayouts", w.mnuSeriesLayoutsPaste)
+            f.Click("BookLayout1Section2", w.mnuSectionPaste)
+            f.Click("BookLayout1Section1", w.mnuSectionCopy)
+            f.Click("BookLayout2", w.mnuBookLayoutPaste)
+            f.Click("PageLayouts", w.mnuNewPageLayout)
+            f.Click("SeriesLayouts", w.mnuNewSeriesTemplate)
+            f.Click("BookLayouts", w.mnuNewBookLayout)
+            f.Click("BookLayout2", w.mnuNewSection)
+            f.Click("BookLayout2Section1", w.mnuSectionNewTemplate)
+            Assert.Equal(3, CInt(f.Pages.Count))
+            Assert.Equal(2, CInt(f.Series.Count))
+            Assert.Equal(2, f.Books.BookKeys.Count)
+            Assert.Single(f.Books.SectionKeys("BookLayout2"))
+            Assert.Equal(5, f.Books.AllTemplateKeys.Count)
+
+            ' The layout shown, and the section and book holding it, are not removed.
+            f.Click("BookLayout1Section1Template3", w.mnuActivateTemplate)
+            f.Click("BookLayout1Section1Template3", w.mnuRemoveTemplate)
+            f.Click("BookLayout1Section1", w.mnuRemoveSection)
+            f.Click("BookLayout1", w.mnuRemoveBookLayout)
+            Assert.Equal(5, f.Books.AllTemplateKeys.Count)
+            f.Click("BookLayout1Section1Template2", w.mnuRemoveTemplate)
+            f.Click("BookLayout1Section2", w.mnuRemoveSection)
+            f.Click("BookLayout2", w.mnuRemoveBookLayout)
+            f.Click("PageLayout1", w.mnuRemovePageLayout)
+            f.Click("SeriesLayout1", w.mnuSeriesTemplateRemove)
+            Assert.Equal({"BookLayout1Section1Template3", "BookLayout1Section1Template1"}, f.Books.AllTemplateKeys.Cast(Of String)())
+            Assert.Equal({"BookLayout1Section1"}, f.Books.SectionKeys("BookLayout1").Cast(Of String)())
+            Assert.Equal({"BookLayout1=Atlas"}, f.Children("BookLayouts"))
+            Assert.Equal({"PageLayout3=Index", "PageLayout2=Detail North"}, f.Children("PageLayouts"))
+            Assert.Equal({"SeriesLayout2"}, f.Series.Keys.Cast(Of String)())
+            Assert.Equal({"Key (Active)", "Sheet"}, f.Node("BookLayout1Section1").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
         End Using
     End Sub
 
