@@ -245,6 +245,7 @@ Friend Module TOCLayouts
         Dim lDefaultPage As Integer
         Dim lStartingPage As Integer
         Dim sPart() As String
+        Dim sCurrentKey As String
 
         Document()
         FindActive()
@@ -253,6 +254,8 @@ Friend Module TOCLayouts
             FindActive()
         End If
         If KeyType(m_sCurrentKey) = "" Then m_sCurrentKey = "" : m_sCurrentType = ""
+        ' Clearing and filling the tree may move its selection, which sets the current key: it is kept here.
+        sCurrentKey = m_sCurrentKey
 
         pTree = Tree()
         pTree.BeginUpdate()
@@ -308,10 +311,8 @@ Friend Module TOCLayouts
 
         MarkNode(m_sActiveKey)
         pTree.EndUpdate()
-        If m_sCurrentKey <> "" Then
-            pNode = FindNode(m_sCurrentKey)
-            If Not pNode Is Nothing Then pTree.SelectedNode = pNode
-        End If
+        pTree.SelectedNode = FindNode(sCurrentKey)
+        SetCurrent(sCurrentKey)
     End Sub
 
     Private Sub AddPageNode(ByVal pParent As System.Windows.Forms.TreeNode, ByVal Key As String, ByVal Text As String, ByVal ImageIndex As Integer, ByVal bDefault As Boolean)

@@ -127,6 +127,7 @@ Partial Public Class TOCWindow
         'MainMenu1
         '
         Me.MainMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPageLayouts, Me.mnuPageLayout, Me.mnuSeriesLayouts, Me.mnuSeriesTemplate, Me.mnuSeriesLayoutPage, Me.mnuBookLayouts, Me.mnuBookLayout, Me.mnuSection, Me.mnuTemplate, Me.mnuTemplatePage})
+        Me.MainMenu1.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow
         Me.MainMenu1.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu1.Name = "MainMenu1"
         Me.MainMenu1.Size = New System.Drawing.Size(250, 24)
@@ -377,6 +378,7 @@ Partial Public Class TOCWindow
         '
         'mnuBookLayoutProperties
         '
+        Me.mnuBookLayoutProperties.Enabled = False
         Me.mnuBookLayoutProperties.Name = "mnuBookLayoutProperties"
         Me.mnuBookLayoutProperties.Text = "Properties"
         Me.mnuBookLayout.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuNewSection, Me.mnuBookLayoutSpace1, Me.mnuRenameBookLayout, Me.mnuBookLayoutMove, Me.mnuBookLayoutSpace2, Me.mnuBookLayoutCopy, Me.mnuBookLayoutPaste, Me.mnuRemoveBookLayout, Me.mnuBookLayoutSpace3, Me.mnuBookLayoutProperties})
@@ -507,6 +509,7 @@ Partial Public Class TOCWindow
         '
         'mnuTemplateProOnly
         '
+        Me.mnuTemplateProOnly.Enabled = False
         Me.mnuTemplateProOnly.Name = "mnuTemplateProOnly"
         Me.mnuTemplateProOnly.Text = "Pro Only"
         Me.mnuTemplate.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuActivateTemplate, Me.mnuRenameTemplate, Me.mnuTemplateMove, Me.mnuTemplateSpace, Me.mnuTemplateCopy, Me.mnuTemplatePaste, Me.mnuRemoveTemplate, Me.mnuTemplateSpace2, Me.mnuTemplateProOnly})

@@ -31,10 +31,6 @@ Partial Public Class TOCWindow
     ''' True from a Rename menu item until the label edit ends: only these edits rename.
     ''' </summary>
     Private m_bRenaming As Boolean
-    ''' <summary>
-    ''' The popup of the node's kind whose items the context menu shows while it is open.
-    ''' </summary>
-    Private m_pPopup As System.Windows.Forms.ToolStripMenuItem
 
     Public Sub New()
         MyBase.New()
@@ -139,26 +135,32 @@ Partial Public Class TOCWindow
 
 #Region "Context menu"
     ''' <summary>
-    ''' Shows the popup of the current node's kind in the context menu, its items enabled for what they can do.
+    ''' The tree's context menu is the popup of the current node's kind, its items enabled for what they can do.
     ''' </summary>
     Private Sub mnuTreeViewContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuTreeViewContextMenu.Opening
-        Select Case TOCLayouts.CurrentType()
-            Case TOCLayouts.c_PageLayoutsKey : m_pPopup = mnuPageLayouts
-            Case "PageLayout" : m_pPopup = mnuPageLayout
-            Case TOCLayouts.c_SeriesLayoutsKey : m_pPopup = mnuSeriesLayouts
-            Case "SeriesLayout" : m_pPopup = mnuSeriesTemplate
-            Case "SeriesLayoutPage" : m_pPopup = mnuSeriesLayoutPage
-            Case TOCLayouts.c_BookLayoutsKey : m_pPopup = mnuBookLayouts
-            Case "Book" : m_pPopup = mnuBookLayout
-            Case "Section" : m_pPopup = mnuSection
-            Case "SectionTemplate" : m_pPopup = mnuTemplate
-            Case "TemplatePage" : m_pPopup = mnuTemplatePage
-            Case Else : m_pPopup = Nothing
-        End Select
-        If m_pPopup Is Nothing Then
-            e.Cancel = True
-            Exit Sub
+        Dim pPopup As System.Windows.Forms.ToolStripMenuItem
+        Dim pNode As System.Windows.Forms.TreeNode
+
+        e.Cancel = True
+        ' The menu may open before the click on the node is handled: the node under the mouse is the current one.
+        pNode = tvwLayouts.GetNodeAt(tvwLayouts.PointToClient(System.Windows.Forms.Cursor.Position))
+        If Not pNode Is Nothing Then
+            tvwLayouts.SelectedNode = pNode
+            TOCLayouts.SetCurrent(pNode.Name)
         End If
+        Select Case TOCLayouts.CurrentType()
+            Case TOCLayouts.c_PageLayoutsKey : pPopup = mnuPageLayouts
+            Case "PageLayout" : pPopup = mnuPageLayout
+            Case TOCLayouts.c_SeriesLayoutsKey : pPopup = mnuSeriesLayouts
+            Case "SeriesLayout" : pPopup = mnuSeriesTemplate
+            Case "SeriesLayoutPage" : pPopup = mnuSeriesLayoutPage
+            Case TOCLayouts.c_BookLayoutsKey : pPopup = mnuBookLayouts
+            Case "Book" : pPopup = mnuBookLayout
+            Case "Section" : pPopup = mnuSection
+            Case "SectionTemplate" : pPopup = mnuTemplate
+            Case "TemplatePage" : pPopup = mnuTemplatePage
+            Case Else : Exit Sub
+        End Select
 
         mnuPageLayoutsPaste.Enabled = CanPaste()
         mnuPastePageLayout.Enabled = CanPaste()
@@ -174,23 +176,8 @@ Partial Public Class TOCWindow
         mnuRemoveTemplate.Enabled = CanRemove()
         mnuHideShowPages.Text = IIf(TOCLayouts.SeriesPagesDisplayed, "Hide Pages", "Show Pages")
         mnuShowToolbar.Checked = ToolStrip1.Visible
-
-        mnuTreeViewContextMenu.Items.Clear()
-        mnuTreeViewContextMenu.Items.AddRange(ItemsOf(m_pPopup.DropDownItems))
+        pPopup.DropDown.Show(System.Windows.Forms.Cursor.Position)
     End Sub
-
-    Private Sub mnuTreeViewContextMenu_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles mnuTreeViewContextMenu.Closed
-        If m_pPopup Is Nothing Then Exit Sub
-        m_pPopup.DropDownItems.AddRange(ItemsOf(mnuTreeViewContextMenu.Items))
-        m_pPopup = Nothing
-    End Sub
-
-    Private Function ItemsOf(ByVal pItems As System.Windows.Forms.ToolStripItemCollection) As System.Windows.Forms.ToolStripItem()
-        Dim pArray(pItems.Count - 1) As System.Windows.Forms.ToolStripItem
-
-        pItems.CopyTo(pArray, 0)
-        ItemsOf = pArray
-    End Function
 
     ''' <summary>
     ''' The copied item fits here: a layout into the page layouts, the series layouts or a section (on a

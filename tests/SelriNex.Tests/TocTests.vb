@@ -347,6 +347,19 @@ Public Class TocTests
             Assert.Equal({"PageLayout3=Index", "PageLayout2=Detail North"}, f.Children("PageLayouts"))
             Assert.Equal({"SeriesLayout2"}, f.Series.Keys.Cast(Of String)())
             Assert.Equal({"Key (Active)", "Sheet"}, f.Node("BookLayout1Section1").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+
+            ' A template page made the default page is shown in bold; pages can be hidden, and the toolbar.
+            f.Click("BookLayout1Section1Template1Page3", w.mnuTemplatePageSetDefault)
+            Assert.Equal(3, f.Books.TemplateDefaultPage("BookLayout1Section1Template1"))
+            Assert.True(f.Node("BookLayout1Section1Template1Page3").NodeFont.Bold)
+            f.Click("PageLayouts", w.mnuHideShowPages)
+            Assert.False(f.Toc.SeriesPagesDisplayed)
+            Assert.Empty(f.Node("BookLayout1Section1Template1").Nodes)
+            Assert.Empty(f.Node("SeriesLayout2").Nodes)
+            f.Click("PageLayouts", w.mnuHideShowPages)
+            Assert.Equal(4, f.Node("BookLayout1Section1Template1").Nodes.Count)
+            f.Click("PageLayouts", w.mnuShowToolbar)
+            Assert.False(f.Window.Controls.OfType(Of ToolStrip)().Single(Function(t) Not TypeOf t Is MenuStrip).Visible)
         End Using
     End Sub
 
