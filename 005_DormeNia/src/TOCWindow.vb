@@ -113,6 +113,8 @@ Partial Public Class TOCWindow
     Private Sub tvwLayouts_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvwLayouts.AfterLabelEdit
         Dim sKey As String
         Dim sName As String
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         m_bRenaming = False
@@ -122,8 +124,8 @@ Partial Public Class TOCWindow
         If Not e.Label Is Nothing AndAlso Trim(e.Label) <> "" Then
             sName = Trim(e.Label)
             Select Case TOCLayouts.KeyType(sKey)
-                Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Rename(sKey, sName)
-                Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Rename(sKey, sName)
+                Case "PageLayout" : pPageLayouts.Rename(sKey, sName)
+                Case "SeriesLayout" : pSeriesLayouts.Rename(sKey, sName)
                 Case "Book" : pBookLayouts.RenameBook(sKey, sName)
                 Case "Section" : pBookLayouts.RenameSection(sKey, sName)
                 Case "SectionTemplate" : pBookLayouts.RenameTemplate(sKey, sName)
@@ -281,14 +283,16 @@ Partial Public Class TOCWindow
             mnuTemplateMoveUp.Click, mnuTemplateMoveDown.Click, mnuTemplateMoveTop.Click, mnuTemplateMoveBottom.Click
         Dim sKey As String
         Dim lMove As Integer
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         ' Up, Down, Top and Bottom stand in this order in each Move submenu: the stores' move values 1 to 4.
         lMove = CType(sender, System.Windows.Forms.ToolStripItem).Owner.Items.IndexOf(sender) + 1
         sKey = TOCLayouts.CurrentKey()
         Select Case TOCLayouts.CurrentType()
-            Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).MoveLayout(sKey, lMove)
-            Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).MoveTemplate(sKey, lMove)
+            Case "PageLayout" : pPageLayouts.MoveLayout(sKey, lMove)
+            Case "SeriesLayout" : pSeriesLayouts.MoveTemplate(sKey, lMove)
             Case "Book" : pBookLayouts.MoveBook(sKey, lMove)
             Case "Section" : pBookLayouts.MoveSection(sKey, lMove)
             Case "SectionTemplate" : pBookLayouts.MoveTemplate(sKey, lMove)
@@ -298,14 +302,16 @@ Partial Public Class TOCWindow
 
     Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopyPageLayout.Click, mnuSeriesTemplateCopy.Click, mnuBookLayoutCopy.Click, mnuSectionCopy.Click, mnuTemplateCopy.Click
         Dim sKey As String
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         sKey = TOCLayouts.CurrentKey()
         TOCLayouts.CopiedName = TOCLayouts.KeyName(sKey)
         TOCLayouts.CopiedKind = "Layout"
         Select Case TOCLayouts.CurrentType()
-            Case "PageLayout" : TOCLayouts.CopiedItem = CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Copy(sKey)
-            Case "SeriesLayout" : TOCLayouts.CopiedItem = CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Copy(sKey)
+            Case "PageLayout" : TOCLayouts.CopiedItem = pPageLayouts.Copy(sKey)
+            Case "SeriesLayout" : TOCLayouts.CopiedItem = pSeriesLayouts.Copy(sKey)
             Case "SectionTemplate" : TOCLayouts.CopiedItem = pBookLayouts.CopyTemplate(sKey)
             Case "Section"
                 TOCLayouts.CopiedItem = pBookLayouts.CopySection(sKey)
@@ -324,6 +330,8 @@ Partial Public Class TOCWindow
         Dim sKey As String
         Dim pObjCopy As IObjectCopy
         Dim pCopy As Object
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         If Not CanPaste() Then Exit Sub
@@ -332,9 +340,9 @@ Partial Public Class TOCWindow
         pCopy = pObjCopy.Copy(TOCLayouts.CopiedItem)
         Select Case TOCLayouts.CurrentType()
             Case TOCLayouts.c_PageLayoutsKey, "PageLayout"
-                CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Add(pCopy, TOCLayouts.CopiedName)
+                pPageLayouts.Add(pCopy, TOCLayouts.CopiedName)
             Case TOCLayouts.c_SeriesLayoutsKey, "SeriesLayout"
-                CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Add(pCopy, TOCLayouts.CopiedName)
+                pSeriesLayouts.Add(pCopy, TOCLayouts.CopiedName)
             Case "SectionTemplate"
                 pBookLayouts.AddTemplate(pBookLayouts.ParentSectionKey(sKey), pCopy, TOCLayouts.CopiedName)
             Case "Section"
@@ -355,13 +363,15 @@ Partial Public Class TOCWindow
 
     Private Sub mnuRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRemovePageLayout.Click, mnuSeriesTemplateRemove.Click, mnuRemoveBookLayout.Click, mnuRemoveSection.Click, mnuRemoveTemplate.Click
         Dim sKey As String
+        Dim pPageLayouts As New FENDEVEXPageLayoutManager
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
         Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         If Not CanRemove() Then Exit Sub
         sKey = TOCLayouts.CurrentKey()
         Select Case TOCLayouts.CurrentType()
-            Case "PageLayout" : CType(New FENDEVEXPageLayoutManager, FENDEVEXPageLayoutManager).Remove(sKey)
-            Case "SeriesLayout" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).Remove(sKey)
+            Case "PageLayout" : pPageLayouts.Remove(sKey)
+            Case "SeriesLayout" : pSeriesLayouts.Remove(sKey)
             Case "Book" : pBookLayouts.RemoveBook(sKey)
             Case "Section" : pBookLayouts.RemoveSection(sKey)
             Case "SectionTemplate" : pBookLayouts.RemoveTemplate(sKey)
@@ -376,13 +386,15 @@ Partial Public Class TOCWindow
         Dim sKey As String
         Dim sLayoutKey As String
         Dim lPage As Integer
+        Dim pSeriesLayouts As New FENDEVEXSeriesLayoutManager
+        Dim pBookLayouts As New FENDEVEXBookLayoutManager
 
         sKey = TOCLayouts.CurrentKey()
         sLayoutKey = Strings.Left(sKey, InStrRev(sKey, "Page") - 1)
         lPage = CInt(Mid(sKey, InStrRev(sKey, "Page") + 4))
         Select Case TOCLayouts.CurrentType()
-            Case "SeriesLayoutPage" : CType(New FENDEVEXSeriesLayoutManager, FENDEVEXSeriesLayoutManager).SetTemplateDefaultPage(sLayoutKey, lPage)
-            Case "TemplatePage" : CType(New FENDEVEXBookLayoutManager, FENDEVEXBookLayoutManager).SetTemplateDefaultPage(sLayoutKey, lPage)
+            Case "SeriesLayoutPage" : pSeriesLayouts.SetTemplateDefaultPage(sLayoutKey, lPage)
+            Case "TemplatePage" : pBookLayouts.SetTemplateDefaultPage(sLayoutKey, lPage)
         End Select
         TOCLayouts.RefreshTree()
     End Sub
