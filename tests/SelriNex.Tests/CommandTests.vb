@@ -1,0 +1,174 @@
+Imports ESRI.ArcGIS.Framework
+Imports FENDEVEXExceptionHandler
+Imports FENDEVEXMapSeries
+Imports FENDEVEXLocator
+Imports FENDEVEXKey
+Imports FENDEVEXGeoText
+Imports FENDEVEXSeriesText
+Imports FENDEVEXAnchor
+Imports ElveVex
+
+''' <summary>
+''' The commands of part 007 (VelteTro) as the host's menus run them, in a host started on the TOC tests' document
+''' (page, series and book layouts). The message boxes and dialogs they open are answered from the box's own message
+''' loop; errors go to HandledExceptionManager.Answer.
+''' </summary>
+Public Class CommandTests
+
+    ''' <summary>
+    ''' While alive, answers each modal form once from the message loop's idle time: a message box has its caption
+    ''' recorded and the button named by Button (else its first) clicked; any other form goes to OnForm, which closes
+    ''' it. Error dialogs are recorded in Errors.
+    ''' </summary>
+    Friend Class Answers
+        Implements IDisposable
+        Public ReadOnly Captions As New List(Of String)
+        Public ReadOnly Errors As New List(Of String)
+        Public Button As String = "Yes"
+        Public OnForm As Action(Of Form)
+        Private ReadOnly m_seen As New HashSet(Of Form)
+        Private ReadOnly m_idle As EventHandler = AddressOf Answer
+
+        Public Sub New()
+            AddHandler Application.Idle, m_idle
+            HandledExceptionManager.Answer = Function(text)
+                                                 Errors.Add(text)
+                                                 Return DialogResult.OK
+                                             End Function
+        End Sub
+
+        Private Sub Answer(sender As Object, e As EventArgs)
+            For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso m_seen.Add(x)).ToList()
+                If f.GetType().Name = "MessageBoxForm" Then
+                    Captions.Add(f.Text)
+                    Dim buttons = f.Controls.OfType(Of Button)()
+                    Dim answer = If(buttons.FirstOrDefault(Function(b) b.Text = Button), buttons.First())
+                    answer.PerformClick()
+                Else
+                    OnForm(f)
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            RemoveHandler Application.Idle, m_idle
+            HandledExceptionManager.Answer = Nothing
+        End Sub
+    End Class
+
+    ''' <summary>Opens the product menu holding the ProgID's item (its items take their commands' state) and clicks the item, as the user picks it.</summary>
+    Friend Shared Sub Click(app As MxApplication, progId As String)
+        Dim menu = app.MainForm.ProductMenus.Single(Function(m) m.DropDownItems.ContainsKey(progId))
+        app.MainForm.RefreshMenu(menu)
+        Dim item = menu.DropDownItems(progId)
+        Assert.True(item.Enabled, progId)
+        item.PerformClick()
+    End Sub
+
+    ''' <summary>Makes the layout of the key the document's page layout (through the TOC's manager, as the TOC does).</summary>
+    Friend Shared Sub Activate(f As TocTests.Fixture, key As String)
+        f.Toc.SetCurrent(key)
+        f.Toc.Activate()
+    End Sub
+
+    Friend Shared Function Elements(app As MxApplication) As IList(Of IElement)
+        Return CType(app.MxDocument.PageLayout, ViewBase).Elements
+    End Function
+
+    ''' <summary>Selects just these elements of the page layout.</summary>
+    Friend Shared Sub SelectOnly(app As MxApplication, ParamArray elements As IElement())
+        Dim selection = CType(app.MxDocument.PageLayout, IGraphicsContainerSelect)
+        selection.UnselectAllElements()
+        For Each e In elements
+            selection.SelectElement(e)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EveryVelteTroMenuItemRunsItsCommandAndIsEnabled()
+        Dim app = MxApplication.Start()
+        Try
+            Dim items = app.MainForm.ProductMenus.SelectMany(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem)()).Where(Function(i) i.Name.StartsWith("VelteTro.")).ToList()
+            Assert.Equal(43, items.Count)
+            For Each item In items
+                Dim command = app.CommandBars.Item(item.Name).Command
+                Assert.Equal("VelteTro", command.GetType().Namespace)
+                ' Section Properties waits for a section to be the TOC's current node.
+                Assert.Equal(item.Name <> "VelteTro.EditSectionProperties", item.Enabled)
+                Assert.Equal(CType(command, ESRI.ArcGIS.SystemUI.ICommand).Caption, item.Text)
+            Next
+        Finally
+            app.Shutdown()
+        End Try
+    End Sub
+
+    ''' <summary>Edit: the frame converters and removers on a book template's data frame, each conversion clearing the kinds it conflicts with.</summary>
+    <Fact>
+    Public Sub ConvertAndRemoveCommandsOnADataFrame()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Activate(f, "BookLayout1Section1Template2")
+            Dim frame = Elements(f.App).OfType(Of IMapFrame)().Single()
+            SelectOnly(f.App, frame)
+            Dim series As New FENDEVEXMapSeriesManager(), locator As New FENDEVEXSeriesLocatorManager(), key As New FENDEVEXSeriesKeyManager(), themes As New FENDEVEXThematicSeriesManager()
+            Dim kinds = Function() String.Join(",", {If(series.IsMapSeriesFrame(frame), "series", Nothing), If(locator.IsSeriesLocatorFrame(frame), "locator", Nothing),
+                                                     If(key.IsSeriesKeyFrame(frame), "key", Nothing), If(themes.IsThematicSeriesFrame(frame), "themes", Nothing)}.Where(Function(k) k IsNot Nothing))
+            Dim steps = {("CnvToSeriesMap", "series"), ("CnvToLocatorMap", "locator"), ("DelLocatorMapProps", ""), ("CnvToKeyMap", "key"), ("CnvToSeriesMap", "series"),
+                         ("CnvToThematicMap", "series,themes"), ("DelSeriesMapProps", "themes"), ("DelThematicMapProps", ""), ("CnvToKeyMap", "key"), ("DelKeyMapProps", "")}
+            For Each s In steps
+                f.App.CurrentTool = Nothing
+                Click(f.App, "VelteTro." & s.Item1)
+                Assert.Equal(s.Item2, kinds())
+                Assert.Equal(CommandBars.SelectElementsTool, f.App.CurrentTool.Name)
+            Next
+            Assert.Equal({"Convert Data Frame?", "Convert Data Frame?", "Remove Locator Properties?", "Convert Data Frame?", "Convert Data Frame?", "Convert Data Frame?",
+                          "Remove Series Properties?", "Remove Series Properties?", "Convert Data Frame?", "Remove Key Map Properties?"}, d.Captions)
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>Edit: the text converters and removers on a layout's text, and the anchor, which any element may carry beside its kind.</summary>
+    <Fact>
+    Public Sub ConvertAndRemoveCommandsOnATextElement()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim text = Elements(f.App).OfType(Of ITextElement)().Single()
+            SelectOnly(f.App, text)
+            Dim seriesText As New FENDEVEXSeriesTextManager(), geoText As New FENDEVEXGeoTextManager(), anchor As New FENDEVEXAnchorManager()
+            Dim kinds = Function() String.Join(",", {If(seriesText.IsSeriesTextElement(text), "series text", Nothing), If(geoText.IsGeoTextElement(text), "geo-text", Nothing),
+                                                     If(anchor.IsAnchorElement(text), "anchor", Nothing)}.Where(Function(k) k IsNot Nothing))
+            Dim steps = {("CnvToSeriesText", "series text"), ("CnvToGeoText", "geo-text"), ("CnvToSeriesText", "series text"), ("DelSeriesTextProps", ""),
+                         ("CnvToGeoText", "geo-text"), ("CnvToAnchoredElement", "geo-text,anchor"), ("DelGeoTextProps", "anchor"), ("DelAnchorProps", "")}
+            For Each s In steps
+                Click(f.App, "VelteTro." & s.Item1)
+                Assert.Equal(s.Item2, kinds())
+            Next
+            Assert.Equal({"Convert Text Element?", "Convert Text Element?", "Convert Text Element?", "Remove Series Text Properties?", "Convert Text Element?",
+                          "Anchor Element?", "Remove Geo-Text Properties?", "Remove Anchor Properties?"}, d.Captions)
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>Edit: Section Properties opens the dialog on a copy of the TOC's current section; OK writes it back through the book store and refreshes the TOC.</summary>
+    <Fact>
+    Public Sub SectionPropertiesEditsTheSectionOfTheTocsCurrentNode()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim title As String = Nothing
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmSectionProperties)
+                           title = dialog.Text
+                           dialog.optPageNumberingStart.Checked = True
+                           dialog.txtPageNumber.Text = "5"
+                           Assert.Equal(True, f.Books.SectionProperties("BookLayout1Section1").GetProperty("ContinuePageNumbers"))
+                           dialog.cmdOK.PerformClick()
+                       End Sub
+            f.Tree.SelectedNode = f.Node("BookLayout1Section1")
+            Click(f.App, "VelteTro.EditSectionProperties")
+            Assert.Equal("Section Properties - Sheets", title)
+            Dim props = f.Books.SectionProperties("BookLayout1Section1")
+            Assert.Equal({False, 5}, {props.GetProperty("ContinuePageNumbers"), props.GetProperty("NewPageNumber")})
+            Assert.Equal("Page 1 (5)", f.Node("BookLayout1Section1Template1Page1").Text)
+            Assert.True(f.App.MxDocument.Dirty)
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+End Class
