@@ -118,8 +118,14 @@ Namespace ESRI.ArcGIS.ArcMapUI
             End Set
         End Property
 
+        ''' <summary>The document's maps; a map whose data frame was put on the page layout since is one of them too.</summary>
         Public ReadOnly Property Maps As IMaps Implements IMxDocument.Maps
             Get
+                If m_pageLayout IsNot Nothing Then
+                    For Each frame In CType(m_pageLayout, ViewBase).Elements.OfType(Of IMapFrame)()
+                        If frame.Map IsNot Nothing Then m_maps.Add(frame.Map)
+                    Next
+                End If
                 Return m_maps
             End Get
         End Property
