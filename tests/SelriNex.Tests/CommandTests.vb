@@ -171,4 +171,96 @@ Public Class CommandTests
         End Using
     End Sub
 
+    Private Shared ReadOnly FrameCommands As String() = {"CnvToSeriesMap", "CnvToThematicMap", "CnvToLocatorMap", "CnvToKeyMap", "DelSeriesMapProps", "DelThematicMapProps", "DelLocatorMapProps", "DelKeyMapProps"}
+    Private Shared ReadOnly TextCommands As String() = {"CnvToSeriesText", "CnvToGeoText", "DelSeriesTextProps", "DelGeoTextProps"}
+    Private Shared ReadOnly GroupCommands As String() = {"DelDetailFrameProps", "DelDynamicLegendProps", "DelPageIndexProps", "DelSeriesIndexProps"}
+    Private Shared ReadOnly AnyElementCommands As String() = {"CnvToAnchoredElement", "DelAnchorProps"}
+    Private Shared ReadOnly InsertCommands As String() = {"NewSeriesMap", "NewThematicMap", "NewLocatorMap", "NewKeyMap", "NewDetailFrame", "NewSeriesText", "NewGeoText", "NewDynamicLegend", "NewPageIndex", "NewSeriesIndex"}
+
+    ''' <summary>Clicks the commands; the captions of the boxes they showed.</summary>
+    Private Shared Function Refusals(app As MxApplication, d As Answers, ParamArray commands As String()()) As String()
+        d.Captions.Clear()
+        For Each c In commands.SelectMany(Function(x) x)
+            Click(app, "VelteTro." & c)
+        Next
+        Return d.Captions.ToArray()
+    End Function
+
+    ''' <summary>True when the page holds the elements given and none of them carries properties.</summary>
+    Private Shared Function Untouched(app As MxApplication, before As IList(Of IElement)) As Boolean
+        Return Elements(app).SequenceEqual(before) AndAlso before.All(Function(e) CType(e, IElementProperties).CustomProperty Is Nothing)
+    End Function
+
+    ''' <summary>
+    ''' The element commands stop with a message and change nothing outside layout view, without exactly one element
+    ''' selected, with an element of another kind, with nothing to remove, or when the prompt is answered No.
+    ''' </summary>
+    <Fact>
+    Public Sub ElementCommandsRefuseWithoutTheirElementAndChangeNothing()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Activate(f, "BookLayout1Section1Template2")
+            Dim group As New GroupElement()
+            CType(f.App.MxDocument.PageLayout, IGraphicsContainer).AddElement(group, 0)
+            Dim shown = Elements(f.App).ToList()
+            Dim frame = shown.OfType(Of IMapFrame)().Single(), text = shown.OfType(Of ITextElement)().Single()
+            Dim selecting = {FrameCommands, TextCommands, GroupCommands, AnyElementCommands}
+
+            f.App.MxDocument.ActiveView = CType(frame.Map, IActiveView)
+            Assert.Equal(Enumerable.Repeat("Layout View Only", 28), Refusals(f.App, d, FrameCommands, TextCommands, GroupCommands, AnyElementCommands, InsertCommands))
+            f.App.MxDocument.ActiveView = CType(f.App.MxDocument.PageLayout, IActiveView)
+
+            SelectOnly(f.App)
+            Assert.Equal(Enumerable.Repeat("SELECT AN ELEMENT", 18), Refusals(f.App, d, selecting).Select(Function(c) c.ToUpper()))
+            SelectOnly(f.App, frame, text)
+            Assert.Equal(Enumerable.Repeat("SELECT AN ELEMENT", 18), Refusals(f.App, d, selecting).Select(Function(c) c.ToUpper()))
+
+            SelectOnly(f.App, text)
+            Assert.Equal({"Select an Data Frame", "Select a Detail Frame Element", "Select a Dynamic Legend Element", "Select a Page Index Element", "Select a Series Index Element"},
+                         Refusals(f.App, d, FrameCommands, GroupCommands).Distinct())
+            Assert.Equal(3, Refusals(f.App, d, {"DelGeoTextProps", "DelSeriesTextProps", "DelAnchorProps"}).Count(Function(c) c = "Nothing To Remove"))
+            SelectOnly(f.App, frame)
+            Assert.Equal({"Select an Text Element", "Select an Text Element", "Select a Text Element", "Select a Text Element"}, Refusals(f.App, d, TextCommands))
+            Assert.Equal(4, Refusals(f.App, d, FrameCommands.Skip(4).ToArray()).Count(Function(c) c = "Nothing To Remove"))
+            SelectOnly(f.App, group)
+            Assert.Equal(4, Refusals(f.App, d, GroupCommands).Count(Function(c) c = "Nothing To Remove"))
+
+            d.Button = "No"
+            SelectOnly(f.App, frame)
+            Assert.Equal({"Convert Data Frame?", "Anchor Element?"}, Refusals(f.App, d, {"CnvToSeriesMap", "CnvToAnchoredElement"}))
+            Assert.True(Untouched(f.App, shown))
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The commands tied to a layout kind refuse on the others: map series and locator frames need a series or book
+    ''' layout, key frames and series indexes a book template; Activate Layout needs a layout, Section Properties a section.
+    ''' </summary>
+    <Fact>
+    Public Sub CommandsTiedToALayoutKindRefuseOnTheOthers()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim shown = Elements(f.App).ToList()
+            SelectOnly(f.App, shown.OfType(Of IMapFrame)().Single())
+            Assert.Equal({"Page Layout is Active", "Page Layout is Active", "Page Layout is Active", "Page Layout is Active",
+                          "Must Be In Book Layouts", "Must Be In Book Layouts", "Must Be In Book Layouts"},
+                         Refusals(f.App, d, {"CnvToSeriesMap", "CnvToLocatorMap", "NewSeriesMap", "NewLocatorMap", "CnvToKeyMap", "NewKeyMap", "NewSeriesIndex"}))
+            Assert.True(Untouched(f.App, shown))
+
+            Activate(f, "SeriesLayout1")
+            shown = Elements(f.App).ToList()
+            SelectOnly(f.App, shown.OfType(Of IMapFrame)().Single())
+            Assert.Equal(Enumerable.Repeat("Must Be In Book Layouts", 3), Refusals(f.App, d, {"CnvToKeyMap", "NewKeyMap", "NewSeriesIndex"}))
+            Assert.True(Untouched(f.App, shown))
+
+            f.Tree.SelectedNode = f.Node("BookLayout1")
+            Assert.Equal({"Selected Item Is Not A Layout!"}, Refusals(f.App, d, {"ActivateLayout"}))
+            Assert.Same(f.Series.Template("SeriesLayout1"), f.App.MxDocument.PageLayout)
+            ' Disabled on the menu, Section Properties run all the same refuses too.
+            d.Captions.Clear()
+            f.App.CommandBars.Item("VelteTro.EditSectionProperties").Execute()
+            Assert.Equal({"Must Select Section In Book Layouts"}, d.Captions)
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
 End Class
