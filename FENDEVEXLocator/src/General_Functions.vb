@@ -87,9 +87,7 @@ Module General_Functions
         If Len(sName) = 0 Then Exit Function
         pMxDoc = CreateObject("esriFramework.AppRef").Document
         pGraphicsContainer = pMxDoc.PageLayout
-        pGraphicsContainer.Reset()
-        pElement = pGraphicsContainer.Next
-        Do Until pElement Is Nothing
+        For Each pElement In LayoutElements(pGraphicsContainer)
             If TypeOf pElement Is IMapFrame And CType(pElement, IElementProperties).Name = sName Then Return pElement
             If TypeOf pElement Is IGroupElement Then
                 pGroupElement = pElement
@@ -97,8 +95,33 @@ Module General_Functions
                     If TypeOf pGroupElement.Element(i) Is IMapFrame And CType(pGroupElement.Element(i), IElementProperties).Name = sName Then Return pGroupElement.Element(i)
                 Next
             End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The container's elements, its one cursor (Reset/Next) left where it was: the page renderer asks
+    ''' CanDrawMap while it walks the layout with that cursor.
+    ''' </summary>
+    Private Function LayoutElements(ByVal pGraphicsContainer As IGraphicsContainer) As List(Of IElement)
+        Dim pElements As New List(Of IElement)
+        Dim pElement As IElement
+        Dim lRemaining As Integer
+        Dim i As Integer
+
+        Do Until pGraphicsContainer.Next Is Nothing
+            lRemaining = lRemaining + 1
+        Loop
+        pGraphicsContainer.Reset()
+        pElement = pGraphicsContainer.Next
+        Do Until pElement Is Nothing
+            pElements.Add(pElement)
             pElement = pGraphicsContainer.Next
         Loop
+        pGraphicsContainer.Reset()
+        For i = 1 To pElements.Count - lRemaining
+            pGraphicsContainer.Next()
+        Next
+        LayoutElements = pElements
     End Function
 
 End Module

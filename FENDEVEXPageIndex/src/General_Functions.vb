@@ -108,9 +108,7 @@ Module General_Functions
         FindMapFrame = Nothing
         If Len(sName) = 0 Or PageLayout Is Nothing Then Exit Function
         pGraphicsContainer = PageLayout
-        pGraphicsContainer.Reset()
-        pElement = pGraphicsContainer.Next
-        Do Until pElement Is Nothing
+        For Each pElement In LayoutElements(pGraphicsContainer)
             If IsMapFrameNamed(pElement, sName) Then Return pElement
             If TypeOf pElement Is IEnumElement Then
                 pEnumElement = pElement
@@ -126,8 +124,33 @@ Module General_Functions
                     If IsMapFrameNamed(pGroupElement.Element(i), sName) Then Return pGroupElement.Element(i)
                 Next
             End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The container's elements, its one cursor (Reset/Next) left where it was: the page renderer asks
+    ''' CanDrawIndex while it walks the layout with that cursor.
+    ''' </summary>
+    Private Function LayoutElements(ByVal pGraphicsContainer As IGraphicsContainer) As List(Of IElement)
+        Dim pElements As New List(Of IElement)
+        Dim pElement As IElement
+        Dim lRemaining As Integer
+        Dim i As Integer
+
+        Do Until pGraphicsContainer.Next Is Nothing
+            lRemaining = lRemaining + 1
+        Loop
+        pGraphicsContainer.Reset()
+        pElement = pGraphicsContainer.Next
+        Do Until pElement Is Nothing
+            pElements.Add(pElement)
             pElement = pGraphicsContainer.Next
         Loop
+        pGraphicsContainer.Reset()
+        For i = 1 To pElements.Count - lRemaining
+            pGraphicsContainer.Next()
+        Next
+        LayoutElements = pElements
     End Function
 
     Private Function IsMapFrameNamed(ByVal pElement As IElement, ByVal sName As String) As Boolean
