@@ -147,7 +147,7 @@ Module General_Functions
             ' vbObjectError + 7008 is raised.
             If Not (pTransformation Is Nothing) And Not (iOutlineBox Is Nothing) Then
                 ' Set up and draw the symbol.
-                symbol.SetupDC(CType(DeviceContext, Integer), pTransformation)
+                symbol.SetupDC(DeviceContext, pTransformation)
                 ' SetupDC must come before Draw, and ResetDC must follow it so the symbol no
                 ' longer holds the device context.
                 symbol.Draw(iOutlineBox)

@@ -59,7 +59,7 @@ Namespace ESRI.ArcGIS.Display
     End Interface
 
     Public Interface ISymbol
-        Sub SetupDC(hDC As Integer, Transformation As ITransformation)
+        Sub SetupDC(hDC As IntPtr, Transformation As ITransformation)
         Sub Draw(Geometry As IGeometry)
         Sub ResetDC()
     End Interface

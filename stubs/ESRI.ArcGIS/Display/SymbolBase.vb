@@ -8,25 +8,25 @@ Namespace ESRI.ArcGIS.Display
     Public MustInherit Class SymbolBase
         Implements ISymbol, IClone
 
-        <NonSerialized> Private m_hDC As Integer
+        <NonSerialized> Private m_hDC As IntPtr
         <NonSerialized> Private m_transformation As ITransformation
 
         ''' <summary>Draws the geometry on a Graphics through the transformation.</summary>
         Public MustOverride Sub DrawOn(g As Graphics, geometry As IGeometry, t As DisplayTransformation)
 
-        Public Sub SetupDC(hDC As Integer, Transformation As ITransformation) Implements ISymbol.SetupDC
+        Public Sub SetupDC(hDC As IntPtr, Transformation As ITransformation) Implements ISymbol.SetupDC
             m_hDC = hDC : m_transformation = Transformation
         End Sub
 
         Public Sub Draw(Geometry As IGeometry) Implements ISymbol.Draw
-            If m_hDC = 0 OrElse Geometry Is Nothing Then Return
-            Using g = Graphics.FromHdc(New IntPtr(m_hDC))
+            If m_hDC = IntPtr.Zero OrElse Geometry Is Nothing Then Return
+            Using g = Graphics.FromHdc(m_hDC)
                 DrawOn(g, Geometry, TryCast(m_transformation, DisplayTransformation))
             End Using
         End Sub
 
         Public Sub ResetDC() Implements ISymbol.ResetDC
-            m_hDC = 0 : m_transformation = Nothing
+            m_hDC = IntPtr.Zero : m_transformation = Nothing
         End Sub
 
         ''' <summary>The outline of a geometry in device pixels (polygons, rings and envelopes closed).</summary>
