@@ -1,0 +1,289 @@
+Imports System.IO
+Imports System.Reflection
+Imports NetTopologySuite.IO.Esri.Dbf
+Imports NetTopologySuite.IO.Esri.Dbf.Fields
+Imports ESRI.ArcGIS.Display
+Imports ESRI.ArcGIS.Framework
+Imports FENDEVEXExceptionHandler
+Imports EvnoLor
+Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
+
+''' <summary>
+''' The series index engine: a group element on the layout listing the rows of a dBASE table (Listing, Page, Row,
+''' Column) page by page, driven through its manager the way the page renderer drives it, and its property page.
+''' </summary>
+Public Class SeriesIndexTests
+
+    ''' <summary>A listing row of the table: its name and where it is found.</summary>
+    Friend Structure Listing
+        Public Name As String, Page As Integer, Row As Integer, Col As Integer
+        Public Sub New(name As String, page As Integer, row As Integer, col As Integer)
+            Me.Name = name : Me.Page = page : Me.Row = row : Me.Col = col
+        End Sub
+    End Structure
+
+    Friend Class Fixture
+        Implements IDisposable
+        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly App As MxApplication
+        Public ReadOnly Messages As List(Of String)
+        Public Element As IGroupElement
+
+        ''' <summary>A started host; the index table "index.dbf" of the listings is written into the folder.</summary>
+        Public Sub New(listings As IEnumerable(Of Listing))
+            Directory.CreateDirectory(Folder)
+            WriteTable(Folder, "index", listings)
+            Messages = Answering()
+            App = MxApplication.Start()
+        End Sub
+
+        Public Function NewIndexElement(width As Double, height As Double) As IGroupElement
+            Element = SeriesIndexTests.NewIndexElement(App, width, height)
+            Return Element
+        End Function
+
+        ''' <summary>The index over "index.dbf" with the columns Listing (a break column) and Page
+        ''' ("$$PAGE_NUMBER $$ROW-$$COLUMN") in text of the size given.</summary>
+        Public Function SetUpIndex(Optional fontSize As Double = 10, Optional configure As Action(Of IPropertySet) = Nothing) As IPropertySet
+            Return SeriesIndexTests.SetUpIndex(Element, HostPath(Path.Combine(Folder, "index.dbf")), {Column("Listing", "[Listing]", True, fontSize), Column("Page", "$$PAGE_NUMBER $$ROW-$$COLUMN", False, fontSize)}, configure)
+        End Function
+
+        ''' <summary>The manager set to the element, as the page renderer sets it before asking for pages.</summary>
+        Public Function Manager() As EvnoLorManager
+            Dim m As New EvnoLorManager()
+            m.SetIndexElement(Element)
+            Return m
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Answered()
+            App.Shutdown()
+            Directory.Delete(Folder, True)
+        End Sub
+    End Class
+
+    ''' <summary>Error messages are collected instead of shown.</summary>
+    Friend Shared Function Answering() As List(Of String)
+        Dim messages As New List(Of String)
+        HandledExceptionManager.Answer = Function(text)
+                                             messages.Add(text)
+                                             Return DialogResult.OK
+                                         End Function
+        Return messages
+    End Function
+
+    Friend Shared Sub Answered()
+        HandledExceptionManager.Answer = Nothing
+        ComPropertySheet.Answer = Nothing
+        ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
+        ESRI.ArcGIS.DisplayUI.SymbolSelector.Answer = Nothing
+    End Sub
+
+    ''' <summary>Writes NAME.dbf with the fields Listing, Page, Row and Column into the folder.</summary>
+    Friend Shared Function WriteTable(folder As String, name As String, listings As IEnumerable(Of Listing)) As String
+        Dim file = Path.Combine(folder, name & ".dbf")
+        Dim fields As New List(Of DbfField) From {New DbfCharacterField("Listing", 40), New DbfNumericInt32Field("Page"), New DbfNumericInt32Field("Row"), New DbfNumericInt32Field("Column")}
+        Using writer As New DbfWriter(file, fields, Text.Encoding.UTF8)
+            For Each l In listings
+                writer.Write(New Dictionary(Of String, Object) From {{"Listing", l.Name}, {"Page", l.Page}, {"Row", l.Row}, {"Column", l.Col}})
+            Next
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>A file's path in the form the host's catalog gives it (see GxDialog).</summary>
+    Friend Shared Function HostPath(file As String) As String
+        Return "\\" & file.TrimStart("/"c).Replace("/"c, "\"c)
+    End Function
+
+    ''' <summary>An index element as the New Series Index command makes it (a group around a frame rectangle named
+    ''' MLCFRAMEENVELOPE, in draft), of the size given in inches, top left at (1, 10), on the active layout.</summary>
+    Friend Shared Function NewIndexElement(app As MxApplication, width As Double, height As Double) As IGroupElement
+        Dim rectangle As IElement = New RectangleElement()
+        Dim env As IEnvelope = New ESRI.ArcGIS.Geometry.Envelope()
+        env.PutCoords(1, 10 - height, 1 + width, 10)
+        rectangle.Geometry = env
+        CType(rectangle, IElementProperties).Name = "MLCFRAMEENVELOPE"
+        Dim group As IGroupElement = New GroupElement()
+        group.AddElement(rectangle)
+        CType(group, IElementProperties).Name = "Series Index 1"
+        CType(group, IFrameElement).DraftMode = True
+        CType(app.MxDocument.PageLayout, IGraphicsContainer).AddElement(CType(group, IElement), 0)
+        Return group
+    End Function
+
+    ''' <summary>The default series index properties over the table with the columns given (by their titles), stored on
+    ''' the element through the manager.</summary>
+    Friend Shared Function SetUpIndex(element As IGroupElement, table As String, columns As IPropertySet(), Optional configure As Action(Of IPropertySet) = Nothing) As IPropertySet
+        Dim manager As New EvnoLorManager()
+        Dim props = manager.MakeSeriesIndexProperties()
+        props.SetProperty("IndexDatabaseFile", table)
+        For Each c In columns
+            Dim name = CStr(c.GetProperty("Title"))
+            CType(props.GetProperty("ColumnsProperties"), IPropertySet).SetProperty(name, c)
+            CType(props.GetProperty("ColumnNames"), IPropertySet).SetProperty(name, name)
+            CType(props.GetProperty("ColumnDisplayOrder"), IPropertySet).SetProperty(name, name)
+            CType(props.GetProperty("ColumnSortOrder"), IPropertySet).SetProperty(name, True)
+        Next
+        configure?.Invoke(props)
+        manager.AddSeriesIndexProperties(element, props)
+        Return props
+    End Function
+
+    ''' <summary>A column's settings as the property page makes them by default, in text of the size given.</summary>
+    Friend Shared Function Column(title As String, expression As String, break As Boolean, Optional fontSize As Double = 10, Optional fromDatabase As Boolean = True) As IPropertySet
+        Dim props As IPropertySet = New PropertySet()
+        Dim values As New Dictionary(Of String, Object) From {
+            {"FromDatabase", fromDatabase}, {"Expression", expression}, {"ColumnFontSymbol", Font(fontSize, False)},
+            {"ColorBackground", True}, {"BackgroundSymbol", Fill(255)}, {"AlternateBackground", False}, {"AlternateBackgroundSymbol", Fill(225)},
+            {"ColumnWidth", 2.0}, {"MarginTop", 0.05}, {"MarginBottom", 0.05}, {"MarginLeft", 0.05}, {"MarginRight", 0.05},
+            {"Alignment", "Left"}, {"BreakColumn", break}, {"BreakHeading", break}, {"ShowMissingLetters", False},
+            {"BreakSpacing", 0.1}, {"BreakFontSymbol", Font(fontSize, True)}, {"Title", title}, {"ShowTitle", True},
+            {"TitleFontSymbol", Font(12, True)}, {"TitleBackgroundSymbol", Fill(225)}, {"TitleAlignment", "Left"}, {"Version", 1}}
+        For Each kv In values
+            props.SetProperty(kv.Key, kv.Value)
+        Next
+        Return props
+    End Function
+
+    Private Shared Function Font(size As Double, bold As Boolean) As ITextSymbol
+        Dim symbol As ITextSymbol = New TextSymbol()
+        symbol.Font = New stdole.StdFont() With {.Name = "Helvetica", .Size = CDec(size), .Bold = bold}
+        Return symbol
+    End Function
+
+    Private Shared Function Fill(grey As Integer) As ISymbol
+        Dim color As IColor = New RgbColor()
+        color.RGB = RGB(grey, grey, grey)
+        Dim symbol As IFillSymbol = New SimpleFillSymbol()
+        symbol.Color = color
+        Return CType(symbol, ISymbol)
+    End Function
+
+    ''' <summary>A line of text's height in inches in a font of the size given, as the host's text symbol measures it.</summary>
+    Private Shared Function LineHeight(size As Double, bold As Boolean) As Double
+        Dim w, h As Double
+        Font(size, bold).GetTextSize(0, Nothing, "Ay", w, h)
+        Return h / 72
+    End Function
+
+    ''' <summary>The element's series index properties.</summary>
+    Private Shared Function GetSeriesIndexProperties(element As IGroupElement) As IPropertySet
+        Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("SeriesIndexProperties")
+    End Function
+
+    ''' <summary>The day key as the page renderer makes it.</summary>
+    Private Shared Function DayKey() As String
+        Dim key As New CDkey() With {.Modulus = 609}
+        Return key.MakeKeyCode(Today, DateAdd(DateInterval.Day, 1, Today), "MLCLML28H83F")
+    End Function
+
+    ''' <summary>The drawn children of the index element of a name (ROWGROUP, BREAKGROUP, TITLEGROUP), top to bottom.</summary>
+    Private Shared Function Drawn(group As IGroupElement, name As String) As List(Of IGroupElement)
+        Return Enumerable.Range(0, group.ElementCount).Select(Function(i) group.Element(i)).
+            Where(Function(e) CType(e, IElementProperties).Name = name).Cast(Of IGroupElement)().
+            OrderByDescending(Function(e) CType(e, IElement).Geometry.Envelope.YMax).ToList()
+    End Function
+
+    ''' <summary>The texts of a drawn row, title or break group, cell by cell.</summary>
+    Private Shared Function Texts(row As IGroupElement) As String()
+        Return Enumerable.Range(0, row.ElementCount).Select(Function(i)
+                                                                Dim cell = CType(row.Element(i), IGroupElement)
+                                                                Dim text = Enumerable.Range(0, cell.ElementCount).Select(Function(j) cell.Element(j)).OfType(Of ITextElement)().Single()
+                                                                Return text.Text
+                                                            End Function).ToArray()
+    End Function
+
+    Private Shared Function Streets(count As Integer, Optional prefix As String = "Main") As List(Of Listing)
+        Return Enumerable.Range(1, count).Select(Function(i) New Listing(prefix & " " & i.ToString("000"), 1 + i \ 10, 1 + i Mod 4, 1 + i Mod 3)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub PagesFollowTheElementsSizeAndFontsAndAPageIsDrawnIntoTheElement()
+        Dim listings = Streets(23)
+        Using f As New Fixture(listings)
+            For Each shape In {(Height:=3.0, Size:=10.0), (Height:=5.0, Size:=10.0), (Height:=3.0, Size:=16.0)}
+                f.NewIndexElement(5, shape.Height)
+                f.SetUpIndex(shape.Size)
+                Dim manager = f.Manager()
+                ' A title row heads the column, then rows of the text's height and the margins (0.05 above and below).
+                Dim perPage = Math.Floor((shape.Height - (LineHeight(12, True) + 0.1)) / (LineHeight(shape.Size, False) + 0.1))
+                Dim pages = CInt(Math.Ceiling(listings.Count / perPage))
+                Assert.Equal(pages, CInt(manager.PageCount))
+                For k = 1 To pages
+                    Assert.Equal(" " & listings(CInt((k - 1) * perPage)).Name, manager.FirstListing(k))
+                    Assert.Equal(" " & listings(CInt(Math.Min(k * perPage, listings.Count) - 1)).Name, manager.LastListing(k))
+                Next
+            Next
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SetIndexToPageNumberDrawsThePagesListingsIntoTheElementAndAWrongKeyDrawsNothing()
+        Dim listings = Streets(23)
+        Using f As New Fixture(listings)
+            f.NewIndexElement(5, 3)
+            f.SetUpIndex()
+            Dim frame = CType(f.Element, IElement).Geometry.Envelope
+            Dim manager = f.Manager()
+            Dim yesterday As New CDkey() With {.Modulus = 609}
+            manager.SetIndexToPageNumber(2, yesterday.MakeKeyCode(DateAdd(DateInterval.Day, -1, Today), Today, "MLCLML28H83F"))
+            Assert.Contains("Error communicating", Assert.Single(f.Messages))
+            Assert.Empty(Drawn(f.Element, "ROWGROUP"))
+
+            manager.SetIndexToPageNumber(2, DayKey())
+            Dim rows = Drawn(f.Element, "ROWGROUP")
+            Assert.Equal(manager.FirstListing(2), " " & Texts(rows.First())(0))
+            Assert.Equal(manager.LastListing(2), " " & Texts(rows.Last())(0))
+            Dim first = listings.FindIndex(Function(l) " " & l.Name = manager.FirstListing(2))
+            For i = 0 To rows.Count - 1
+                Dim l = listings(first + i)
+                Assert.Equal({l.Name, l.Page & " " & l.Row & "-" & l.Col}, Texts(rows(i)))
+                Dim e = CType(rows(i), IElement).Geometry.Envelope
+                Assert.True(e.YMin >= frame.YMin - 0.000001 AndAlso e.YMax <= frame.YMax + 0.000001 AndAlso e.XMin >= frame.XMin AndAlso e.XMax <= frame.XMax)
+            Next
+            Assert.Equal({"Listing", "Page"}, Texts(Assert.Single(Drawn(f.Element, "TITLEGROUP"))))
+            Assert.False(CType(f.Element, IFrameElement).DraftMode)
+            Assert.Single(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>Columns over the map series' index features: the book's atlas (TOC tests' document) has a map series
+    ''' frame over four sheets (SHEET 1 to 4) on its template "Sheet"; here the series starts at page 5 and the frame
+    ''' has an index grid (columns A, B, C; rows 1 to 4).</summary>
+    <Fact>
+    Public Sub ColumnsFromTheMapSeriesIndexFeaturesTakeTheSeriesPageNumberAndTheGridsLabels()
+        Using toc As New TocTests.Fixture()
+            Dim messages = Answering()
+            Try
+                Dim listings = {New Listing("Ash St", 2, 1, 0), New Listing("Birch Rd", 4, 0, 2), New Listing("Cedar Ln", 1, 3, 1)}
+                Dim table = HostPath(WriteTable(toc.Folder, "index", listings))
+                Dim template = toc.Books.Template("BookLayout1Section1Template1")
+                Dim frame = CType(template, ViewBase).Elements.OfType(Of IMapFrame)().Single()
+                CType(frame, IElementProperties).Name = "Sheets Frame"
+                Dim series = CType(CType(CType(frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet)
+                CType(series.GetProperty("MapSeriesProperties"), IPropertySet).SetProperty("StartingPage", 5)
+                CType(frame, IMapGrids).AddMapGrid(New IndexGrid() With {.ColumnCount = 3, .RowCount = 4})
+
+                Dim element = NewIndexElement(toc.App, 7, 4)
+                SetUpIndex(element, table, {Column("Listing", "[Listing]", True), Column("Sheet", "[SHEET] p. $$PAGE_NUMBER $$COLUMN$$ROW", False, fromDatabase:=False), Column("Page", "$$PAGE_NUMBER", False)},
+                           Sub(p)
+                               p.SetProperty("LinkToMapSeries", True)
+                               p.SetProperty("MapSeriesSectionKey", "BookLayout1Section1")
+                               p.SetProperty("MapSeriesTemplateKey", "BookLayout1Section1Template1")
+                               p.SetProperty("MapSeriesFrameName", "Sheets Frame")
+                           End Sub)
+                Dim manager As New EvnoLorManager()
+                Assert.True(manager.CanDrawIndex(element))
+                manager.SetIndexElement(element)
+                manager.SetIndexToPageNumber(1, DayKey())
+                Assert.Equal({({"Ash St", "2 p. 6 A2", "2"}), ({"Birch Rd", "4 p. 8 C1", "4"}), ({"Cedar Ln", "1 p. 5 B4", "1"})}, Drawn(element, "ROWGROUP").Select(Function(r) Texts(r)))
+                Assert.Empty(messages)
+            Finally
+                Answered()
+            End Try
+        End Using
+    End Sub
+
+End Class
