@@ -577,7 +577,7 @@ End Sub
 
             'Does this row need a break?
             If vTmp = 0 And (PageNumber = 1) Then
-                If NeedsTopMostBreak() Then
+                If NeedsTopMostBreak(vOID) Then
                     'This should always be an ALPHANUM break
                     pElement = MakeBreakGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
                     vRowHeight = vCurrentPageHeight + GetElementHeight(pElement, pDisplay)
@@ -589,7 +589,7 @@ End Sub
                         MergeWithBreakGroup = pElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                        vRowHeight = vCurrentPageHeight + GetElementHeight(pElement, pDisplay)
+                        vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                         If vRowHeight <= vMaxColumnHeight Then
                             vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                         End If
@@ -615,7 +615,7 @@ End Sub
                             MergeWithBreakGroup = pElement
                         Else
                             pRowElement = MakeRowGroup(vBrokenRowOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                            vRowHeight = vCurrentPageHeight + GetElementHeight(pElement, pDisplay)
+                            vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                             If vRowHeight <= vMaxColumnHeight Then
                                 vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                             End If
@@ -646,7 +646,7 @@ End Sub
                         MergeWithBreakGroup = pElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                        vRowHeight = vCurrentPageHeight + GetElementHeight(pElement, pDisplay)
+                        vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                         If vRowHeight <= vMaxColumnHeight Then
                             vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                         End If
@@ -657,8 +657,7 @@ End Sub
             pElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
             vCurrentPageHeight = vCurrentPageHeight + GetElementHeight(pElement, pDisplay)
             ' The row's height is added before the test. If the row does not fit,
-            ' vCurrentPageHeight is left above the column height, and the stretch below relies on
-            ' that overshoot.
+            ' vCurrentPageHeight is left above the column height.
             If vCurrentPageHeight <= vMaxColumnHeight Then
                 'If clear repeating text is true, then clear the repeating text before adding the row
                 If m_bClearRepeatingText = True Then
@@ -687,7 +686,7 @@ End Sub
                 vBrokenRowOID = vOID
                 vBrokenPreviousRowOID = vPreviousRowOID
                 'Stretch the last background to the bottom of the column.
-                MakeBackgroundsSameHeight(GetElementHeight(MergeWithBreakGroup, pDisplay) + vMaxColumnHeight - vCurrentPageHeight + GetElementHeight(pElement, pDisplay), MergeWithBreakGroup)
+                MakeBackgroundsSameHeight(GetElementHeight(MergeWithBreakGroup, pDisplay) + vMaxColumnHeight - (pUpperLeft.Y - pTmpPoint.Y), MergeWithBreakGroup)
                 'Set up for the next column
                 vCurrentPageWidth = vCurrentPageWidth + GetElementWidth(pElement, pDisplay)
                 ' Another column is started only if one more column width plus the spacing still
@@ -713,6 +712,21 @@ End Sub
             'go to next item in the collection.
             vListingCount = vListingCount + 1
         Next
+        'The page's last row did not fit its column: it goes at the top of the next one.
+        If bJustBrokeColumn And vTmp = pColumns.Count And vCurrentPageHeight = 0 Then
+            If bRowBreak = True Then
+                pElement = MakeTitleGroup(pTmpPoint, pDisplay)
+                m_pIndexElement.AddElement(pElement)
+                pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
+            End If
+            If bColumnBreak = True And RowNeedsBreak(vBrokenRowOID, vBrokenPreviousRowOID) = True Then
+                pElement = MakeBreakGroup(vBrokenRowOID, pTmpPoint, pDisplay, bUseAlternateBackground)
+                m_pIndexElement.AddElement(pElement)
+                pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
+                bUseAlternateBackground = Not bUseAlternateBackground
+            End If
+            m_pIndexElement.AddElement(MakeRowGroup(vBrokenRowOID, pTmpPoint, pDisplay, bUseAlternateBackground))
+        End If
 
         'Now have to get all the titles and put them at the beginning of the group
         pCol = New Collection
@@ -2541,7 +2555,7 @@ End Sub
         Next
         RowNeedsBreak = bBreak
     End Function
-    Private Function NeedsTopMostBreak() As Boolean
+    Private Function NeedsTopMostBreak(ByRef vRowOID As Object) As Boolean
         Dim vTmp As Object
         Dim pCol As IPropertySet
         Dim pRowProperties As IPropertySet
@@ -2566,8 +2580,7 @@ End Sub
             If bColumnBreak = True Then
                 'get the value from the list of column headings
                 'and determine if is numeric
-                sTest = Left(pRowProperties.GetProperty(1), 1)
-                ' The check reads the entry stored under key 1 in each break column.
+                sTest = Left(pRowProperties.GetProperty(vRowOID), 1)
                 If Not (IsNumeric(sTest)) Then
                     bBreak = True
                     Exit For
@@ -2715,7 +2728,7 @@ End Sub
             End If
             'Does this row need a break?
             If vTmp = 0 And lPageNumber = 1 Then
-                If NeedsTopMostBreak() Then
+                If NeedsTopMostBreak(vOID) Then
                     'This should always be an ALPHANUM break
                     pListElement = MakeBreakGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
                     vRowHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
@@ -2726,7 +2739,7 @@ End Sub
                         pLastElement = pListElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                        vRowHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
+                        vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                         If vRowHeight <= vMaxColumnHeight Then
                             vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                         End If
@@ -2744,13 +2757,12 @@ End Sub
                         vRowHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
                         If vRowHeight <= vMaxColumnHeight Then
                             vCurrentPageHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
-                            m_pIndexElement.AddElement(pListElement)
                             pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pListElement, pDisplay)
                             bUseAlternateBackground = Not bUseAlternateBackground
                             pLastElement = pListElement
                         Else
                             pRowElement = MakeRowGroup(vBrokenRowOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                            vRowHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
+                            vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                             If vRowHeight <= vMaxColumnHeight Then
                                 vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                             End If
@@ -2780,7 +2792,7 @@ End Sub
                         pLastElement = pListElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
-                        vRowHeight = vCurrentPageHeight + GetElementHeight(pListElement, pDisplay)
+                        vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
                         If vRowHeight <= vMaxColumnHeight Then
                             vCurrentPageHeight = vCurrentPageHeight + vMaxColumnHeight
                         End If
@@ -2796,7 +2808,7 @@ End Sub
             '   move on down the index
             If vCurrentPageHeight <= vMaxColumnHeight Then
                 ' Only rows that fit are recorded. An overflowing row is recorded on the next
-                ' pass, once it has been placed.
+                ' pass (or after the last one), once it has been placed.
                 pPageRows.SetProperty(CStr(vOID), vOID)
                 pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pListElement, pDisplay)
                 bUseAlternateBackground = Not bUseAlternateBackground
@@ -2849,6 +2861,11 @@ End Sub
                 Exit For
             End If
         Next
+        'The last row did not fit its column: it goes at the top of the next column or page.
+        If bJustBrokeColumn And vTmp = pFirstColumnRows.Count Then
+            If bFirstRow Then lPageNumber = lPageNumber + 1
+            pPageRows.SetProperty(CStr(vBrokenRowOID), vBrokenRowOID)
+        End If
 
         If pPageRows.Count > 0 Then
             'Commit the last page

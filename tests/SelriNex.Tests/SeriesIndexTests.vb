@@ -167,6 +167,20 @@ Public Class SeriesIndexTests
         Return h / 72
     End Function
 
+    ''' <summary>Heights in inches of a title row (12 pt bold text), a row (10 pt) and a break row (10 pt bold and its
+    ''' spacing of 0.1), each with its margins (0.05 above and below).</summary>
+    Private Shared Function TitleHeight() As Double
+        Return LineHeight(12, True) + 0.1
+    End Function
+
+    Private Shared Function RowHeight() As Double
+        Return LineHeight(10, False) + 0.1
+    End Function
+
+    Private Shared Function BreakHeight() As Double
+        Return LineHeight(10, True) + 0.2
+    End Function
+
     ''' <summary>The element's series index properties.</summary>
     Private Shared Function GetSeriesIndexProperties(element As IGroupElement) As IPropertySet
         Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("SeriesIndexProperties")
@@ -246,6 +260,97 @@ Public Class SeriesIndexTests
             Assert.Equal({"Listing", "Page"}, Texts(Assert.Single(Drawn(f.Element, "TITLEGROUP"))))
             Assert.False(CType(f.Element, IFrameElement).DraftMode)
             Assert.Single(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>Room for a title and five rows: the sixth and last listing goes to the next page, or to the next
+    ''' column where the element is wide enough for two (2 columns of 2 inches, 0.1 apart).</summary>
+    <Fact>
+    Public Sub TheLastListingOverflowingItsColumnGoesToTheNextPageOrColumn()
+        Dim listings = Streets(6)
+        Using f As New Fixture(listings)
+            f.NewIndexElement(5, TitleHeight() + 5 * RowHeight() + RowHeight() / 2)
+            f.SetUpIndex()
+            Dim manager = f.Manager()
+            Assert.Equal(2, CInt(manager.PageCount))
+            Assert.Equal({" Main 006", " Main 006"}, {manager.FirstListing(2), manager.LastListing(2)})
+            manager.SetIndexToPageNumber(2, DayKey())
+            Assert.Equal("Main 006", Texts(Assert.Single(Drawn(f.Element, "ROWGROUP")))(0))
+
+            f.NewIndexElement(9, TitleHeight() + 5 * RowHeight() + RowHeight() / 2)
+            f.SetUpIndex()
+            manager = f.Manager()
+            Assert.Equal(1, CInt(manager.PageCount))
+            Assert.Equal(" Main 006", manager.LastListing(1))
+            manager.SetIndexToPageNumber(1, DayKey())
+            Dim rows = Drawn(f.Element, "ROWGROUP")
+            Assert.Equal(listings.Select(Function(l) l.Name), rows.Select(Function(r) Texts(r)(0)).OrderBy(Function(t) t))
+            ' The second column under its own title, 4.1 inches to the right.
+            Dim last = CType(rows.Single(Function(r) Texts(r)(0) = "Main 006"), IElement).Geometry.Envelope
+            Assert.Equal(5.1, last.XMin, 6)
+            Assert.Equal(2, Drawn(f.Element, "TITLEGROUP").Count)
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>Room for a title and five rows: the first B listing overflows the column and starts the next page;
+    ''' working out the pages puts nothing on the layout.</summary>
+    <Fact>
+    Public Sub WorkingOutThePagesAddsNoBreakToTheLayout()
+        Dim listings = Streets(5, "Alder").Concat(Streets(2, "Birch")).ToList()
+        Using f As New Fixture(listings)
+            f.NewIndexElement(5, TitleHeight() + 5 * RowHeight() + RowHeight() / 2)
+            f.SetUpIndex()
+            Dim manager = f.Manager()
+            Assert.Equal(2, CInt(manager.PageCount))
+            Assert.Equal(" Birch 001", manager.FirstListing(2))
+            Assert.Equal(1, f.Element.ElementCount)
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>Below five rows there is room for one more row but not for a break row: the first B listing then goes
+    ''' with its break to the top of the next column (two fit side by side) rather than to the foot of this one
+    ''' without it.</summary>
+    <Fact>
+    Public Sub AListingWhoseBreakDoesNotFitGoesWithItsBreakToTheNextColumn()
+        Dim listings = Streets(5, "Alder").Concat(Streets(2, "Birch")).ToList()
+        Using f As New Fixture(listings)
+            Dim height = TitleHeight() + 5 * RowHeight() + (RowHeight() + BreakHeight()) / 2
+            f.NewIndexElement(9, height)
+            f.SetUpIndex()
+            Dim manager = f.Manager()
+            Assert.Equal(1, CInt(manager.PageCount))
+            manager.SetIndexToPageNumber(1, DayKey())
+            Dim column = Function(x As Double) Drawn(f.Element, "BREAKGROUP").Concat(Drawn(f.Element, "ROWGROUP")).
+                Where(Function(e) Math.Abs(CType(e, IElement).Geometry.Envelope.XMin - x) < 0.000001).
+                OrderByDescending(Function(e) CType(e, IElement).Geometry.Envelope.YMax).Select(Function(e) Texts(e)(0)).ToArray()
+            Assert.Equal(listings.Take(5).Select(Function(l) l.Name), column(1))
+            Assert.Equal({"B", "Birch 001", "Birch 002"}, column(5.1))
+            ' The last row's background reaches down to the foot of the first column.
+            Dim last = CType(Drawn(f.Element, "ROWGROUP").Single(Function(r) Texts(r)(0) = "Alder 005"), IElement).Geometry.Envelope
+            Assert.Equal(10 - height, last.YMin, 6)
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>A starting break heads page 1 when its first listing starts with a letter: sorted descending, that is
+    ''' Birch Rd, although the table's first row is 12 Oak St. Listings starting with a digit get no break.</summary>
+    <Fact>
+    Public Sub TheStartingBreakFollowsTheFirstListingOnPageOneAndDigitsGetNoBreak()
+        Dim listings = {New Listing("12 Oak St", 1, 1, 1), New Listing("Ash St", 2, 1, 1), New Listing("Birch Rd", 3, 1, 1)}
+        Using f As New Fixture(listings)
+            f.NewIndexElement(5, 4)
+            f.SetUpIndex(configure:=Sub(p)
+                                        p.SetProperty("AddStartingBreak", True)
+                                        p.SetProperty("SortAscending", False)
+                                    End Sub)
+            Dim manager = f.Manager()
+            manager.SetIndexToPageNumber(1, DayKey())
+            Dim drawnRows = Drawn(f.Element, "BREAKGROUP").Concat(Drawn(f.Element, "ROWGROUP")).
+                OrderByDescending(Function(e) CType(e, IElement).Geometry.Envelope.YMax).Select(Function(e) Texts(e)(0))
+            Assert.Equal({"B", "Birch Rd", "A", "Ash St", "12 Oak St"}, drawnRows)
+            Assert.Empty(f.Messages)
         End Using
     End Sub
 

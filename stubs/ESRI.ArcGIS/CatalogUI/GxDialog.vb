@@ -1,5 +1,7 @@
 ' Stands in for the host's GxDialog coclass (CatalogUI IGxDialog): the catalog's open dialog as a plain file dialog
-' filtered by the object filter.
+' filtered by the object filter. The path chosen is given in the host's form, with backslashes; a rooted path
+' (/dir/file) as a network path (\\dir\file), which Mono opens as /dir/file under MONO_IOMAP=all, so that code
+' splitting paths on "\" keeps the root.
 Imports ESRI.ArcGIS.Catalog
 
 Namespace ESRI.ArcGIS.CatalogUI
@@ -73,6 +75,7 @@ Namespace ESRI.ArcGIS.CatalogUI
                 End Using
             End If
             If paths.Length = 0 Then Return False
+            paths = paths.Select(Function(p) If(p.StartsWith("/"), "\\" & p.Substring(1), p).Replace("/"c, "\"c)).ToArray()
             m_name = paths(0).Split("\"c, "/"c).Last()
             Selection = New EnumGxObject(paths.Select(Function(p) CType(New GxFile(p), IGxObject)))
             Return True
