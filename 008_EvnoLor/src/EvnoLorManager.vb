@@ -1057,8 +1057,7 @@ End Sub
     ''' <summary>
     ''' Database columns are verified against the database table. The other columns are verified
     ''' against the map series index layer table, and they fail when the index is not linked to a
-    ''' map series or no valid frame was found. bValid is reassigned for each column, so the value
-    ''' returned comes from the last column checked.
+    ''' map series or no valid frame was found. Every column must pass.
     ''' </summary>
     Private Function CheckColumnExpressions(ByRef IndexElement As IGroupElement, ByRef DatabaseTable As ITable, ByRef IndexLayerTable As ITable, ByRef ValidMapSeriesFrame As Boolean, ByRef PersistValues As Boolean) As Boolean
         'Each column expression is evaluated against either the index layer of
@@ -1106,12 +1105,12 @@ End Sub
             bFromDatabase = pColProperties.GetProperty("FromDatabase")
             If bFromDatabase = True Then
                 bRetStatus = m_pExpressionEvaluator.VerifyExpression(DatabaseTable, sColumnExpression)
-                bValid = bRetStatus
+                bValid = bValid And bRetStatus
             Else
                 If pSeriesIndexProperties.GetProperty("LinkToMapSeries") = True Then
                     If ValidMapSeriesFrame = True Then
                         bRetStatus = m_pExpressionEvaluator.VerifyExpression(IndexLayerTable, sColumnExpression)
-                        bValid = bRetStatus
+                        bValid = bValid And bRetStatus
                     Else
                         bValid = False
                     End If
@@ -2347,9 +2346,10 @@ End Sub
         ' Cells are mirrored within the group's width around pUpperLeft.X, using the same formula
         ' as in DrawPage.
         If m_bDisplayLeftToRight = False Then
+            vElementWidth = GetElementWidth(pGroupElement, pDisplay)
             For vTmp = 0 To pGroupElement.ElementCount - 1
                 pElement = pGroupElement.Element(vTmp)
-                MoveElementX(pElement, GetElementWidth(pGroupElement, pDisplay) - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
+                MoveElementX(pElement, vElementWidth - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
             Next
         End If
         pElement = pGroupElement
@@ -2412,9 +2412,10 @@ End Sub
         'Now change the backround heights accordingly
         MakeBackgroundsSameHeight(vMaxHeight, pGroupElement)
         If m_bDisplayLeftToRight = False Then
+            vElementWidth = GetElementWidth(pGroupElement, pDisplay)
             For vTmp = 0 To pGroupElement.ElementCount - 1
                 pElement = pGroupElement.Element(vTmp)
-                MoveElementX(pElement, GetElementWidth(pGroupElement, pDisplay) - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
+                MoveElementX(pElement, vElementWidth - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
             Next
         End If
         pElement = pGroupElement
@@ -2471,10 +2472,11 @@ End Sub
         MakeBackgroundsSameHeight(vMaxHeight, pGroupElement)
         'Render elements based on LeftToRight Flag
         If m_bDisplayLeftToRight = False Then
+            vElementWidth = GetElementWidth(pGroupElement, pDisplay)
             For vTmp = 0 To pGroupElement.ElementCount - 1
                 pElement = pGroupElement.Element(vTmp)
 
-                MoveElementX(pElement, GetElementWidth(pGroupElement, pDisplay) - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
+                MoveElementX(pElement, vElementWidth - GetElementWidth(pElement, pDisplay) - 2 * (pElement.Geometry.Envelope.XMin - pUpperLeft.X))
             Next
         End If
         Dim pElementProperties As IElementProperties

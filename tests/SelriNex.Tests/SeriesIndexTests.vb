@@ -354,6 +354,96 @@ Public Class SeriesIndexTests
         End Using
     End Sub
 
+    ''' <summary>Listings sort by name without regard to case, then by page with numbers as numbers; a repeated row is
+    ''' dropped, and a run of the same name is combined into one listing whose last column joins the run's values
+    ''' (all of them, on new lines or with the delimiter, or the first and the last).</summary>
+    <Fact>
+    Public Sub ListingsSortNumbersAsNumbersAndRunsAreCombined()
+        Dim listings = {New Listing("Main St", 10, 1, 1), New Listing("oak Ave", 3, 1, 1), New Listing("Main St", 2, 1, 1), New Listing("Main St", 9, 1, 1),
+                        New Listing("Birch Rd", 4, 1, 1), New Listing("Main St", 2, 1, 1), New Listing("ash Lane", 7, 1, 1)}
+        Using f As New Fixture(listings)
+            f.NewIndexElement(5, 4)
+            Dim combine = Sub(newLine As Boolean, firstAndLast As Boolean)
+                              f.SetUpIndex(configure:=Sub(p)
+                                                          p.SetProperty("CombineWithNewLine", newLine)
+                                                          p.SetProperty("CombineFirstAndLast", firstAndLast)
+                                                      End Sub)
+                              CType(CType(GetSeriesIndexProperties(f.Element).GetProperty("ColumnsProperties"), IPropertySet).GetProperty("Page"), IPropertySet).SetProperty("Expression", "$$PAGE_NUMBER")
+                              f.Manager().SetIndexToPageNumber(1, DayKey())
+                          End Sub
+            Dim rows = Function() Drawn(f.Element, "ROWGROUP").Select(Function(r) String.Join("|", Texts(r))).ToArray()
+            combine(False, False)
+            Assert.Equal({"ash Lane|7", "Birch Rd|4", "Main St|2, 9, 10", "oak Ave|3"}, rows())
+            combine(True, False)
+            Assert.Equal("Main St|2" & vbCrLf & "9" & vbCrLf & "10", rows()(2))
+            combine(False, True)
+            Assert.Equal("Main St|2, 10", rows()(2))
+            Assert.Equal({"B", "M", "O"}, Drawn(f.Element, "BREAKGROUP").Select(Function(b) Texts(b)(0).ToUpper()))
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>Right to left, the columns are drawn in the other order against the element's right edge (element from
+    ''' x = 1 to 6, two columns of 2 inches).</summary>
+    <Fact>
+    Public Sub RightToLeftMirrorsTheColumnsIntoTheRightOfTheElement()
+        Using f As New Fixture(Streets(3))
+            For Each leftToRight In {True, False}
+                f.NewIndexElement(5, 4)
+                f.SetUpIndex(configure:=Sub(p) p.SetProperty("DisplayLeftToRight", leftToRight))
+                f.Manager().SetIndexToPageNumber(1, DayKey())
+                For Each group In Drawn(f.Element, "ROWGROUP").Concat(Drawn(f.Element, "TITLEGROUP"))
+                    Dim cells = Enumerable.Range(0, group.ElementCount).Select(Function(i) CType(group.Element(i), IElement).Geometry.Envelope.XMin).ToArray()
+                    Assert.Equal(If(leftToRight, {1.0, 3.0}, {4.0, 2.0}), cells)
+                Next
+            Next
+            Assert.True(f.Messages.Count = 0, String.Join(vbLf, f.Messages))
+        End Using
+    End Sub
+
+    ''' <summary>An index whose table is missing, or whose column expression names no field of it, can't be drawn:
+    ''' asked for a page, it says so and draws nothing.</summary>
+    <Fact>
+    Public Sub AnIndexOverAMissingTableOrWithAnInvalidExpressionSaysSoAndDrawsNothing()
+        Using f As New Fixture(Streets(3))
+            For Each broken In {Sub(p As IPropertySet) p.SetProperty("IndexDatabaseFile", HostPath(Path.Combine(f.Folder, "gone.dbf"))),
+                                Sub(p As IPropertySet) CType(CType(p.GetProperty("ColumnsProperties"), IPropertySet).GetProperty("Listing"), IPropertySet).SetProperty("Expression", "[Street]")}
+                f.Messages.Clear()
+                f.NewIndexElement(5, 4)
+                f.SetUpIndex(configure:=broken)
+                Dim manager As New EvnoLorManager()
+                Assert.False(manager.CanDrawIndex(f.Element))
+                manager.SetIndexElement(f.Element)
+                manager.SetIndexToPageNumber(1, DayKey())
+                Assert.Contains("properties have not been set", Assert.Single(f.Messages))
+                Assert.Equal(1, f.Element.ElementCount)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>The default page is set with the day key on the element and kept with the document.</summary>
+    <Fact>
+    Public Sub TheDefaultPageIsSetWithTheDayKeyAndKeptWithTheDocument()
+        Using f As New Fixture(Streets(23))
+            f.NewIndexElement(5, 3)
+            f.SetUpIndex()
+            Dim manager = f.Manager()
+            Assert.Equal(1S, manager.DefaultPage)
+            Assert.ThrowsAny(Of Exception)(Sub() manager.SetDefaultPageNumber(2, "wrong"))
+            manager.SetDefaultPageNumber(2, DayKey())
+            Dim document = Path.Combine(f.Folder, "index.mxd")
+            f.App.SaveAsDocument(document)
+            f.App.NewDocument()
+            f.App.OpenDocument(document)
+            Dim element = CType(CType(f.App.MxDocument.PageLayout, ViewBase).Elements.Single(Function(e) CType(e, IElementProperties).Name = "Series Index 1"), IGroupElement)
+            manager = New EvnoLorManager()
+            manager.SetIndexElement(element)
+            Assert.Equal(2S, manager.DefaultPage)
+            Assert.Equal(3, CInt(manager.PageCount))
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
     ''' <summary>Columns over the map series' index features: the book's atlas (TOC tests' document) has a map series
     ''' frame over four sheets (SHEET 1 to 4) on its template "Sheet"; here the series starts at page 5 and the frame
     ''' has an index grid (columns A, B, C; rows 1 to 4).</summary>

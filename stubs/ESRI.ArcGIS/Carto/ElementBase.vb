@@ -1,9 +1,10 @@
-' Stands in for what the host's graphic elements share (Carto IElement, IElementProperties, IBoundsProperties, IClone).
+' Stands in for what the host's graphic elements share (Carto IElement, IElementProperties, IBoundsProperties, IClone,
+' and Geometry ITransform2D: an element moves, scales and turns with its geometry).
 Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public MustInherit Class ElementBase
-        Implements IElement, IElementProperties, IBoundsProperties, IClone
+        Implements IElement, IElementProperties, IBoundsProperties, IClone, ITransform2D
 
         Protected m_geometry As IGeometry
         Private m_locked As Boolean
@@ -107,6 +108,26 @@ Namespace ESRI.ArcGIS.Carto
                 Return False
             End Get
         End Property
+
+        ''' <summary>Transforms a copy of the geometry and sets it (a group transforms its members).</summary>
+        Protected Overridable Sub Transform(change As Action(Of ITransform2D))
+            If Geometry Is Nothing Then Return
+            Dim g = CType(CType(Geometry, IClone).Clone(), IGeometry)
+            change(CType(g, ITransform2D))
+            Geometry = g
+        End Sub
+
+        Public Sub Move(dx As Double, dy As Double) Implements ITransform2D.Move
+            Transform(Sub(t) t.Move(dx, dy))
+        End Sub
+
+        Public Sub Scale(Origin As IPoint, sx As Double, sy As Double) Implements ITransform2D.Scale
+            Transform(Sub(t) t.Scale(Origin, sx, sy))
+        End Sub
+
+        Public Sub Rotate(Origin As IPoint, rotationAngle As Double) Implements ITransform2D.Rotate
+            Transform(Sub(t) t.Rotate(Origin, rotationAngle))
+        End Sub
 
         Public Function Clone() As IClone Implements IClone.Clone
             Return ObjectCopy.DeepCopy(Me)

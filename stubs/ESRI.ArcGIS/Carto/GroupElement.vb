@@ -63,6 +63,12 @@ Namespace ESRI.ArcGIS.Carto
             End Set
         End Property
 
+        Protected Overrides Sub Transform(change As Action(Of ITransform2D))
+            For Each c In m_children
+                change(CType(c, ITransform2D))
+            Next
+        End Sub
+
         Public Overrides Function Bounds(t As DisplayTransformation) As IEnvelope
             Dim e As New Envelope()
             For Each c In m_children
