@@ -444,6 +444,145 @@ Public Class SeriesIndexTests
         End Using
     End Sub
 
+    ''' <summary>The page's own handler past the licence check that keeps its tabs switched off.</summary>
+    Private Shared Sub PastTheGate(page As SeriesIndexPropertyPage, handler As String)
+        GetType(SeriesIndexPropertyPage).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(page, {page, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Answers the page's own modal questions from the message loop's idle time: the Add column name box
+    ''' with the next name, the Remove question with Yes.</summary>
+    Private Shared Function AnswerAddAndRemove(names As Queue(Of String)) As EventHandler
+        Return Sub(sender, e)
+                   For Each form In Application.OpenForms.Cast(Of Form)().ToList()
+                       If form.Text = "Add" AndAlso names.Count > 0 Then
+                           form.Controls.OfType(Of TextBox)().Single().Text = names.Dequeue()
+                           CType(form.AcceptButton, Button).PerformClick()
+                       ElseIf form.Text = "Remove?" Then
+                           form.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Yes").PerformClick()
+                       End If
+                   Next
+               End Sub
+    End Function
+
+    Private Shared Sub SelectInHost(app As MxApplication, element As IGroupElement)
+        Dim selection = CType(app.MxDocument.PageLayout, IGraphicsContainerSelect)
+        selection.UnselectAllElements()
+        selection.SelectElement(CType(element, IElement))
+    End Sub
+
+    ''' <summary>Registered in the ElementPropertyPages category, the page is in the host's property sheet for a series
+    ''' index element and for no other group; without a licence (level 0) its tabs are off (below level 2), and so are
+    ''' Add and Remove column (below 3).</summary>
+    <Fact>
+    Public Sub TheHostsPropertySheetShowsTheSeriesIndexPageWithItsTabsOffWithoutALicence()
+        Using f As New Fixture(Streets(3))
+            SelectInHost(f.App, NewIndexElement(f.App, 5, 4))
+            Assert.False(f.App.EditSelectedElementProperties())
+
+            f.NewIndexElement(5, 4)
+            f.SetUpIndex()
+            SelectInHost(f.App, f.Element)
+            Dim shown As SeriesIndexPropertyPage = Nothing
+            ComPropertySheet.Answer = Function(sheet)
+                                          shown = Assert.IsType(Of SeriesIndexPropertyPage)(Assert.Single(sheet.Pages))
+                                          Return DialogResult.Cancel
+                                      End Function
+            Assert.False(f.App.EditSelectedElementProperties())
+            Assert.Equal("Series Index", shown.Title)
+            Assert.Equal(HostPath(Path.Combine(f.Folder, "index.dbf")), shown.txtDatabaseFile.Text)
+            Assert.Equal({"Listing", "Page"}, shown.lstListingColumns.Items.Cast(Of String)())
+            Assert.False(shown.SSTabSeriesIndexProperties.Enabled)
+            Assert.False(shown.cmdAdd.Enabled)
+            Assert.False(shown.cmdRemove.Enabled)
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>On the page (past the licence check): the table chosen gives the columns, a column is added with an
+    ''' expression and a title, another added and removed, the display order, fonts, backgrounds, margins, sort and
+    ''' combine options and the default page set; OK applies them to the element (the layout's refresh, part 007's
+    ''' VelteTro.RefreshLayout, is not there to run) and the manager draws with them.</summary>
+    <Fact>
+    Public Sub ThePagesSettingsAreAppliedToTheElementAndDrawnWithThem()
+        Using f As New Fixture(Streets(3))
+            Dim element = f.NewIndexElement(7, 4)
+            Dim manager As New EvnoLorManager()
+            manager.AddSeriesIndexProperties(element, manager.MakeSeriesIndexProperties())
+            SelectInHost(f.App, element)
+            Dim answer = AnswerAddAndRemove(New Queue(Of String)({"Town Name", "Extra"}))
+            AddHandler Application.Idle, answer
+            Try
+                ComPropertySheet.Answer = Function(sheet)
+                                              Dim page = CType(sheet.Pages(0), SeriesIndexPropertyPage)
+                                              ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(title) Path.Combine(f.Folder, "index.dbf")
+                                              PastTheGate(page, "cmdSetNewFileName_Click")
+                                              Assert.Equal({"Listing", "Page"}, page.lstListingColumns.Items.Cast(Of String)())
+                                              PastTheGate(page, "cmdAdd_Click")
+                                              page.lstListingColumns.SelectedItem = "Town_Nam"
+                                              page.txtExpression.Text = "[Listing].UCase"
+                                              page.txtColumnTitle.Text = "Town"
+                                              PastTheGate(page, "cmdAdd_Click")
+                                              page.lstListingColumns.SelectedItem = "Extra"
+                                              PastTheGate(page, "cmdRemove_Click")
+                                              Assert.Equal({"Listing", "Page", "Town_Nam"}, page.lstListingColumns.Items.Cast(Of String)())
+                                              page.lstDisplayOrder.SelectedItem = "Page"
+                                              PastTheGate(page, "cmdOrderTop_Click")
+
+                                              page.lstListingColumns.SelectedItem = "Listing"
+                                              ESRI.ArcGIS.DisplayUI.SymbolSelector.Answer = Function(symbol)
+                                                                                                CType(symbol, ITextSymbol).Size = 14
+                                                                                                Return symbol
+                                                                                            End Function
+                                              PastTheGate(page, "cmdColumnFont_Click")
+                                              page.chkAlternateBackground.Checked = True
+                                              ESRI.ArcGIS.DisplayUI.SymbolSelector.Answer = Function(symbol)
+                                                                                                CType(symbol, IFillSymbol).Color.RGB = RGB(200, 230, 255)
+                                                                                                Return symbol
+                                                                                            End Function
+                                              PastTheGate(page, "cmdAlternateBackgroundSymbol_Click")
+                                              PastTheGate(page, "cmdBackgroundToAll_Click")
+                                              page.txtTopMargin.Text = "0.1"
+                                              PastTheGate(page, "cmdMarginsToAll_Click")
+
+                                              page.optSortOrderDescending.Checked = True
+                                              page.lstSortOrder.SetItemChecked(page.lstSortOrder.Items.IndexOf("Page"), False)
+                                              page.optCombineListingsChar.Checked = True
+                                              page.txtCombineDelimeter.Text = "; "
+                                              page.txtDefaultPage.Text = "2"
+                                              Assert.True(page.IsPageDirty)
+                                              Return DialogResult.OK
+                                          End Function
+                Assert.True(f.App.EditSelectedElementProperties())
+            Finally
+                RemoveHandler Application.Idle, answer
+            End Try
+
+            Dim props = GetSeriesIndexProperties(element)
+            Dim columns = CType(props.GetProperty("ColumnsProperties"), IPropertySet)
+            Dim column = Function(name As String) CType(columns.GetProperty(name), IPropertySet)
+            Assert.Equal(HostPath(Path.Combine(f.Folder, "index.dbf")), props.GetProperty("IndexDatabaseFile"))
+            Assert.Equal(14.0, CType(column("Listing").GetProperty("ColumnFontSymbol"), ITextSymbol).Size)
+            Assert.Equal(10.0, CType(column("Page").GetProperty("ColumnFontSymbol"), ITextSymbol).Size)
+            For Each name In {"Page", "Listing", "Town_Nam"}
+                Assert.True(CBool(column(name).GetProperty("AlternateBackground")))
+                Assert.Equal(RGB(200, 230, 255), CType(column(name).GetProperty("AlternateBackgroundSymbol"), IFillSymbol).Color.RGB)
+                Assert.Equal(0.1, CDbl(column(name).GetProperty("MarginTop")))
+            Next
+            Dim sortOrder As Object = Nothing, sorted As Object = Nothing
+            CType(props.GetProperty("ColumnSortOrder"), IPropertySet).GetAllProperties(sortOrder, sorted)
+            Assert.Equal({False, False, True, "; ", 2}, {props.GetProperty("SortAscending"), props.GetProperty("CombineWithNewLine"), props.GetProperty("HaveSavedListings"), props.GetProperty("CombineDelimeter"), props.GetProperty("DefaultPage")})
+            Assert.Equal({True, False, True}, CType(sorted, Object()).Cast(Of Boolean)())
+
+            manager = New EvnoLorManager()
+            manager.SetIndexElement(element)
+            manager.SetIndexToPageNumber(1, DayKey())
+            Assert.Equal({"Page", "Listing", "Town"}, Texts(Assert.Single(Drawn(element, "TITLEGROUP"))))
+            Assert.Equal({"1 4-1", "Main 003", "MAIN 003"}, Texts(Drawn(element, "ROWGROUP")(0)))
+            Assert.Equal(2S, manager.DefaultPage)
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
     ''' <summary>Columns over the map series' index features: the book's atlas (TOC tests' document) has a map series
     ''' frame over four sheets (SHEET 1 to 4) on its template "Sheet"; here the series starts at page 5 and the frame
     ''' has an index grid (columns A, B, C; rows 1 to 4).</summary>
