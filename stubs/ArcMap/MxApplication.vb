@@ -12,7 +12,7 @@ Public Class MxApplication
     Private ReadOnly m_form As MainForm
     Private ReadOnly m_extensions As New List(Of IExtension)
     Private ReadOnly m_statusMessages As New Dictionary(Of Integer, String)
-    Private m_printer As IPrinter = New Printer()
+    Private m_printer As IPrinter = New EmfPrinter()
     Private m_currentTool As ICommandItem
     Private m_documentPath As String = ""
     Private m_pauseDrawing As Boolean
@@ -23,6 +23,7 @@ Public Class MxApplication
         Dim app As New MxApplication()
         AppRef.Running = app
         Components.LoadAndRegister(Components.ProgramFolder())
+        SetUpPython(Components.ProgramFolder())
         ComPropertySheet.ClassFactory = Function(g) Components.Create(g.ToString("B"))
         app.StartExtensions()
         If documentPath <> "" Then
@@ -34,6 +35,22 @@ Public Class MxApplication
         If showWindow Then app.m_form.Show()
         Return app
     End Function
+
+    ''' <summary>Plays the part of the host's setup for the Python it brings: registers the stand-in Python of the program
+    ''' folder (Python27/ArcGIS10.8/python.exe) as HKEY_LOCAL_MACHINE\Software\ESRI\Python10.8, value PythonDir, and
+    ''' puts the program folder, which holds the stand-in "cmd", on the PATH. Where Mono's machine registry cannot be
+    ''' written (not root), no Python is registered, as on a host without one.</summary>
+    Private Shared Sub SetUpPython(folder As String)
+        Dim search = Environment.GetEnvironmentVariable("PATH")
+        If Not search.Split(IO.Path.PathSeparator).Contains(folder) Then Environment.SetEnvironmentVariable("PATH", folder & IO.Path.PathSeparator & search)
+        Try
+            Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ESRI\Python10.8")
+                key.SetValue("PythonDir", IO.Path.Combine(folder, "Python27") & IO.Path.DirectorySeparatorChar)
+            End Using
+        Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is IOException OrElse TypeOf ex Is Security.SecurityException
+            Trace.WriteLine("No Python registered: " & ex.Message)
+        End Try
+    End Sub
 
     Private Sub New()
         m_commandBars = New CommandBars(Me)

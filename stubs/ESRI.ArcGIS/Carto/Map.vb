@@ -281,6 +281,10 @@ Namespace ESRI.ArcGIS.Carto
         Public Sub DrawOn(g As Graphics, deviceRect As Rectangle)
             Dim t = Transformation
             t.DeviceFrame = New tagRECT With {.left = deviceRect.Left, .top = deviceRect.Top, .right = deviceRect.Right, .bottom = deviceRect.Bottom}
+            DrawWith(g, t)
+        End Sub
+
+        Private Sub DrawWith(g As Graphics, t As DisplayTransformation)
             If m_delayDrawing Then Return
             For i = m_layers.Count - 1 To 0 Step -1
                 Dim l = TryCast(m_layers(i), LayerBase)
@@ -289,6 +293,14 @@ Namespace ESRI.ArcGIS.Carto
             For Each e In m_elements
                 TryCast(e, ElementBase)?.DrawOn(g, t)
             Next
+        End Sub
+
+        Protected Overrides Function OutputBounds() As IEnvelope
+            Return Extent
+        End Function
+
+        Protected Overrides Sub DrawOutput(g As Graphics, t As DisplayTransformation)
+            DrawWith(g, t)
         End Sub
     End Class
 

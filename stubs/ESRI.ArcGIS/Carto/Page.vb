@@ -107,14 +107,15 @@ Namespace ESRI.ArcGIS.Carto
         End Sub
 
         ''' <summary>The number of sheets the page needs on the printer: several when tiled, else one.</summary>
-        Public Function PrinterPageCount(printer As IPrinter, scale As Double, overlap As Double) As Short Implements IPage.PrinterPageCount
-            If m_mapping <> esriPageToPrinterMapping.esriPageMappingTile OrElse printer Is Nothing Then Return 1
+        Public Sub PrinterPageCount(printer As IPrinter, overlap As Double, ByRef pageCount As Short) Implements IPage.PrinterPageCount
+            pageCount = 1
+            If m_mapping <> esriPageToPrinterMapping.esriPageMappingTile OrElse printer Is Nothing Then Return
             Dim w, h, pw, ph As Double
             QuerySize(w, h)
-            w *= InchesPer(m_units) * If(scale > 0, scale, 1) : h *= InchesPer(m_units) * If(scale > 0, scale, 1)
+            w *= InchesPer(m_units) : h *= InchesPer(m_units)
             printer.Paper.QueryPaperSize(pw, ph)
-            Return CShort(Math.Ceiling((w - overlap) / Math.Max(0.1, pw - overlap)) * Math.Ceiling((h - overlap) / Math.Max(0.1, ph - overlap)))
-        End Function
+            pageCount = CShort(Math.Ceiling((w - overlap) / Math.Max(0.1, pw - overlap)) * Math.Ceiling((h - overlap) / Math.Max(0.1, ph - overlap)))
+        End Sub
 
         ''' <summary>The page's size in inches (as it lies) and the part of it sheet n of the printer shows: the whole page
         ''' unless tiled; tiles run row by row from the top left, a paper size each.</summary>

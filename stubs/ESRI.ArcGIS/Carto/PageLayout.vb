@@ -112,6 +112,43 @@ Namespace ESRI.ArcGIS.Carto
                 Next
             End Using
         End Sub
+
+        Protected Overrides Function OutputBounds() As IEnvelope
+            Return PageEnvelope()
+        End Function
+
+        ''' <summary>The paper and the elements as the layout view draws them (no shadow, edge or selection); the maps of
+        ''' the frames draw at the output's resolution, their own transformation put back afterwards.</summary>
+        Protected Overrides Sub DrawOutput(g As Graphics, t As DisplayTransformation)
+            Dim pe = PageEnvelope()
+            Dim a = t.ToDevice(pe.XMin, pe.YMax), b = t.ToDevice(pe.XMax, pe.YMin)
+            g.FillRectangle(Brushes.White, a.X, a.Y, b.X - a.X, b.Y - a.Y)
+            Dim maps = MapTransformations(m_elements).Distinct().ToList()
+            Dim kept = maps.Select(Function(m) (m.DeviceFrame, m.Resolution)).ToList()
+            Try
+                maps.ForEach(Sub(m) m.Resolution = t.Resolution)
+                For Each e In m_elements
+                    TryCast(e, ElementBase)?.DrawOn(g, t)
+                Next
+            Finally
+                For i = 0 To maps.Count - 1
+                    maps(i).DeviceFrame = kept(i).DeviceFrame : maps(i).Resolution = kept(i).Resolution
+                Next
+            End Try
+        End Sub
+
+        Private Shared Iterator Function MapTransformations(elements As IEnumerable(Of IElement)) As IEnumerable(Of DisplayTransformation)
+            For Each e In elements
+                Dim m = TryCast(e, IMapFrame)?.Map
+                If m IsNot Nothing Then Yield CType(CType(m, IActiveView).ScreenDisplay.DisplayTransformation, DisplayTransformation)
+                Dim group = TryCast(e, IGroupElement)
+                If group IsNot Nothing Then
+                    For Each t In MapTransformations(Enumerable.Range(0, group.ElementCount).Select(Function(i) group.Element(i)))
+                        Yield t
+                    Next
+                End If
+            Next
+        End Function
     End Class
 
     <Serializable>

@@ -76,10 +76,22 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        ''' <summary>Draws the view into a device context. Plain and minimal: the exporters and printers here hand out no
-        ''' device context (0), so nothing is drawn.</summary>
+        ''' <summary>Draws the view as its window shows it into a device context an exporter or printer handed out (see
+        ''' DeviceContexts): the visible bounds (by default the whole page, or the map's extent) fitted into the pixel
+        ''' bounds, at the resolution.</summary>
         Public Sub Output(hDC As Integer, Dpi As Integer, ByRef pixelBounds As tagRECT, visibleBounds As IEnvelope, trackCancel As ITrackCancel) Implements IActiveView.Output
+            Dim g = DeviceContexts.GraphicsOf(hDC)
+            If g Is Nothing Then Throw New ArgumentException("No device context of an exporter or printer: " & hDC, NameOf(hDC))
+            Dim t As New DisplayTransformation() With {.Units = m_screenDisplay.DisplayTransformation.Units, .Resolution = Dpi, .DeviceFrame = pixelBounds}
+            t.VisibleBounds = If(visibleBounds, OutputBounds())
+            DrawOutput(g, t)
         End Sub
+
+        ''' <summary>What Output shows when it is given no visible bounds.</summary>
+        Protected MustOverride Function OutputBounds() As IEnvelope
+
+        ''' <summary>Draws the view for Output through the transformation.</summary>
+        Protected MustOverride Sub DrawOutput(g As Graphics, t As DisplayTransformation)
 
 #Region "IGraphicsContainer"
         ''' <summary>Adds the element on top (zorder is ignored, as by the host for 0).</summary>

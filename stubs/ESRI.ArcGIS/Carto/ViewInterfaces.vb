@@ -126,7 +126,7 @@ Namespace ESRI.ArcGIS.Carto
         Property StretchGraphicsWithPage As Boolean
         Sub QuerySize(ByRef Width As Double, ByRef Height As Double)
         Sub PutCustomSize(Width As Double, Height As Double)
-        Function PrinterPageCount(printer As IPrinter, scale As Double, overlap As Double) As Short
+        Sub PrinterPageCount(printer As IPrinter, overlap As Double, ByRef pageCount As Short)
         Sub GetDeviceBounds(printer As IPrinter, currentPage As Short, overlap As Double, resolution As Short, deviceBounds As IEnvelope)
         Sub GetPageBounds(printer As IPrinter, currentPage As Short, overlap As Double, pageBounds As IEnvelope)
     End Interface

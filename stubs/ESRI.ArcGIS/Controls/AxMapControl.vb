@@ -1,7 +1,7 @@
-' Stands in for the host's map control (ESRI.ArcGIS.Controls.AxMapControl): a WinForms control that shows one map.
-' Plain and minimal: it draws the map's layers, raises the mouse and extent events and keeps the layers and extent
-' set on it; rubber-band zoom, panning by dragging and flashing are not done here (TrackRectangle answers the extent
-' shown, Pan and FlashShape only redraw).
+' Stands in for the host's map control (ESRI.ArcGIS.Controls.AxMapControl): a WinForms control that shows one map:
+' it draws the map's layers, raises the mouse and extent events and keeps the layers and extent set on it;
+' TrackRectangle and Pan follow the mouse while its button stays down (a rubber band to zoom to, the map dragged
+' along), FlashShape shows a shape for a moment.
 Imports System.ComponentModel
 
 Namespace ESRI.ArcGIS.Controls
@@ -12,6 +12,8 @@ Namespace ESRI.ArcGIS.Controls
 
         Private ReadOnly m_map As New Map()
         Private m_pointer As esriControlsMousePointer
+        Private m_band As Rectangle
+        Private m_flash As IGeometry
 
         Public Shadows Event OnMouseDown(sender As Object, e As IMapControlEvents2_OnMouseDownEvent)
         Public Shadows Event OnDoubleClick(sender As Object, e As IMapControlEvents2_OnDoubleClickEvent)
@@ -104,22 +106,82 @@ Namespace ESRI.ArcGIS.Controls
             End Set
         End Property
 
-        ''' <summary>The extent now shown (no rubber band is drawn here).</summary>
-        Public Function TrackRectangle() As IEnvelope
-            Return m_map.Extent
+        ''' <summary>Follows the mouse while a button stays down (pumping the window's messages); answers the last
+        ''' position. With no button down it answers the position at once.</summary>
+        Private Function Follow(onMove As Action(Of Drawing.Point)) As Drawing.Point
+            Dim last = PointToClient(MousePosition)
+            Capture = True
+            Try
+                While MouseButtons <> MouseButtons.None
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(10)
+                    Dim p = PointToClient(MousePosition)
+                    If p <> last Then
+                        last = p
+                        onMove(p)
+                    End If
+                End While
+            Finally
+                Capture = False
+            End Try
+            Return last
         End Function
 
-        Public Sub Pan()
+        ''' <summary>The rectangle dragged with the mouse in map units (a rubber band is drawn while dragging); a click
+        ''' without dragging answers the extent shown.</summary>
+        Public Function TrackRectangle() As IEnvelope
+            Dim start = PointToClient(MousePosition)
+            Dim [end] = Follow(Sub(p)
+                                   m_band = Rectangle.FromLTRB(Math.Min(start.X, p.X), Math.Min(start.Y, p.Y), Math.Max(start.X, p.X), Math.Max(start.Y, p.Y))
+                                   Refresh()
+                               End Sub)
+            m_band = Rectangle.Empty
             Invalidate()
+            If Math.Abs([end].X - start.X) < 3 OrElse Math.Abs([end].Y - start.Y) < 3 Then Return m_map.Extent
+            Dim a = MapPoint(start.X, start.Y), b = MapPoint([end].X, [end].Y)
+            Dim e As New Envelope()
+            e.PutCoords(Math.Min(a.X, b.X), Math.Min(a.Y, b.Y), Math.Max(a.X, b.X), Math.Max(a.Y, b.Y))
+            Return e
+        End Function
+
+        ''' <summary>Drags the map along with the mouse while the button stays down.</summary>
+        Public Sub Pan()
+            Dim start = PointToClient(MousePosition)
+            Dim shown = m_map.Extent
+            Dim t = CType(m_map.ScreenDisplay.DisplayTransformation, DisplayTransformation)
+            Dim perPixel = 1 / t.Scale
+            Dim [end] = Follow(Sub(p)
+                                   Dim e = CType(CType(shown, IClone).Clone(), IEnvelope)
+                                   e.Offset((start.X - p.X) * perPixel, (p.Y - start.Y) * perPixel)
+                                   m_map.Extent = e
+                                   Refresh()
+                               End Sub)
+            If [end] <> start Then Extent = m_map.Extent
         End Sub
 
+        ''' <summary>Shows the shape filled for a moment, then the map again.</summary>
         Public Sub FlashShape(shape As IGeometry)
-            Invalidate()
+            m_flash = shape
+            Refresh()
+            Threading.Thread.Sleep(250)
+            m_flash = Nothing
+            Refresh()
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             m_map.DrawOn(e.Graphics, ClientRectangle)
+            If m_flash IsNot Nothing Then
+                Using path = SymbolBase.PathOf(m_flash, CType(m_map.ScreenDisplay.DisplayTransformation, DisplayTransformation)), b As New SolidBrush(Color.FromArgb(160, 0, 255, 255))
+                    e.Graphics.FillPath(b, path)
+                    e.Graphics.DrawPath(Pens.Black, path)
+                End Using
+            End If
+            If Not m_band.IsEmpty Then
+                Using pen As New Pen(Color.Black) With {.DashStyle = Drawing2D.DashStyle.Dash}
+                    e.Graphics.DrawRectangle(pen, m_band)
+                End Using
+            End If
         End Sub
 
         Private Function MapPoint(x As Integer, y As Integer) As IPoint

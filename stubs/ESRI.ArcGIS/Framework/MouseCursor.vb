@@ -4,14 +4,15 @@ Namespace ESRI.ArcGIS.Framework
     Public Class MouseCursor
         Implements IMouseCursor
 
-        ''' <summary>Takes a WinForms Cursor, or a cursor handle as an Integer/IntPtr.</summary>
-        Public Sub SetCursor(cursor As Object) Implements IMouseCursor.SetCursor
-            If TypeOf cursor Is Cursor Then
-                Cursor.Current = CType(cursor, Cursor)
-            ElseIf TypeOf cursor Is IntPtr Then
-                Cursor.Current = New Cursor(CType(cursor, IntPtr))
-            ElseIf IsNumeric(cursor) AndAlso CLng(cursor) <> 0 Then
-                Cursor.Current = New Cursor(New IntPtr(CLng(cursor)))
+        ''' <summary>Takes a WinForms Cursor, a cursor handle (IntPtr), or one of the host's cursor numbers: 2 the
+        ''' hourglass, any other the arrow.</summary>
+        Public Sub SetCursor(cursorOrNumber As Object) Implements IMouseCursor.SetCursor
+            If TypeOf cursorOrNumber Is Cursor Then
+                Cursor.Current = CType(cursorOrNumber, Cursor)
+            ElseIf TypeOf cursorOrNumber Is IntPtr Then
+                Cursor.Current = New Cursor(CType(cursorOrNumber, IntPtr))
+            ElseIf IsNumeric(cursorOrNumber) Then
+                Cursor.Current = If(CLng(cursorOrNumber) = 2, Cursors.WaitCursor, Cursors.Default)
             End If
         End Sub
     End Class

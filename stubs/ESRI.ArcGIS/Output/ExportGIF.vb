@@ -4,6 +4,10 @@ Namespace ESRI.ArcGIS.Output
     Public Class ExportGIF
         Inherits ExportBase
         Implements IExportGIF
+
+        Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
+            PageFormats.WriteImage(page, fileName, Imaging.ImageFormat.Gif)
+        End Sub
     End Class
 
     Public Class ExportGIFClass

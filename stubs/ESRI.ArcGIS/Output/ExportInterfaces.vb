@@ -29,6 +29,7 @@ Namespace ESRI.ArcGIS.Output
     End Interface
 
     Public Interface IExportJPEG
+        Property Quality As Short
     End Interface
 
     Public Interface IExportGIF

@@ -4,6 +4,10 @@ Namespace ESRI.ArcGIS.Output
     Public Class ExportPNG
         Inherits ExportBase
         Implements IExportPNG
+
+        Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
+            PageFormats.WriteImage(page, fileName, Imaging.ImageFormat.Png)
+        End Sub
     End Class
 
     Public Class ExportPNGClass

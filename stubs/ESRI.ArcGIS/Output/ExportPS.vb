@@ -1,9 +1,14 @@
-' Stands in for the host's ExportPS coclass (Output): the EPS (PostScript) exporter (see ExportBase).
+' Stands in for the host's ExportPS coclass (Output): the EPS exporter: Encapsulated PostScript holding the page image
+' (see ExportBase, PageFormats).
 Namespace ESRI.ArcGIS.Output
 
     Public Class ExportPS
         Inherits ExportBase
         Implements IExportPS, IFontMapEnvironment
+
+        Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
+            PageFormats.WritePostScript(page, fileName, True)
+        End Sub
 
         Private ReadOnly m_fontMaps As New FontMapCollection()
 

@@ -4,6 +4,10 @@ Namespace ESRI.ArcGIS.Output
     Public Class ExportTIFF
         Inherits ExportBase
         Implements IExportTIFF
+
+        Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
+            PageFormats.WriteImage(page, fileName, Imaging.ImageFormat.Tiff)
+        End Sub
     End Class
 
     Public Class ExportTIFFClass

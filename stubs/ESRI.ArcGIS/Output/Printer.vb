@@ -1,6 +1,12 @@
-' Stands in for the host's printer and paper (Output): the application's current printer with its paper size in inches.
-' Plain and minimal: the printer keeps its spool name, print-to-file name and resolution; it has no device to print on
-' (StartPrinting answers no device context) and prints nothing.
+' Stands in for the host's printers and paper (Output): the application's current printer with its paper size in inches.
+' The printer is a device: StartPrinting opens a white sheet of the pixel bounds at the printer's resolution and answers
+' its device context (see DeviceContexts), which IActiveView.Output draws into; FinishPrinting ends the job: into the
+' file PrintToFile names when it names one, else as a spool file named after SpoolFileName in the spool folder
+' (Printer.SpoolFolder: the environment variable ARCMAP_SPOOL, else "ArcMap Spool" in the temp folder; a second job of
+' the same name gets " (2)", and so on). The Windows printer (EmfPrinter) writes each sheet as a PNG picture, the
+' PostScript printer (PsPrinter) as a PostScript page.
+Imports System.IO
+
 Namespace ESRI.ArcGIS.Output
 
     <Serializable>
@@ -41,7 +47,7 @@ Namespace ESRI.ArcGIS.Output
     End Class
 
     <Serializable>
-    Public Class Printer
+    Public MustInherit Class Printer
         Implements IPrinter
 
         Private m_paper As IPaper = New Paper()
@@ -49,6 +55,21 @@ Namespace ESRI.ArcGIS.Output
         Private m_spoolFileName As String = ""
         Private m_printToFile As String = ""
         Private m_resolution As Short = 300
+        <NonSerialized> Private m_sheet As PageBitmap
+
+        ''' <summary>The folder the jobs are spooled into: ARCMAP_SPOOL, else "ArcMap Spool" in the temp folder.</summary>
+        Public Shared ReadOnly Property SpoolFolder As String
+            Get
+                Dim folder = Environment.GetEnvironmentVariable("ARCMAP_SPOOL")
+                Return If(String.IsNullOrEmpty(folder), Path.Combine(Path.GetTempPath(), "ArcMap Spool"), folder)
+            End Get
+        End Property
+
+        ''' <summary>The extension of the printer's files (with its dot).</summary>
+        Protected MustOverride ReadOnly Property Extension As String
+
+        ''' <summary>Writes a printed sheet into the file in the printer's language.</summary>
+        Protected MustOverride Sub WriteSheet(sheet As Bitmap, fileName As String)
 
         Public Property Paper As IPaper Implements IPrinter.Paper
             Get
@@ -59,11 +80,7 @@ Namespace ESRI.ArcGIS.Output
             End Set
         End Property
 
-        Public ReadOnly Property DriverName As String Implements IPrinter.DriverName
-            Get
-                Return "Windows Printer"
-            End Get
-        End Property
+        Public MustOverride ReadOnly Property DriverName As String Implements IPrinter.DriverName
 
         Public Property FileName As String Implements IPrinter.FileName
             Get
@@ -104,17 +121,87 @@ Namespace ESRI.ArcGIS.Output
             End Set
         End Property
 
-        ''' <summary>No device context: 0.</summary>
+        ''' <summary>Starts a job: a white sheet of the pixel bounds at the resolution; answers its device context.</summary>
         Public Function StartPrinting(pixelBounds As IEnvelope, hDcPrinter As Integer) As Integer Implements IPrinter.StartPrinting
-            Return 0
+            m_sheet?.Dispose()
+            m_sheet = New PageBitmap(pixelBounds, m_resolution)
+            Return m_sheet.hDC
         End Function
 
+        ''' <summary>Ends the job: the sheet goes to the print file or into the spool folder.</summary>
         Public Sub FinishPrinting() Implements IPrinter.FinishPrinting
+            If m_sheet Is Nothing Then Throw New InvalidOperationException("StartPrinting was not called.")
+            Try
+                m_sheet.EndDrawing()
+                WriteSheet(m_sheet.Bitmap, If(m_printToFile <> "", m_printToFile, NextSpoolFile()))
+            Finally
+                m_sheet.Dispose()
+                m_sheet = Nothing
+            End Try
         End Sub
+
+        Private Function NextSpoolFile() As String
+            Dim folder = SpoolFolder
+            Directory.CreateDirectory(folder)
+            Dim name = String.Concat(If(m_spoolFileName = "", "Untitled", m_spoolFileName).Select(Function(c) If(Path.GetInvalidFileNameChars().Contains(c), "_"c, c)))
+            Dim file = Path.Combine(folder, name & Extension)
+            Dim n = 2
+            While IO.File.Exists(file)
+                file = Path.Combine(folder, name & " (" & n & ")" & Extension)
+                n += 1
+            End While
+            Return file
+        End Function
 
         ''' <summary>The paper's size in inches as it lies.</summary>
         Public Sub QueryPaperSize(ByRef Width As Double, ByRef Height As Double) Implements IPrinter.QueryPaperSize
             m_paper.QueryPaperSize(Width, Height)
+        End Sub
+    End Class
+
+    ''' <summary>The Windows printer: each sheet a PNG picture.</summary>
+    <Serializable>
+    Public Class EmfPrinter
+        Inherits Printer
+        Implements IEmfPrinter
+
+        Public Overrides ReadOnly Property DriverName As String
+            Get
+                Return "Windows Printer"
+            End Get
+        End Property
+
+        Protected Overrides ReadOnly Property Extension As String
+            Get
+                Return ".png"
+            End Get
+        End Property
+
+        Protected Overrides Sub WriteSheet(sheet As Bitmap, fileName As String)
+            PageFormats.WriteImage(sheet, fileName, Imaging.ImageFormat.Png)
+        End Sub
+    End Class
+
+    ''' <summary>The PostScript printer: each sheet a PostScript page.</summary>
+    <Serializable>
+    Public Class PsPrinter
+        Inherits Printer
+        Implements IPsPrinter
+
+        Public Overrides ReadOnly Property DriverName As String
+            Get
+                Return "PostScript Printer"
+            End Get
+        End Property
+
+        Protected Overrides ReadOnly Property Extension As String
+            Get
+                Return ".ps"
+            End Get
+        End Property
+
+        Protected Overrides Sub WriteSheet(sheet As Bitmap, fileName As String)
+            PageFormats.WritePostScript(sheet, fileName, False)
         End Sub
     End Class
 
