@@ -32,6 +32,7 @@ Public Class MxApplication
             app.m_document.RaiseNewDocument()
         End If
         app.m_form.BuildMenus()
+        app.StartDockableWindows()
         If showWindow Then app.m_form.Show()
         Return app
     End Function
@@ -348,6 +349,7 @@ Public Class MxApplication
             End Try
         Next
         m_extensions.Clear()
+        StopDockableWindows()
         If AppRef.Running Is Me Then AppRef.Running = Nothing
         m_form.Dispose()
     End Sub
