@@ -4,16 +4,15 @@ Namespace ESRI.ArcGIS.Framework
     Public Class MouseCursor
         Implements IMouseCursor
 
-        ''' <summary>Takes a WinForms Cursor, a cursor handle (IntPtr), or the number of a predefined cursor: 2 is the
-        ''' hourglass the product shows while it works, other numbers the arrow. (The parameter hides the Cursor type's
-        ''' name, so Cursor.Current is written in full.)</summary>
-        Public Sub SetCursor(cursor As Object) Implements IMouseCursor.SetCursor
-            If TypeOf cursor Is Cursor Then
-                Global.System.Windows.Forms.Cursor.Current = CType(cursor, Cursor)
-            ElseIf TypeOf cursor Is IntPtr Then
-                Global.System.Windows.Forms.Cursor.Current = New Cursor(CType(cursor, IntPtr))
-            ElseIf IsNumeric(cursor) Then
-                Global.System.Windows.Forms.Cursor.Current = If(CInt(cursor) = 2, Cursors.WaitCursor, Cursors.Default)
+        ''' <summary>Takes a WinForms Cursor, a cursor handle (IntPtr), or one of the host's cursor numbers: 2 the
+        ''' hourglass, any other the arrow.</summary>
+        Public Sub SetCursor(cursorOrNumber As Object) Implements IMouseCursor.SetCursor
+            If TypeOf cursorOrNumber Is Cursor Then
+                Cursor.Current = CType(cursorOrNumber, Cursor)
+            ElseIf TypeOf cursorOrNumber Is IntPtr Then
+                Cursor.Current = New Cursor(CType(cursorOrNumber, IntPtr))
+            ElseIf IsNumeric(cursorOrNumber) Then
+                Cursor.Current = If(CLng(cursorOrNumber) = 2, Cursors.WaitCursor, Cursors.Default)
             End If
         End Sub
     End Class
