@@ -18,7 +18,7 @@ Public Class CommandTests
     ''' <summary>
     ''' While alive, answers each modal form once from the message loop's idle time: a message box has its caption
     ''' recorded and the button named by Button (else its first) clicked; any other form goes to OnForm, which closes
-    ''' it. Error dialogs are recorded in Errors.
+    ''' it (without one, it is closed). Error dialogs are recorded in Errors.
     ''' </summary>
     Friend Class Answers
         Implements IDisposable
@@ -44,8 +44,10 @@ Public Class CommandTests
                     Dim buttons = f.Controls.OfType(Of Button)()
                     Dim answer = If(buttons.FirstOrDefault(Function(b) b.Text = Button), buttons.First())
                     answer.PerformClick()
-                Else
+                ElseIf OnForm IsNot Nothing Then
                     OnForm(f)
+                Else
+                    f.Close()
                 End If
             Next
         End Sub
