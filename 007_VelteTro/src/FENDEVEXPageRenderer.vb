@@ -152,6 +152,9 @@ Friend Class FENDEVEXPageRenderer
         m_pMapSeriesFrames = New Collection
         m_pThematicSeriesFrames = New Collection
         m_pSeriesLocatorFrames = New Collection
+        m_pSeriesKeyFrames = New Collection
+        m_pDataFrames = New Collection
+        m_pMapSeriesManagers = New Collection
 
         m_pSeriesTextElements = New Collection
         m_pGeoTextElements = New Collection
@@ -249,11 +252,11 @@ Friend Class FENDEVEXPageRenderer
 
                     If m_pAnchorManager.IsAnchorElement(pSubElement) Then
                         If m_pAnchorManager.AnchorPriority(pSubElement) = 0 Then
-                            pAnchoredElementsCollectionLow.Add(pElement)
+                            pAnchoredElementsCollectionLow.Add(pSubElement)
                         ElseIf m_pAnchorManager.AnchorPriority(pSubElement) = 1 Then
-                            pAnchoredElementsCollectionMedium.Add(pElement)
+                            pAnchoredElementsCollectionMedium.Add(pSubElement)
                         ElseIf m_pAnchorManager.AnchorPriority(pSubElement) = 2 Then
-                            pAnchoredElementsCollectionHigh.Add(pElement)
+                            pAnchoredElementsCollectionHigh.Add(pSubElement)
                         End If
                     End If
 
@@ -1525,9 +1528,9 @@ Friend Class FENDEVEXPageRenderer
                     End If
 
                     If bSetPageName = True And Not (sFieldName = "<None>") Then
-                        ' The page-name field is read from the feature of the split series page,
-                        ' not the layout page.
-                        pFeature = pMapSeriesManager.GetPageFeature(lMapSeriesPage)
+                        ' The page-name field is read from the feature of the series' own page, the
+                        ' split series page counted from the series' StartingPage.
+                        pFeature = pMapSeriesManager.GetPageFeature(lMapSeriesPage - pMapSeriesManager.StartingPage + 1)
                         pFields = pFeature.Fields
                         lFieldIndex = pFields.FindField(sFieldName)
                         pFieldValue = pFeature.Value(lFieldIndex)

@@ -64,9 +64,11 @@ Friend Class frmExport
         Dim sType As String = cmbExportType.Text
         Select Case sType
             Case "TerraGo GeoPDF (*.pdf)"
-                ' The GeoPDF flag is only set here. It is cleared on load and at the start of each
-                ' browse.
+                ' The GeoPDF flag follows the type chosen. It is also cleared on load and at the
+                ' start of each browse.
                 m_bIsExportGeoPDF = True
+            Case Else
+                m_bIsExportGeoPDF = False
         End Select
         ' Load sets the type before any path exists, so the extension is rewritten only once a
         ' path has been chosen.
@@ -309,8 +311,8 @@ Friend Class frmExport
             ' The type is the last three characters of the name: "book.pdf" gives "pdf" and
             ' "book.ai" gives ".ai". Every Select on the type relies on this form.
             sFileType = VB.Right(sFileName, 3)
-            ' Removes a four-character extension with its dot, so "book.pdf" becomes "book".
-            sFileName = VB.Left(sFileName, Len(sFileName) - 4)
+            ' Removes the extension with its dot, so "book.pdf" and "book.ai" become "book".
+            sFileName = VB.Left(sFileName, InStrRev(sFileName, ".") - 1)
 
             'Setup Export Type
             If m_pExport Is Nothing Then

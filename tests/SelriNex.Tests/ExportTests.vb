@@ -1,0 +1,187 @@
+Imports System.IO
+Imports System.Drawing
+Imports System.Runtime.InteropServices
+Imports PdfSharp.Pdf.IO
+Imports ESRI.ArcGIS.ADF.CATIDs
+Imports SelriNex.Tests.CommandTests
+Imports SelriNex.Tests.PageRendererTests
+
+''' <summary>
+''' Layout, Export (part 007) on a series layout: one file per page, named as the dialog builds the names, and the PDF
+''' merge script run through the host's Python. Paths are given in the host's backslash form.
+''' </summary>
+Public Class ExportTests
+
+    ''' <summary>Stands in for the TerraGo GeoPDF extension, which the export dialog looks for by its name.</summary>
+    <Guid("6C1F0D9E-3E51-4F0C-9B7A-2D55A0A5C1E7")>
+    Public Class GeoPdfExtension
+        Implements IExtension
+        Public ReadOnly Property Name As String Implements IExtension.Name
+            Get
+                Return "TerraGo Technologies GeoPDF Extension"
+            End Get
+        End Property
+        Public ReadOnly Property ID As UID Implements IExtension.ID
+            Get
+                Return New UID() With {.Value = GetType(GeoPdfExtension).GUID.ToString("B")}
+            End Get
+        End Property
+        Public Sub Startup(ByRef initializationData As Object) Implements IExtension.Startup
+        End Sub
+        Public Sub Shutdown() Implements IExtension.Shutdown
+        End Sub
+    End Class
+
+    ''' <summary>The path in the host's backslash form (\dir\file; Mono opens it as /dir/file under MONO_IOMAP=all).</summary>
+    Private Shared Function HostPath(folder As String, name As String) As String
+        Return Path.Combine(folder, name).Replace("/"c, "\"c)
+    End Function
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(AllControls(k)))
+    End Function
+
+    ''' <summary>
+    ''' Runs Layout, Export as the user does: the type picked, the file typed into the save dialog, the page range, the
+    ''' naming options checked in their dialog, any other choice, then OK.
+    ''' </summary>
+    Private Shared Sub Export(app As MxApplication, folder As String, d As Answers, type As String, file As String, Optional pages As String = "",
+                              Optional naming As String() = Nothing, Optional more As Action(Of VelteTro.frmExport) = Nothing)
+        d.OnForm = Sub(form)
+                       Select Case form.GetType().Name
+                           Case "frmExport"
+                               Dim dialog = CType(form, VelteTro.frmExport)
+                               dialog.cmbExportType.Text = type
+                               ' Opened in the folder written to: Mono's dialog starts where it was last, which may be a folder gone.
+                               dialog.dlgExportSave.InitialDirectory = folder
+                               dialog.cmdBrowse.PerformClick()
+                               If pages <> "" Then dialog.txtPrintPages.Text = pages
+                               If naming IsNot Nothing Then dialog.cmdNamingOptions.PerformClick()
+                               If more IsNot Nothing Then more(dialog)
+                               dialog.cmdOK.PerformClick()
+                           Case "frmExportAdvancedNaming"
+                               For Each name In naming
+                                   CType(form.Controls.Find(name, True).Single(), CheckBox).Checked = True
+                               Next
+                               CType(form, VelteTro.frmExportAdvancedNaming).cmdDone.PerformClick()
+                           Case Else
+                               ' The save dialog: the file name box is the lower of its two boxes above the type box.
+                               AllControls(form).OfType(Of ComboBox)().OrderByDescending(Function(c) c.Top).ElementAt(1).Text = HostPath(folder, file)
+                               AllControls(form).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                       End Select
+                   End Sub
+        ' 007's path helpers drop the root of \dir\file, leaving dir\file: the files go where the user means from "/".
+        Dim current = Environment.CurrentDirectory
+        Environment.CurrentDirectory = "/"
+        Try
+            Click(app, "VelteTro.Export")
+        Finally
+            Environment.CurrentDirectory = current
+        End Try
+    End Sub
+
+    Private Shared Function Written(folder As String, ParamArray extensions As String()) As String()
+        Return Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).Where(Function(n) extensions.Contains(Path.GetExtension(n))).OrderBy(Function(n) n).ToArray()
+    End Function
+
+    Private Shared Function PdfPages(file As String) As Integer
+        Using document = PdfReader.Open(file, PdfDocumentOpenMode.Import)
+            Return document.PageCount
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Export of every page of a four-page series: to PNG, named by page name, each the page's size at 96 dpi and each
+    ''' showing its own sheet; to PDF, one page per file, and the merge script, run, merges them into one PDF of four
+    ''' pages. The layout is left on its default page.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportWritesEachPageOfASeriesAndTheScriptMergesThePdfs()
+        Using f As New SeriesDocument(), d As New Answers()
+            Dim w, h As Double
+            f.App.MxDocument.PageLayout.Page.QuerySize(w, h)
+            Export(f.App, f.Folder, d, "PNG (*.png)", "sheets.png", naming:={"ChkMapSeriesName"})
+            Dim png = {"sheets_East_Vale_2.png", "sheets_North_Ridge_1.png", "sheets_South_Bay_3.png", "sheets_West_End_4.png"}
+            Assert.Equal(png, Written(f.Folder, ".png"))
+            For Each name In png
+                Using image = Bitmap.FromFile(Path.Combine(f.Folder, name))
+                    Assert.Equal(New Size(CInt(w * 96), CInt(h * 96)), image.Size)
+                End Using
+            Next
+            Assert.Equal(4, png.Select(Function(n) Convert.ToBase64String(File.ReadAllBytes(Path.Combine(f.Folder, n)))).Distinct().Count())
+
+            Export(f.App, f.Folder, d, "PDF (*.pdf)", "atlas.pdf")
+            Dim merged = Path.Combine(f.Folder, "atlas.pdf")
+            Dim pages = 0
+            For wait = 1 To 600
+                If File.Exists(merged) Then
+                    Try
+                        pages = PdfPages(merged)
+                        Exit For
+                    Catch ex As Exception
+                        ' Not yet written whole.
+                    End Try
+                End If
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal(4, pages)
+            Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(f.Folder, ".pdf", ".py"))
+            Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
+            Assert.Equal("15|Sheet: East Vale||sheets", f.Shown())
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' File names and pages of a series starting at page 5 (layout pages 1 to 8), with the GeoPDF extension present:
+    ''' odd pages of a range named by page name; base name and page number dropped; all pages to AI ("atlas.ai" keeps
+    ''' its base name); GeoPDF picked and then PNG: the page is drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportNamesFilesByTheNamingOptionsAndPageRanges()
+        Dim key = "HKEY_CLASSES_ROOT\CLSID\" & GetType(GeoPdfExtension).GUID.ToString("B")
+        MxExtension.Register(key)
+        Try
+            Using f As New SeriesDocument(startingPage:=5), d As New Answers()
+                Export(f.App, f.Folder, d, "PNG (*.png)", "sheets.png", "5-8", {"ChkMapSeriesName"}, Sub(x) x.cmbPrintSides.Text = "Odd Pages")
+                Assert.Equal({"sheets_North_Ridge_5.png", "sheets_South_Bay_7.png"}, Written(f.Folder, ".png"))
+                Export(f.App, f.Folder, d, "PNG (*.png)", "names.png", "6, 8", {"ChkMapSeriesName", "chkDropBaseFileName", "chkDropPageNumber"})
+                Assert.Equal({"East_Vale.png", "West_End.png"}, Written(f.Folder, ".png").Where(Function(n) Not n.StartsWith("sheets")))
+                Export(f.App, f.Folder, d, "AI (*.ai)", "atlas.ai")
+                Assert.Equal(Enumerable.Range(1, 8).Select(Function(k) "atlas_" & k & ".ai"), Written(f.Folder, ".ai"))
+
+                Export(f.App, f.Folder, d, "PDF (*.pdf)", "plan.pdf", "5", more:=Sub(x)
+                                                                       x.cmbExportType.Text = "TerraGo GeoPDF (*.pdf)"
+                                                                       x.cmbExportType.Text = "PNG (*.png)"
+                                                                   End Sub)
+                Using page As New Bitmap(Path.Combine(f.Folder, "plan_5.png"))
+                    Dim drawn = From x In Enumerable.Range(0, page.Width \ 4) From y In Enumerable.Range(0, page.Height \ 4) Where page.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()
+                    Assert.NotEmpty(drawn)
+                End Using
+                Assert.Empty(d.Errors)
+            End Using
+        Finally
+            MxExtension.Unregister(key)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A range of book pages exported from a section template ("Sheet", its section "Sheets" made to start at page 6):
+    ''' book pages 7 to 9 are the template's pages 2 to 4, named by section, template and book page.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportOfBookPagesNamesThemBySectionTemplateAndBookPage()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Activate(f, "BookLayout1Section1Template1")
+            Dim section = CType(New ObjectCopy().Copy(f.Books.SectionProperties("BookLayout1Section1")), IPropertySet)
+            section.SetProperty("ContinuePageNumbers", False)
+            section.SetProperty("NewPageNumber", 6)
+            f.Books.UpdateSectionProperties("BookLayout1Section1", section)
+            Export(f.App, f.Folder, d, "PNG (*.png)", "atlas.png", "7-9", {"chkSectionName", "chkTemplateName"})
+            Dim names = {"atlas_Sheets_Sheet_7.png", "atlas_Sheets_Sheet_8.png", "atlas_Sheets_Sheet_9.png"}
+            Assert.Equal(names, Written(f.Folder, ".png"))
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+End Class
