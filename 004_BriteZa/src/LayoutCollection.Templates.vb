@@ -66,7 +66,8 @@ Partial Module LayoutCollection
     End Sub
 
     ''' <summary>
-    ''' "Page 1" to "Page n"; a MaxPageNumber above 0 stops the list there.
+    ''' "Page 1 (1)" to "Page n (n)": like the book pages in the TOC, the page number in brackets, which the page
+    ''' selection (frmSelectPages) reads from the page nodes; a MaxPageNumber above 0 stops the list there.
     ''' </summary>
     Public Function GetTemplatePageNames(ByVal Key As String, ByVal MaxPageNumber As Integer) As Collection
         Dim pNames As New Collection
@@ -74,7 +75,7 @@ Partial Module LayoutCollection
         lCount = CountTemplatePages(Key)
         If MaxPageNumber > 0 And MaxPageNumber < lCount Then lCount = MaxPageNumber
         For i As Integer = 1 To lCount
-            pNames.Add("Page " & i)
+            pNames.Add("Page " & i & " (" & i & ")")
         Next
         GetTemplatePageNames = pNames
     End Function

@@ -665,6 +665,7 @@ Friend Class frmPrint
                             pPrinter.Paper.Orientation = pPageLayout.Page.Orientation
 
                             sSectionKey = pMyMapFrameAndLayoutManager.ParentSectionKey(sThisPageLayout)
+                            sBookKey = pMyMapFrameAndLayoutManager.ParentBookKey(sSectionKey)
                             iStartingPageNum = pMyMapFrameAndLayoutManager.SectionStartingPageNumber(sSectionKey)
 
                             pMyPageRenderer.SetLayoutToPage(iLayoutPageNumber)

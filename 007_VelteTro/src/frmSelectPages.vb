@@ -430,7 +430,7 @@ Friend Class frmSelectPages
 		Dim pMxDoc As IMxDocument
 		Dim pPageLayout As IPageLayout
 
-		If cmbSelSection.Text = "<None>" Or Len(cmbSelSection.Text) = 0 Then
+		If CmbSelTemplate.Text = "<None>" Or Len(CmbSelTemplate.Text) = 0 Then
 			cmbSelMapSeriesFrame.Items.Clear()
 			cmbSelMapSeriesFrame.Items.Add("<None>")
 			m_pMapSeriesFrames = New Collection
@@ -479,7 +479,7 @@ Friend Class frmSelectPages
 		Dim pMxDoc As IMxDocument
 		Dim pPageLayout As IPageLayout
 
-		If cmbSection.Text = "<None>" Or Len(cmbSection.Text) = 0 Then
+		If CmbTemplate.Text = "<None>" Or Len(CmbTemplate.Text) = 0 Then
 			cmbMapSeriesFrame.Items.Clear()
 			cmbMapSeriesFrame.Items.Add("<None>")
 			m_pMapSeriesFrames = New Collection
@@ -1032,12 +1032,12 @@ Friend Class frmSelectPages
         Else
             TempPgList = ""
             ' PageNumber2 and PageNumber3 are the start and end of the open run. PageNumber1 is
-            ' the previous value. PageNumber5 is the end of the last run already written. Each
-            ' value starts as the first item.
+            ' the previous value. PageNumber5 is the end of the last run already written (0 while
+            ' none is). The others start as the first item.
             PageNumber1 = (lstSorter.Items(0).ToString)
             PageNumber2 = PageNumber1
             PageNumber3 = PageNumber1
-            PageNumber5 = PageNumber1
+            PageNumber5 = 0
             For i = 0 To lstSorter.Items.Count - 1
                 PageNumber4 = (lstSorter.Items.Item(i).ToString)
                 If PageNumber4 <> PageNumber1 Then

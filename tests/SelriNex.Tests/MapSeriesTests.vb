@@ -238,7 +238,7 @@ Public Class MapSeriesTests
             CType(props, IPropertySet).SetProperty("StartingPage", 3)
 
             Assert.Equal(6, series.TemplatePageCount("SeriesLayout1"))
-            Assert.Equal({"Page 1", "Page 2"}, series.PartialTemplatePageNames("SeriesLayout1", 2).Cast(Of String)())
+            Assert.Equal({"Page 1 (1)", "Page 2 (2)"}, series.PartialTemplatePageNames("SeriesLayout1", 2).Cast(Of String)())
             Assert.Equal(6, series.TemplatePageNames("SeriesLayout1").Count)
             series.SetTemplateDefaultPage("SeriesLayout1", 4)
             Assert.Equal(4, series.TemplateDefaultPage("SeriesLayout1"))

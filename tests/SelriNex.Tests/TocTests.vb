@@ -17,7 +17,8 @@ Public Class TocTests
     Friend Const TocWindowID As String = "{F5B05993-4898-461E-BD8C-DC3A3B13E47C}"
 
     ''' <summary>
-    ''' A started host on a document of three page layouts (the first shown), two series layouts and two books: "Atlas"
+    ''' A started host on a document of three page layouts (the first shown), two series layouts ("Road Series" a map
+    ''' series over the four sheets) and two books: "Atlas"
     ''' with section "Sheets" (templates "Sheet", a map series of 4 sheets; "Cover"; "Key", a series of 2 sheets) and
     ''' section "Appendix" (template "Notes"); "Guide" with section "Main" (template "Plan").
     ''' </summary>
@@ -74,7 +75,7 @@ Public Class TocTests
             Dim file As New DocumentFile() With {.PageLayout = pageLayouts(0), .FocusMap = pageLayouts(0).FocusMap}
             file.Maps.Add(file.FocusMap)
             file.Streams("FENDEVEXLayouts") = LayoutStream("PageLayout", {"Overview", "Detail", "Index"}, pageLayouts)
-            file.Streams("FENDEVEXSeries") = LayoutStream("SeriesLayout", {"Town Series", "Road Series"}, {MakeLayout("Town Series"), MakeLayout("Road Series")})
+            file.Streams("FENDEVEXSeries") = LayoutStream("SeriesLayout", {"Town Series", "Road Series"}, {MakeLayout("Town Series"), MakeLayout("Road Series", sheets, "")})
 
             Dim books As New VariantStream()
             books.Write(1S)
@@ -205,7 +206,7 @@ Public Class TocTests
             Assert.Equal({1, 3, 5}, f.Toc.TreeNodes.Cast(Of TreeNode)().Select(Function(n) n.ImageIndex))
             Assert.Equal({"PageLayout1=Overview (Active)", "PageLayout2=Detail", "PageLayout3=Index"}, f.Children("PageLayouts"))
             Assert.Equal({"SeriesLayout1=Town Series", "SeriesLayout2=Road Series"}, f.Children("SeriesLayouts"))
-            Assert.Equal({"SeriesLayout1Page1=Page 1"}, f.Children("SeriesLayout1"))
+            Assert.Equal({"SeriesLayout1Page1=Page 1 (1)"}, f.Children("SeriesLayout1"))
             Assert.Equal({"BookLayout1=Atlas", "BookLayout2=Guide"}, f.Children("BookLayouts"))
             Assert.Equal({"BookLayout1Section1=Sheets", "BookLayout1Section2=Appendix"}, f.Children("BookLayout1"))
             ' Book pages under their templates: the template's page and, in brackets, the book page.
