@@ -1636,8 +1636,9 @@ Friend Class frmSelectPages
 
             MapControl1.Refresh()
         Else
-            ' Starts at 1, so layer 0, the index layer, is never removed.
-            For i = 1 To MapControl1.LayerCount - 1
+            ' Runs down to 1, so layer 0, the index layer, is never removed, and a deleted layer
+            ' moves none of those still to be looked at.
+            For i = MapControl1.LayerCount - 1 To 1 Step -1
                 If MapControl1.Layer(i).Name = sLayer Then
                     MapControl1.DeleteLayer(i)
                 End If

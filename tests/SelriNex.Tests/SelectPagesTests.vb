@@ -57,6 +57,13 @@ Public Class SelectPagesTests
         Return frame
     End Function
 
+    ''' <summary>Adds a road across sheets 2 and 3 (x 15 to 25) to the focus map, on top.</summary>
+    Private Shared Sub AddRoad(f As TocTests.Fixture)
+        Dim road = New GeometryFactory().CreateLineString({New Coordinate(15, 5), New Coordinate(25, 5)})
+        NetTopologySuite.IO.Esri.Shapefile.WriteAllFeatures({New NetTopologySuite.Features.Feature(road, New NetTopologySuite.Features.AttributesTable())}, Path.Combine(f.Folder, "roads.shp"))
+        f.App.AddShapefile(Path.Combine(f.Folder, "roads.shp"))
+    End Sub
+
     ''' <summary>The series layout's page nodes checked and unchecked, the layout's node checking all.</summary>
     <Fact>
     Public Sub PagesPickedInTheTree()
@@ -75,11 +82,14 @@ Public Class SelectPagesTests
         End Using
     End Sub
 
-    ''' <summary>Pages double-clicked on the map of the frame's index layer: one page, then two.</summary>
+    ''' <summary>Pages double-clicked on the map of the frame's index layer: one page, then two; the map's other layers
+    ''' shown beside it and taken away again (the first of two).</summary>
     <Fact>
     Public Sub PagesPickedOnTheMap()
         Using f As New TocTests.Fixture(), d As New Answers()
             NameFrame(f, "SeriesLayout2")
+            AddRoad(f)
+            Dim shown As String() = Nothing
             Dim onMap = Sub(s As VelteTro.frmSelectPages, xs As Double())
                             s.SSTab1.SelectedTab = s.TabPage1
                             s.cmbMapSeriesFrame.Text = "Sheets Frame"
@@ -88,7 +98,14 @@ Public Class SelectPagesTests
                             Next
                         End Sub
             Assert.Equal("3", SelectPages(f, d, Sub(s) onMap(s, {25})))
-            Assert.Equal("1,3", SelectPages(f, d, Sub(s) onMap(s, {25, 5})))
+            Assert.Equal("1,3", SelectPages(f, d, Sub(s)
+                                                     onMap(s, {25, 5})
+                                                     s.lstAdditionalLayers.SetItemChecked(0, True)
+                                                     s.lstAdditionalLayers.SetItemChecked(1, True)
+                                                     s.lstAdditionalLayers.SetItemChecked(0, False)
+                                                     shown = Enumerable.Range(0, s.MapControl1.LayerCount).Select(Function(i) s.MapControl1.Layer(i).Name).ToArray()
+                                                 End Sub))
+            Assert.Equal({"sheets", "sheets"}, shown)
             Assert.Empty(d.Captions)
             Assert.Empty(d.Errors)
         End Using
@@ -100,9 +117,7 @@ Public Class SelectPagesTests
     Public Sub PagesBySelectionQueryAndIntersection()
         Using f As New TocTests.Fixture(), d As New Answers()
             Dim frame = NameFrame(f, "SeriesLayout2")
-            Dim road = New GeometryFactory().CreateLineString({New Coordinate(15, 5), New Coordinate(25, 5)})
-            NetTopologySuite.IO.Esri.Shapefile.WriteAllFeatures({New NetTopologySuite.Features.Feature(road, New NetTopologySuite.Features.AttributesTable())}, Path.Combine(f.Folder, "roads.shp"))
-            f.App.AddShapefile(Path.Combine(f.Folder, "roads.shp"))
+            AddRoad(f)
             CType(Enumerable.Range(0, frame.Map.LayerCount).Select(Function(i) frame.Map.Layer(i)).Single(Function(l) l.Name = "sheets"), IFeatureSelection).SelectFeatures(New QueryFilter() With {.WhereClause = "SHEET = 2"}, esriSelectionResultEnum.esriSelectionResultNew, False)
             Dim bySelection = Sub(s As VelteTro.frmSelectPages, choose As Action)
                                   s.SSTab1.SelectedTab = s.TabPage2
