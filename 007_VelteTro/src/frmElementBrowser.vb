@@ -332,10 +332,9 @@ Public Class frmElementBrowser
 
                     If bIsSeriesElement_SE = True Then
 
-                        ' The containing element is stored, not the child whose name is shown.
-                        ' Flash, edit and delete therefore act on the container, and each matching
-                        ' child adds its own row pointing at that same container.
-                        m_pSelriNexElements.Add(pElement)
+                        ' The child whose name is shown is stored, so flash, edit and delete act on
+                        ' it.
+                        m_pSelriNexElements.Add(vElement)
 
                         pElementProps = vElement
                         strElementName_SE = pElementProps.Name
@@ -434,10 +433,8 @@ Public Class frmElementBrowser
 
                     If bIsChildSeriesElement_SE = True Then
 
-                        ' As with enumerated children, the group itself is stored while the row
-                        ' shows the child's name. A group with two matching children yields two
-                        ' rows mapping to the same group.
-                        m_pSelriNexElements.Add(pElement)
+                        ' As with enumerated children, the child is stored.
+                        m_pSelriNexElements.Add(vElement)
 
                         pElementProps = vElement
                         strElementName_SE = pElementProps.Name
@@ -840,6 +837,10 @@ Public Class frmElementBrowser
                     m_pSeriesIndexManager.RemoveSeriesIndexProperties(pGroupElement)
                 End If
 
+            End If
+
+            If m_pAnchorManager.IsAnchorElement(pElement) Then
+                m_pAnchorManager.RemoveAnchorProperties(pElement)
             End If
 
         Next rowElement

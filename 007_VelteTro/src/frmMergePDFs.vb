@@ -85,10 +85,10 @@ fin:
         rowIndexList.Sort()
 
         ' Ascending order lets each moved row pass only rows above it. The later saved indices
-        ' stay valid.
+        ' stay valid. A row with only selected rows above it stays where it is.
         For k = 1 To totalRowSelect
             rowIndex = rowIndexList(k - 1)
-            If rowIndex = 0 Then
+            If rowIndex = k - 1 Then
                 GoTo fin
             End If
             Dim selRow As DataGridViewRow = DataGridViewPDFList.Rows(rowIndex)
@@ -134,10 +134,10 @@ fin:
         rowIndexList.Sort()
 
         ' This walks from the highest index down, so moving a lower row never shifts a row still
-        ' to be moved. The last row is left in place.
+        ' to be moved. A row with only selected rows below it is left in place.
         For k = 1 To totalRowSelect
             rowIndex = rowIndexList(totalRowSelect - k)
-            If rowIndex < DataGridViewPDFList.RowCount - 1 Then
+            If rowIndex < DataGridViewPDFList.RowCount - k Then
                 Dim selRow As DataGridViewRow = DataGridViewPDFList.Rows(rowIndex)
                 Dim values As Object() = New Object() {selRow.Cells(0).Value, selRow.Cells(1).Value}
                 DataGridViewPDFList.Rows.Remove(selRow)

@@ -58,9 +58,9 @@ Public Class CommandTests
         End Sub
     End Class
 
-    ''' <summary>Opens the product menu holding the ProgID's item (its items take their commands' state) and clicks the item, as the user picks it.</summary>
+    ''' <summary>Opens the product menu (or the host's Commands menu) holding the ProgID's item (its items take their commands' state) and clicks the item, as the user picks it.</summary>
     Friend Shared Sub Click(app As MxApplication, progId As String)
-        Dim menu = app.MainForm.ProductMenus.Single(Function(m) m.DropDownItems.ContainsKey(progId))
+        Dim menu = app.MainForm.ProductMenus.Concat({app.MainForm.CommandsMenu}).Single(Function(m) m.DropDownItems.ContainsKey(progId))
         app.MainForm.RefreshMenu(menu)
         Dim item = menu.DropDownItems(progId)
         Assert.True(item.Enabled, progId)
