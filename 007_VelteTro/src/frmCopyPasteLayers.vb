@@ -167,7 +167,7 @@ Friend Class frmCopyPasteLayers
 			m_pTOCLayoutsManager.SetCurrent(m_sActiveKey)
 			m_pTOCLayoutsManager.Activate()
 			If chkShowDataFrames.CheckState = System.Windows.Forms.CheckState.Checked Then
-				tvwLayouts.Nodes(m_sActiveKey).Text = tvwLayouts.Nodes(m_sActiveKey).Text & " (Active)"
+				tvwLayouts.Nodes.Find(m_sActiveKey, True)(0).Text = tvwLayouts.Nodes.Find(m_sActiveKey, True)(0).Text & " (Active)"
 			End If
 		End If
 		

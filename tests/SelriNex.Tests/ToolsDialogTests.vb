@@ -1,0 +1,145 @@
+Imports System.IO
+Imports NetTopologySuite.Geometries
+Imports NetTopologySuite.IO.Esri
+Imports SelriNex.Tests.CommandTests
+Imports NtsFeature = NetTopologySuite.Features.Feature
+
+''' <summary>
+''' The Tools menu's dialogs of part 007 (Copy Layers, Search and Replace Text, Replace Dataset Paths) as the
+''' commands open them, on the TOC tests' document (page, series and book layouts); the dialogs are worked from the
+''' message loop while they wait, their message boxes answered.
+''' </summary>
+Public Class ToolsDialogTests
+
+    ''' <summary>Writes a shapefile of one square at x into the folder (made if missing).</summary>
+    Private Shared Function WriteShapefile(folder As String, name As String, Optional x As Double = 0) As String
+        Directory.CreateDirectory(folder)
+        Dim square = New GeometryFactory().CreatePolygon({New Coordinate(x, 0), New Coordinate(x, 5), New Coordinate(x + 5, 5), New Coordinate(x + 5, 0), New Coordinate(x, 0)})
+        Dim shp = Path.Combine(folder, name & ".shp")
+        Shapefile.WriteAllFeatures({New NtsFeature(square, New NetTopologySuite.Features.AttributesTable(New Dictionary(Of String, Object) From {{"ID", 1}}))}, shp)
+        Return shp
+    End Function
+
+    Private Shared Function FeatureLayerOf(shp As String) As FeatureLayer
+        Return New FeatureLayer() With {.FeatureClass = New ESRI.ArcGIS.Geodatabase.FeatureClass(shp, New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspace(Path.GetDirectoryName(shp)))}
+    End Function
+
+    Private Shared Function Layers(map As IMap) As String()
+        Return Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i).Name).ToArray()
+    End Function
+
+    Private Shared Function FrameMap(layout As IPageLayout) As IMap
+        Return CType(layout, ViewBase).Elements.OfType(Of IMapFrame)().Single().Map
+    End Function
+
+    ''' <summary>Checks the tree's node of the key (the dialog's AfterCheck handler runs as for a click).</summary>
+    Private Shared Sub Check(tree As TreeView, key As String)
+        tree.Nodes.Find(key, True).Single().Checked = True
+    End Sub
+
+    <Fact>
+    Public Sub CopyLayersCopiesTheCheckedLayersIntoTheCheckedLayouts()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim roads = f.App.AddShapefile(WriteShapefile(Path.Combine(f.Folder, "data"), "roads"))
+            f.App.AddShapefile(WriteShapefile(Path.Combine(f.Folder, "data"), "rivers"))
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmCopyPasteLayers)
+                           Check(dialog.tvwLayers, "$$1")
+                           Check(dialog.tvwLayouts, "PageLayout2")
+                           Check(dialog.tvwLayouts, "SeriesLayout1")
+                           dialog.optCopyPositionBottom.Checked = True
+                           dialog.cmdCopy.PerformClick()
+                           dialog.cmdCancel.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.CopyLayers")
+            Assert.Equal({"Can't Undo", "Copy Layers"}, d.Captions)
+            Assert.Empty(d.Errors)
+            Assert.Equal({"roads"}, Layers(FrameMap(f.Pages.Layout("PageLayout2"))))
+            Assert.Equal({"roads"}, Layers(FrameMap(f.Series.Template("SeriesLayout1"))))
+            Assert.NotSame(roads, FrameMap(f.Pages.Layout("PageLayout2")).Layer(0))
+            Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' "Show Maps" lists each layout's maps under it and marks the active one, which is put back (mend: it is looked
+    ''' up below the roots). Copied to only same-named maps, at the source's place, turned off: only the third page
+    ''' layout (its map named as the focus map) gets a copy; the layout active at open gets none.
+    ''' </summary>
+    <Fact>
+    Public Sub ShowMapsListsEachLayoutsMapsAndCopyKeepsToSameNamedMaps()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim data = Path.Combine(f.Folder, "data")
+            f.App.AddShapefile(WriteShapefile(data, "roads"))
+            f.App.AddShapefile(WriteShapefile(data, "rivers"))
+            Dim third = FrameMap(f.Pages.Layout("PageLayout3"))
+            third.Name = "Overview map"
+            third.AddLayer(New FeatureLayer() With {.FeatureClass = CType(f.App.MxDocument.FocusMap.Layer(0), IFeatureLayer).FeatureClass, .Name = "parks"})
+            Dim shown As String() = Nothing
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmCopyPasteLayers)
+                           dialog.chkShowDataFrames.CheckState = CheckState.Checked
+                           shown = {"PageLayout2DATAFRAME0", "BookLayout1Section1Template1DATAFRAME0"}.Select(Function(k) dialog.tvwLayouts.Nodes.Find(k, True).Single().Text).Append(f.Toc.ActiveKey).ToArray()
+                           Check(dialog.tvwLayers, "$$1")
+                           Check(dialog.tvwLayouts, "PageLayouts")
+                           dialog.chkCopySameDataFrameName.Checked = True
+                           dialog.optCopyVisibilityOff.Checked = True
+                           dialog.optCopyPositionRelative.Checked = True
+                           dialog.cmdCopy.PerformClick()
+                           dialog.cmdCancel.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.CopyLayers")
+            Assert.Empty(d.Errors)
+            Assert.Equal({"Detail map", "Sheet map", "PageLayout1"}, shown)
+            third = FrameMap(f.Pages.Layout("PageLayout3"))
+            Assert.Equal({"parks", "roads"}, Layers(third))
+            Assert.False(third.Layer(1).Visible)
+            Assert.Empty(Layers(FrameMap(f.Pages.Layout("PageLayout2"))))
+            Assert.Equal({"rivers", "roads"}, Layers(f.App.MxDocument.FocusMap))
+            Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Replace with the same data source asked for: the old layer inside a group is replaced at its place by a copy of
+    ''' the source keeping its visibility, query and renderer; a same-named layer of another source stays.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplaceLayersMatchesInsideGroupsAndKeepsWhatIsAsked()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim roads = WriteShapefile(Path.Combine(f.Folder, "data"), "roads")
+            CType(f.App.AddShapefile(roads), IFeatureLayerDefinition).DefinitionExpression = "ID = 1"
+            Dim old = FeatureLayerOf(roads)
+            old.Visible = False
+            old.DefinitionExpression = "ID > 0"
+            old.Renderer = New SimpleRenderer() With {.Label = "old roads"}
+            Dim group As New GroupLayer() With {.Name = "Transport"}
+            group.Add(FeatureLayerOf(WriteShapefile(Path.Combine(f.Folder, "data"), "rails")))
+            group.Add(old)
+            FrameMap(f.Pages.Layout("PageLayout2")).AddLayer(group)
+            Dim other = FeatureLayerOf(WriteShapefile(Path.Combine(f.Folder, "other"), "roads"))
+            FrameMap(f.Series.Template("SeriesLayout1")).AddLayer(other)
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmCopyPasteLayers)
+                           Check(dialog.tvwLayers, "$$0")
+                           Check(dialog.tvwLayouts, "PageLayout2")
+                           Check(dialog.tvwLayouts, "SeriesLayout1")
+                           For Each c In {dialog.chkSameSource, dialog.chkKeepVisibility, dialog.chkKeepQuery, dialog.chkKeepLegend}
+                               c.CheckState = CheckState.Checked
+                           Next
+                           dialog.cmdReplace.PerformClick()
+                           dialog.cmdCancel.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.CopyLayers")
+            Assert.Equal({"Can't Undo", "Search and Replace"}, d.Captions)
+            Assert.Empty(d.Errors)
+            group = CType(FrameMap(f.Pages.Layout("PageLayout2")).Layer(0), GroupLayer)
+            Assert.Equal({"roads", "rails"}, Enumerable.Range(0, group.Count).Select(Function(i) group.Layer(i).Name))
+            Dim replaced = CType(group.Layer(0), FeatureLayer)
+            Assert.NotSame(old, replaced)
+            Assert.Equal({"False", "ID > 0", "old roads"}, {replaced.Visible.ToString(), replaced.DefinitionExpression, CType(replaced.Renderer, ISimpleRenderer).Label})
+            Assert.Equal(other.DataSourceName.NameString, CType(FrameMap(f.Series.Template("SeriesLayout1")).Layer(0), IDataLayer).DataSourceName.NameString)
+        End Using
+    End Sub
+
+End Class
