@@ -142,4 +142,76 @@ Public Class ToolsDialogTests
         End Using
     End Sub
 
+    ''' <summary>Sets up the Replace Text dialog: the layouts checked, the kinds of text, the texts and options.</summary>
+    Private Shared Sub ReplaceText(dialog As VelteTro.frmReplaceText, layouts As String(), kinds As CheckBox(), search As String, replace As String, Optional options As CheckBox() = Nothing)
+        For Each k In layouts
+            Check(dialog.tvwLayouts, k)
+        Next
+        For Each c In {dialog.chkTextElements, dialog.chkDataFrames, dialog.chkLayers, dialog.chkLegendSymbols, dialog.chkMatchCase, dialog.chkMatchWord}
+            c.CheckState = If(kinds.Concat(If(options, {})).Contains(c), CheckState.Checked, CheckState.Unchecked)
+        Next
+        dialog.txtSearch.Text = search
+        dialog.txtReplace.Text = replace
+        dialog.cmdReplace.PerformClick()
+        dialog.cmdCancel.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Search and Replace Text in the layouts checked (the shown one among them): text elements, data frame names,
+    ''' layer names and legend labels, each containing the text in any case; the layout shown stays.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplaceTextChangesTextsFrameNamesLayersAndLegendLabels()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim sheet = f.Books.Template("BookLayout1Section1Template1")
+            Dim frame = CType(sheet, ViewBase).Elements.OfType(Of IMapFrame)().Single()
+            CType(frame, IElementProperties).Name = "Sheet frame"
+            Dim layer = CType(frame.Map.Layer(0), FeatureLayer)
+            layer.Renderer = New SimpleRenderer() With {.Label = "Map sheets"}
+            f.App.InsertText("Sheet list")
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplaceText)
+                           ReplaceText(dialog, {"PageLayout1", "BookLayout1Section1Template1"}, {dialog.chkTextElements, dialog.chkDataFrames, dialog.chkLayers, dialog.chkLegendSymbols}, "sheet", "Tile")
+                       End Sub
+            Click(f.App, "VelteTro.ReplaceTextInLayouts")
+            Assert.Equal({"Can't Undo", "Search and Replace"}, d.Captions)
+            Assert.Empty(d.Errors)
+            sheet = f.Books.Template("BookLayout1Section1Template1")
+            frame = CType(sheet, ViewBase).Elements.OfType(Of IMapFrame)().Single()
+            layer = CType(frame.Map.Layer(0), FeatureLayer)
+            Assert.Equal({"Tile", "Tile frame", "Tiles", "Map Tiles"}, {TocTests.Texts(sheet).Single(), CType(frame, IElementProperties).Name, layer.Name, CType(layer.Renderer, ISimpleRenderer).Label})
+            Assert.Contains("Tile list", TocTests.Texts(f.App.MxDocument.PageLayout))
+            Assert.Equal({"Key"}, TocTests.Texts(f.Books.Template("BookLayout1Section1Template3")))
+            Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Match case leaves other cases alone; match full text changes only whole texts; kinds and layouts not checked
+    ''' stay; Replace waits for a search text, a layout and a kind.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplaceTextMatchesCaseAndFullTextInTheCheckedKindsOnly()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim enabled As New List(Of Boolean)
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplaceText)
+                           dialog.txtSearch.Text = "Sheet"
+                           enabled.Add(dialog.cmdReplace.Enabled)
+                           ReplaceText(dialog, {"BookLayout1Section1Template1"}, {dialog.chkTextElements, dialog.chkLayers}, "Sheet", "Tile", {dialog.chkMatchCase})
+                       End Sub
+            Click(f.App, "VelteTro.ReplaceTextInLayouts")
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplaceText)
+                           ReplaceText(dialog, {"BookLayout1Section1Template2", "BookLayout1Section1Template3"}, {dialog.chkTextElements, dialog.chkLayers}, "KEY", "Legend", {dialog.chkMatchWord})
+                       End Sub
+            Click(f.App, "VelteTro.ReplaceTextInLayouts")
+            Assert.Empty(d.Errors)
+            Assert.Equal({False}, enabled)
+            Dim templates = {1, 2, 3}.Select(Function(i) f.Books.Template("BookLayout1Section1Template" & i)).ToArray()
+            Assert.Equal({"Tile", "Cover", "Legend"}, templates.Select(Function(t) TocTests.Texts(t).Single()))
+            Assert.Equal({"sheets", "sheets"}, {templates(0), templates(2)}.Select(Function(t) FrameMap(t).Layer(0).Name))
+        End Using
+    End Sub
+
 End Class
