@@ -329,7 +329,7 @@ ErrorHandler:
 				If TypeOf lay.DataSourceName Is ESRI.ArcGIS.Geodatabase.IDatasetName Then
 					If TypeOf lay Is ESRI.ArcGIS.Carto.IRasterLayer Then
 						pName = lay.DataSourceName
-						s = GetRasterDataSetPath(lay.DataSourceName.NameString)
+						If Len(lay.DataSourceName.NameString) > 0 Then s = GetRasterDataSetPath(lay.DataSourceName.NameString) Else s = ""
 						s = UCase(s)
 						' An empty result from the name string falls back to the layer's file
 						' path, split at its last backslash.
@@ -395,7 +395,7 @@ ErrorHandler:
 								' An empty name string falls back to the file path, which then
 								' needs the folder\file form when rebuilding the name below.
 								If Len(s) = 0 Then
-									s = rasterLayer.FilePath
+									s = UCase(rasterLayer.FilePath)
 								End If
 							Else
 								pName = layerProperties.DataSourceName

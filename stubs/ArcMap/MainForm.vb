@@ -236,6 +236,8 @@ Public Class MainForm
             Dim n = nodes.Add(l.Name)
             n.Tag = l
             n.Checked = l.Visible
+            ' A layer whose data source is missing is marked, as the host marks a broken layer.
+            If TypeOf l Is IDataLayer AndAlso Not l.Valid Then n.Text = "! " & l.Name : n.ForeColor = Color.Red
             Dim c = TryCast(l, ICompositeLayer)
             If c IsNot Nothing Then AddLayerNodes(n.Nodes, Enumerable.Range(0, c.Count).Select(Function(j) c.Layer(j)))
         Next

@@ -214,4 +214,106 @@ Public Class ToolsDialogTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Replace Dataset Paths over all layouts, in layers whose data are missing: the folders are listed (upper case,
+    ''' once each); the layers of the moved folder, in the shown and in another layout, are read from the new one; a
+    ''' layer whose file is not in the new folder takes the new path and stays without data.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplacePathsReconnectsLayersWhoseDataMoved()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            f.App.AddShapefile(WriteShapefile(before, "roads"))
+            f.App.AddShapefile(WriteShapefile(before, "parks"))
+            FrameMap(f.Pages.Layout("PageLayout2")).AddLayer(FeatureLayerOf(WriteShapefile(before, "rivers", 10)))
+            Dim doc = Path.Combine(f.Folder, "moved.mxd")
+            f.App.SaveDocument(doc)
+            Directory.Move(before, after)
+            For Each file In Directory.GetFiles(after, "parks.*")
+                IO.File.Delete(file)
+            Next
+            f.App.OpenDocument(doc)
+            Dim listed As String() = Nothing
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
+                           dialog.OptSearchAll.Checked = True
+                           dialog.CmdListCurrent.PerformClick()
+                           listed = dialog.lstExistingPaths.Items.Cast(Of String)().ToArray()
+                           dialog.txtSearchPath.Text = before
+                           dialog.TxtReplacePath.Text = after
+                           dialog.cmdOK.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            Assert.Empty(d.Errors)
+            Assert.Equal({f.Folder.ToUpper(), before.ToUpper()}, listed)
+            Dim shown = f.App.MxDocument.FocusMap, other = FrameMap(f.Pages.Layout("PageLayout2"))
+            Assert.Equal({"parks", "roads", "rivers"}, {shown.Layer(0), shown.Layer(1), other.Layer(0)}.Select(Function(l) l.Name))
+            Assert.Equal({False, True, True}, {shown.Layer(0), shown.Layer(1), other.Layer(0)}.Select(Function(l) l.Valid))
+            Assert.Equal(Path.Combine(after.ToUpper(), "parks.shp"), CType(shown.Layer(0), IDataLayer).DataSourceName.NameString)
+            Assert.Equal(1, CType(other.Layer(0), IFeatureLayer).FeatureClass.FeatureCount(Nothing))
+            Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A raster layer (held by its file path, the host's form) whose folder moved: listed by its file's folder (mend: an
+    ''' empty name string is not parsed) and reconnected in the new folder (mend: its file path is compared in upper case).
+    ''' </summary>
+    <Fact>
+    Public Sub ReplacePathsReconnectsARasterLayerByItsFilePath()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim hostForm = Function(p As String) "\\" & p.Substring(1).Replace("/"c, "\"c)
+            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            Directory.CreateDirectory(before)
+            IO.File.WriteAllBytes(Path.Combine(before, "dem.tif"), {0})
+            Dim raster As New RasterLayer(hostForm(Path.Combine(before, "dem.tif")))
+            f.App.MxDocument.FocusMap.AddLayer(raster)
+            Directory.Move(before, after)
+            Dim listed As String() = Nothing
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
+                           dialog.CmdListCurrent.PerformClick()
+                           listed = dialog.lstExistingPaths.Items.Cast(Of String)().ToArray()
+                           dialog.txtSearchPath.Text = hostForm(before)
+                           dialog.TxtReplacePath.Text = hostForm(after)
+                           dialog.cmdOK.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            Assert.Empty(d.Errors)
+            Assert.Equal({hostForm(before).ToUpper()}, listed)
+            Assert.True(raster.Valid)
+            Assert.Equal(hostForm(Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Replacing in all matching layers of the shown layout only: its layer with data is read from the new folder
+    ''' (the copy there); another layout's layer keeps its path. Replace waits for a search path.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplacePathsInAllLayersOfTheShownLayoutOnly()
+        Using f As New TocTests.Fixture(), d As New Answers()
+            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            Dim roads = f.App.AddShapefile(WriteShapefile(before, "roads"))
+            WriteShapefile(after, "roads", 10)
+            Dim rivers = FeatureLayerOf(WriteShapefile(before, "rivers"))
+            FrameMap(f.Pages.Layout("PageLayout2")).AddLayer(rivers)
+            Dim enabled As Boolean = True
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
+                           enabled = dialog.cmdOK.Enabled
+                           dialog.OptReplaceAll.Checked = True
+                           dialog.txtSearchPath.Text = before
+                           dialog.TxtReplacePath.Text = after
+                           dialog.cmdOK.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            Assert.Empty(d.Errors)
+            Assert.False(enabled)
+            Assert.Equal(Path.Combine(after.ToUpper(), "roads.shp"), CType(roads, IDataLayer).DataSourceName.NameString)
+            Assert.Equal(10, roads.AreaOfInterest.XMin)
+            Assert.Equal(Path.Combine(before, "rivers.shp"), CType(FrameMap(f.Pages.Layout("PageLayout2")).Layer(0), IDataLayer).DataSourceName.NameString)
+        End Using
+    End Sub
+
 End Class

@@ -1,5 +1,6 @@
 ' Stands in for the host's FeatureLayer coclass (Carto): a feature class drawn with one symbol, filtered by its
-' definition expression, with its selected features. The feature class keeps only its data-source path when serialized.
+' definition expression, with its selected features. The feature class keeps only its data-source path when serialized;
+' a layer whose file is gone when it is read back has no feature class (it is not valid) and keeps its data-source name.
 Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
@@ -77,6 +78,11 @@ Namespace ESRI.ArcGIS.Carto
                 Return False
             End Try
         End Function
+
+        <OnDeserialized>
+        Private Sub DropMissingData(context As StreamingContext)
+            If TryCast(m_featureClass, FeatureClass)?.Missing Then m_featureClass = Nothing
+        End Sub
 
         Public Overrides ReadOnly Property Valid As Boolean
             Get
@@ -206,7 +212,7 @@ Namespace ESRI.ArcGIS.Carto
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)
             Dim sym = TryCast(Symbol, SymbolBase)
-            If sym Is Nothing Then Return
+            If sym Is Nothing OrElse m_featureClass Is Nothing Then Return
             Dim filter As New QueryFilter() With {.WhereClause = m_definition}
             Dim cursor = m_featureClass.Search(filter, False)
             Dim f = cursor.NextFeature()

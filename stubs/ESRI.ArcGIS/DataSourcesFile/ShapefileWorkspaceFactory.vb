@@ -15,7 +15,7 @@ Namespace ESRI.ArcGIS.DataSourcesFile
 
         ''' <summary>Any existing folder is a shapefile workspace.</summary>
         Public Function IsWorkspace(fileName As String) As Boolean Implements IWorkspaceFactory2.IsWorkspace
-            Return IO.Directory.Exists(fileName)
+            Return IO.Directory.Exists(HostFiles.Resolve(fileName))
         End Function
     End Class
 

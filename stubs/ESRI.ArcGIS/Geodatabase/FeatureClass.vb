@@ -1,6 +1,6 @@
 ' Stands in for the host's shapefile feature class and dBASE table (Geodatabase IFeatureClass / ITable):
 ' the records are read with NetTopologySuite.IO.Esri.Shapefile; where clauses go through DataTable.Select.
-' Only the data-source path is serialized; the data are read again after deserialization.
+' Only the data-source path is serialized; the data are read again after deserialization (when the file is still there).
 Imports NetTopologySuite.IO.Esri
 Imports NetTopologySuite.IO.Esri.Dbf
 
@@ -30,9 +30,16 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
+        ''' <summary>Whether the data-source file is gone (the host's form of its path matched without case).</summary>
+        Friend ReadOnly Property Missing As Boolean
+            Get
+                Return Not IO.File.Exists(HostFiles.Resolve(m_path))
+            End Get
+        End Property
+
         <OnDeserialized>
         Private Sub Reopen(context As StreamingContext)
-            Load()
+            If Not Missing Then Load()
         End Sub
 
         Private Sub Load()
@@ -45,7 +52,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             If isShape Then
                 m_fields.Add(New Field("Shape", esriFieldType.esriFieldTypeGeometry))
                 m_table.Columns.Add("Shape", GetType(Object))
-                Using reader = Shapefile.OpenRead(m_path)
+                Using reader = Shapefile.OpenRead(HostFiles.Resolve(m_path))
                     m_shapeType = ShapeTypeOf(reader.ShapeType)
                     AddColumns(reader.Fields)
                     Dim oid = 0
@@ -57,7 +64,7 @@ Namespace ESRI.ArcGIS.Geodatabase
                 End Using
             Else
                 m_shapeType = esriGeometryType.esriGeometryNull
-                Using reader As New DbfReader(m_path)
+                Using reader As New DbfReader(HostFiles.Resolve(m_path))
                     AddColumns(reader.Fields)
                     Dim oid = 0
                     While reader.Read()

@@ -1,5 +1,6 @@
 ' Stands in for the host's RasterDatasetName coclass (Geodatabase IDatasetName / esriSystem IName): a raster dataset's
-' name in its workspace. There are no raster data here, so it cannot be opened.
+' name in its workspace, and the name string set on it (empty unless set). There are no raster data here, so it cannot
+' be opened.
 Namespace ESRI.ArcGIS.Geodatabase
 
     <Serializable>
@@ -8,6 +9,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Private m_name As String = ""
         Private m_workspaceName As IWorkspaceName
+        Private m_nameString As String = ""
 
         Public Property Name As String Implements IDatasetName.Name
             Get
@@ -27,12 +29,13 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Set
         End Property
 
-        ''' <summary>WORKSPACE=folder;RASTERDATASET=name</summary>
+        ''' <summary>As set: WORKSPACE=folder;RASTERDATASET=name, which also sets the workspace folder and the name.</summary>
         Public Property NameString As String Implements IName.NameString
             Get
-                Return "WORKSPACE=" & If(m_workspaceName Is Nothing, "", m_workspaceName.PathName) & ";RASTERDATASET=" & m_name
+                Return m_nameString
             End Get
             Set(value As String)
+                m_nameString = If(value, "")
                 For Each part In If(value, "").Split(";"c)
                     Dim kv = part.Split({"="c}, 2)
                     If kv.Length < 2 Then Continue For

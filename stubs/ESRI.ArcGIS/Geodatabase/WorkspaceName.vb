@@ -27,11 +27,12 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Set
         End Property
 
-        ''' <summary>The factory of the ProgID (a version suffix such as ".1" is ignored); only shapefile workspaces are here.</summary>
+        ''' <summary>The factory of the ProgID (a version suffix such as ".1" is ignored); shapefile and raster workspaces are here.</summary>
         Public ReadOnly Property WorkspaceFactory As IWorkspaceFactory Implements IWorkspaceName.WorkspaceFactory
             Get
                 Dim id = Text.RegularExpressions.Regex.Replace(m_progID, "\.\d+$", "")
                 If id.Equals("esriDataSourcesFile.ShapefileWorkspaceFactory", StringComparison.OrdinalIgnoreCase) Then Return New DataSourcesFile.ShapefileWorkspaceFactory()
+                If id.Equals("esriDataSourcesRaster.RasterWorkspaceFactory", StringComparison.OrdinalIgnoreCase) Then Return New DataSourcesRaster.RasterWorkspaceFactory()
                 Throw New COMException("No workspace factory " & m_progID, &H80040154)
             End Get
         End Property
