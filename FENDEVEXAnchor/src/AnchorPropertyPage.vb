@@ -32,12 +32,11 @@ Public Class AnchorPropertyPage
     End Sub
 
     Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not HasAnchorProperties(obj) Then Return Nothing
-        Return GetAnchorProperties(obj)
+        Return GetElementProperties(obj, ANCHOR_PROPERTIES)
     End Function
 
     Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetAnchorProperties(obj, Properties)
+        SetElementProperties(obj, ANCHOR_PROPERTIES, Properties)
     End Sub
 
 End Class

@@ -43,10 +43,10 @@ Public Class FENDEVEXAnchorManager
 
         Try
             m_bElementSet = False
-            If HasAnchorProperties(Element) = False Then
+            If HasElementProperties(Element, ANCHOR_PROPERTIES) = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXAnchorManager.SetAnchorElement", "Element has no anchor properties.")
             End If
-            pProperties = GetAnchorProperties(Element)
+            pProperties = GetElementProperties(Element, ANCHOR_PROPERTIES)
             m_pElement = Element
             m_sAnchorTo = pProperties.GetProperty("AnchorTo")
             m_sAnchorToPosition = pProperties.GetProperty("AnchorToPosition")
@@ -61,12 +61,12 @@ Public Class FENDEVEXAnchorManager
     End Sub
 
     Public Function IsAnchorElement(ByRef Element As IElement) As Boolean
-        IsAnchorElement = HasAnchorProperties(Element)
+        IsAnchorElement = HasElementProperties(Element, ANCHOR_PROPERTIES)
     End Function
 
     ''' <summary>0 low, 1 medium, 2 high: the renderer anchors high first, low last.</summary>
     Public Function AnchorPriority(ByRef Element As IElement) As Integer
-        AnchorPriority = CInt(GetAnchorProperties(Element).GetProperty("AnchorPriority"))
+        AnchorPriority = CInt(GetElementProperties(Element, ANCHOR_PROPERTIES, "Element has no anchor properties.").GetProperty("AnchorPriority"))
     End Function
 
     ''' <summary>
@@ -78,9 +78,9 @@ Public Class FENDEVEXAnchorManager
         Dim pTarget As IElement
 
         CanAnchor = False
-        If HasAnchorProperties(Element) = False Then Exit Function
+        If HasElementProperties(Element, ANCHOR_PROPERTIES) = False Then Exit Function
         Try
-            sAnchorTo = GetAnchorProperties(Element).GetProperty("AnchorTo")
+            sAnchorTo = GetElementProperties(Element, ANCHOR_PROPERTIES).GetProperty("AnchorTo")
             If sAnchorTo = PAGE_TARGET Then
                 CanAnchor = True
             Else
@@ -97,11 +97,11 @@ Public Class FENDEVEXAnchorManager
     End Function
 
     Public Sub AddAnchorProperties(ByRef Element As IElement, ByRef AnchorProperties As IPropertySet)
-        SetAnchorProperties(Element, AnchorProperties)
+        SetElementProperties(Element, ANCHOR_PROPERTIES, AnchorProperties)
     End Sub
 
     Public Sub RemoveAnchorProperties(ByRef Element As IElement)
-        DeleteAnchorProperties(Element)
+        DeleteElementProperties(Element, ANCHOR_PROPERTIES)
     End Sub
 
     ''' <summary>

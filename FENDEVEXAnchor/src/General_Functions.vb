@@ -4,50 +4,7 @@
 ''' </summary>
 Module General_Functions
 
-    Private Const PROPERTIES_NAME As String = "AnchorProperties"
-
-    ''' <summary>The element's "SelriNexProperties" set; Nothing when it has none and none is to be made.</summary>
-    Private Function SelriNexProperties(ByVal pElementProperties As IElementProperties, ByVal bCreate As Boolean) As IPropertySet
-        Dim pCustomProperties As IPropertySet
-
-        SelriNexProperties = Nothing
-        If Not TypeOf pElementProperties.CustomProperty Is IPropertySet Then
-            If Not bCreate Then Exit Function
-            pElementProperties.CustomProperty = New PropertySet
-        End If
-        pCustomProperties = pElementProperties.CustomProperty
-        ' A missing key raises inside GetProperty.
-        Try
-            SelriNexProperties = pCustomProperties.GetProperty("SelriNexProperties")
-        Catch ex As Exception
-            SelriNexProperties = Nothing
-        End Try
-        If SelriNexProperties Is Nothing And bCreate Then
-            SelriNexProperties = New PropertySet
-            pCustomProperties.SetProperty("SelriNexProperties", SelriNexProperties)
-        End If
-    End Function
-
-    Public Function HasAnchorProperties(ByVal obj As Object) As Boolean
-        Dim pSelriNexProperties As IPropertySet
-
-        HasAnchorProperties = False
-        If Not TypeOf obj Is IElementProperties Then Exit Function
-        pSelriNexProperties = SelriNexProperties(obj, False)
-        If pSelriNexProperties Is Nothing Then Exit Function
-        Try
-            HasAnchorProperties = TypeOf pSelriNexProperties.GetProperty(PROPERTIES_NAME) Is IPropertySet
-        Catch ex As Exception
-            HasAnchorProperties = False
-        End Try
-    End Function
-
-    Public Function GetAnchorProperties(ByVal pElement As IElement) As IPropertySet
-        If HasAnchorProperties(pElement) = False Then
-            Err.Raise(vbObjectError + 513, "AnchorProperties.GetAnchorProperties", "Element has no anchor properties.")
-        End If
-        GetAnchorProperties = SelriNexProperties(pElement, False).GetProperty(PROPERTIES_NAME)
-    End Function
+    Public Const ANCHOR_PROPERTIES As String = "AnchorProperties"
 
     ''' <summary>
     ''' The defaults of a new anchor: low priority, the element's top left corner on the page's
@@ -72,17 +29,6 @@ Module General_Functions
         pPropertySet.SetProperty("MirrorEvenPages", False)
         NewAnchorProperties = pPropertySet
     End Function
-
-    ''' <summary>Stores the set under "AnchorProperties", replacing any earlier one; other keys are kept.</summary>
-    Public Sub SetAnchorProperties(ByVal pElement As IElement, ByVal pProperties As IPropertySet)
-        SelriNexProperties(pElement, True).SetProperty(PROPERTIES_NAME, pProperties)
-    End Sub
-
-    Public Sub DeleteAnchorProperties(ByVal pElement As IElement)
-        If HasAnchorProperties(pElement) Then
-            SelriNexProperties(pElement, False).RemoveProperty(PROPERTIES_NAME)
-        End If
-    End Sub
 
     ''' <summary>
     ''' The element of the name on the running application's page layout (the one the page
@@ -110,12 +56,6 @@ Module General_Functions
             End If
             pElement = pGraphicsContainer.Next
         Loop
-    End Function
-
-    Public Function ActivePageLayout() As IPageLayout
-        Dim pMxDoc As IMxDocument
-        pMxDoc = CreateObject("esriFramework.AppRef").Document
-        ActivePageLayout = pMxDoc.PageLayout
     End Function
 
 End Module

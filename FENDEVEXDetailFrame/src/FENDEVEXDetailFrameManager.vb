@@ -41,7 +41,7 @@ Public Class FENDEVEXDetailFrameManager
 
         Try
             m_bDetailFrameSet = False
-            pProperties = GetDetailFrameProperties(DetailFrame)
+            pProperties = GetElementProperties(DetailFrame, DETAILFRAME_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.SetDetailFrame", "Group element has no detail frame properties.")
             End If
@@ -60,7 +60,7 @@ Public Class FENDEVEXDetailFrameManager
     End Sub
 
     Public Function IsDetailFrameElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsDetailFrameElement = HasDetailFrameProperties(GroupElement)
+        IsDetailFrameElement = HasElementProperties(GroupElement, DETAILFRAME_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetDetailFrame: the element has detail frame properties whose map series frame and detail layer exist.</summary>
@@ -70,7 +70,7 @@ Public Class FENDEVEXDetailFrameManager
         Dim pLayer As IFeatureLayer = Nothing
 
         CanDrawDetails = False
-        pProperties = GetDetailFrameProperties(DetailFrame)
+        pProperties = GetElementProperties(DetailFrame, DETAILFRAME_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawDetails = Len(FindSources(pProperties, pMapFrame, pLayer)) = 0
@@ -202,13 +202,13 @@ Public Class FENDEVEXDetailFrameManager
     End Function
 
     Public Sub AddDetailFrameProperties(ByRef GroupElement As IGroupElement, ByRef DetailFrameProperties As IPropertySet)
-        If Not SetDetailFrameProperties(GroupElement, DetailFrameProperties) Then
+        If Not SetElementProperties(GroupElement, DETAILFRAME_PROPERTIES, DetailFrameProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.AddDetailFrameProperties", "Error attempting to set detail frame properties.")
         End If
     End Sub
 
     Public Sub RemoveDetailFrameProperties(ByRef GroupElement As IGroupElement)
-        DeleteDetailFrameProperties(GroupElement)
+        DeleteElementProperties(GroupElement, DETAILFRAME_PROPERTIES)
     End Sub
 
 End Class

@@ -37,7 +37,7 @@ Public Class FENDEVEXDynamicLegendManager
 
         Try
             m_bElementSet = False
-            pProperties = GetDynamicLegendProperties(GroupElement)
+            pProperties = GetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES, "Element has no dynamic legend properties.")
             m_sMapSeriesFrameName = pProperties.GetProperty("MapSeriesFrameName")
             m_pGroupElement = GroupElement
             m_bElementSet = True
@@ -47,7 +47,7 @@ Public Class FENDEVEXDynamicLegendManager
     End Sub
 
     Public Function IsDynamicLegendElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsDynamicLegendElement = HasDynamicLegendProperties(GroupElement)
+        IsDynamicLegendElement = HasElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES)
     End Function
 
     ''' <summary>
@@ -56,9 +56,9 @@ Public Class FENDEVEXDynamicLegendManager
     ''' </summary>
     Public Function CanDrawDynamicLegend(ByRef GroupElement As IGroupElement) As Boolean
         CanDrawDynamicLegend = False
-        If HasDynamicLegendProperties(GroupElement) = False Then Exit Function
+        If HasElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES) = False Then Exit Function
         Try
-            CanDrawDynamicLegend = Not FindMapSeriesFrame(GetDynamicLegendProperties(GroupElement).GetProperty("MapSeriesFrameName")) Is Nothing
+            CanDrawDynamicLegend = Not FindMapSeriesFrame(GetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES).GetProperty("MapSeriesFrameName")) Is Nothing
         Catch ex As Exception
             CanDrawDynamicLegend = False
         End Try
@@ -69,13 +69,13 @@ Public Class FENDEVEXDynamicLegendManager
     End Function
 
     Public Sub AddDynamicLegendProperties(ByRef GroupElement As IGroupElement, ByRef DynamicLegendProperties As IPropertySet)
-        If Not SetDynamicLegendProperties(GroupElement, DynamicLegendProperties) Then
+        If Not SetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES, DynamicLegendProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXDynamicLegendManager.AddDynamicLegendProperties", "Error attempting to set dynamic legend properties.")
         End If
     End Sub
 
     Public Sub RemoveDynamicLegendProperties(ByRef GroupElement As IGroupElement)
-        DeleteDynamicLegendProperties(GroupElement)
+        DeleteElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES)
     End Sub
 
     ''' <summary>
@@ -155,17 +155,13 @@ Public Class FENDEVEXDynamicLegendManager
     ''' element name; with no name, the first one that can draw pages.
     ''' </summary>
     Private Function FindMapSeriesFrame(ByVal sName As String) As IMapFrame
-        Dim pApplication As IApplication
-        Dim pMxDocument As IMxDocument
         Dim pGraphicsContainer As IGraphicsContainer
         Dim pElement As IElement
         Dim pGroupElement As IGroupElement
         Dim i As Integer
 
         FindMapSeriesFrame = Nothing
-        pApplication = CreateObject("esriFramework.AppRef")
-        pMxDocument = pApplication.Document
-        pGraphicsContainer = pMxDocument.PageLayout
+        pGraphicsContainer = ActivePageLayout()
         pGraphicsContainer.Reset()
         pElement = pGraphicsContainer.Next
         Do Until pElement Is Nothing
@@ -204,8 +200,6 @@ Public Class FENDEVEXDynamicLegendManager
     ''' where that many would not fit in the box.
     ''' </summary>
     Private Sub DrawEntries(ByRef pSymbols As List(Of ISymbol), ByRef pLabels As List(Of String))
-        Dim pApplication As IApplication
-        Dim pMxDocument As IMxDocument
         Dim pBox As IEnvelope
         Dim pElement As IElement
         Dim pPatch As IEnvelope
@@ -230,12 +224,10 @@ Public Class FENDEVEXDynamicLegendManager
         If pBox Is Nothing Then pBox = CType(m_pGroupElement, IElement).Geometry.Envelope
         If pSymbols.Count = 0 Then Exit Sub
 
-        pApplication = CreateObject("esriFramework.AppRef")
-        pMxDocument = pApplication.Document
         pTextSymbol = New TextSymbol
         pTextSymbol.HorizontalAlignment = esriTextHorizontalAlignment.esriTHALeft
         pTextSymbol.VerticalAlignment = esriTextVerticalAlignment.esriTVACenter
-        dRowHeight = CType(pMxDocument.PageLayout, IActiveView).ScreenDisplay.DisplayTransformation.FromPoints(pTextSymbol.Size * 2)
+        dRowHeight = CType(ActivePageLayout(), IActiveView).ScreenDisplay.DisplayTransformation.FromPoints(pTextSymbol.Size * 2)
         If dRowHeight * pSymbols.Count > pBox.Height Then dRowHeight = pBox.Height / pSymbols.Count
         dGap = dRowHeight / 5
 

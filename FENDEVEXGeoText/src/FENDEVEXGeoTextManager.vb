@@ -43,7 +43,7 @@ Public Class FENDEVEXGeoTextManager
 
         Try
             Reset()
-            pProperties = GetGeoTextProperties(TextElement)
+            pProperties = GetElementProperties(TextElement, GEOTEXT_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXGeoTextManager.SetTextElement", "Text element has no geo-text properties.")
             End If
@@ -61,7 +61,7 @@ Public Class FENDEVEXGeoTextManager
     End Sub
 
     Public Function IsGeoTextElement(ByRef TextElement As ITextElement) As Boolean
-        IsGeoTextElement = HasGeoTextProperties(TextElement)
+        IsGeoTextElement = HasElementProperties(TextElement, GEOTEXT_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetTextElement: the element has geo-text properties whose data frame, layer and field exist.</summary>
@@ -72,7 +72,7 @@ Public Class FENDEVEXGeoTextManager
         Dim lFieldIndex As Integer
 
         CanDrawText = False
-        pProperties = GetGeoTextProperties(TextElement)
+        pProperties = GetElementProperties(TextElement, GEOTEXT_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawText = Len(FindSources(pProperties, pMapFrame, pLayer, lFieldIndex)) = 0
@@ -143,13 +143,13 @@ Public Class FENDEVEXGeoTextManager
     End Function
 
     Public Sub AddGeoTextProperties(ByRef TextElement As ITextElement, ByRef GeoTextProperties As IPropertySet)
-        If Not SetGeoTextProperties(TextElement, GeoTextProperties) Then
+        If Not SetElementProperties(TextElement, GEOTEXT_PROPERTIES, GeoTextProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXGeoTextManager.AddGeoTextProperties", "Error attempting to set geo-text properties.")
         End If
     End Sub
 
     Public Sub RemoveGeoTextProperties(ByRef TextElement As ITextElement)
-        DeleteGeoTextProperties(TextElement)
+        DeleteElementProperties(TextElement, GEOTEXT_PROPERTIES)
     End Sub
 
 End Class

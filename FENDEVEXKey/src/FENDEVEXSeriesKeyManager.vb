@@ -38,10 +38,10 @@ Public Class FENDEVEXSeriesKeyManager
 
         Try
             m_bKeyFrameSet = False
-            If HasKeyProperties(MapFrame) = False Then
+            If HasElementProperties(MapFrame, SERIESKEY_PROPERTIES) = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.SetKeyFrame", "MapFrame has no series key properties.")
             End If
-            pProperties = GetKeyProperties(MapFrame)
+            pProperties = GetElementProperties(MapFrame, SERIESKEY_PROPERTIES)
             m_pMapFrame = MapFrame
             sIndexLayerName = pProperties.GetProperty("IndexLayerName")
             m_bAutoRefresh = pProperties.GetProperty("AutoRefresh")
@@ -56,7 +56,7 @@ Public Class FENDEVEXSeriesKeyManager
     End Sub
 
     Public Function IsSeriesKeyFrame(ByRef MapFrame As IMapFrame) As Boolean
-        IsSeriesKeyFrame = HasKeyProperties(MapFrame)
+        IsSeriesKeyFrame = HasElementProperties(MapFrame, SERIESKEY_PROPERTIES)
     End Function
 
     ''' <summary>
@@ -67,9 +67,9 @@ Public Class FENDEVEXSeriesKeyManager
         Dim pIndexLayer As IFeatureLayer
 
         CanDrawKeyMap = False
-        If HasKeyProperties(MapFrame) = False Then Exit Function
+        If HasElementProperties(MapFrame, SERIESKEY_PROPERTIES) = False Then Exit Function
         Try
-            pIndexLayer = FindFeatureLayer(CStr(GetKeyProperties(MapFrame).GetProperty("IndexLayerName")), MapFrame.Map)
+            pIndexLayer = FindFeatureLayer(CStr(GetElementProperties(MapFrame, SERIESKEY_PROPERTIES).GetProperty("IndexLayerName")), MapFrame.Map)
             If pIndexLayer Is Nothing Then Exit Function
             If pIndexLayer.FeatureClass Is Nothing Then Exit Function
             CanDrawKeyMap = pIndexLayer.FeatureClass.FeatureCount(LayerFilter(pIndexLayer)) > 0
@@ -83,11 +83,11 @@ Public Class FENDEVEXSeriesKeyManager
     End Function
 
     Public Sub AddKeyProperties(ByRef MapFrame As IMapFrame, ByRef KeyProperties As IPropertySet)
-        SetKeyProperties(MapFrame, KeyProperties)
+        SetElementProperties(MapFrame, SERIESKEY_PROPERTIES, KeyProperties)
     End Sub
 
     Public Sub RemoveKeyProperties(ByRef MapFrame As IMapFrame)
-        DeleteKeyProperties(MapFrame)
+        DeleteElementProperties(MapFrame, SERIESKEY_PROPERTIES)
     End Sub
 
     Private Sub CheckKeyFrameSet(ByVal sMember As String)

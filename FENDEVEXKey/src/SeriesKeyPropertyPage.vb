@@ -32,12 +32,12 @@ Public Class SeriesKeyPropertyPage
     End Sub
 
     Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not HasKeyProperties(obj) Then Return Nothing
-        Return GetKeyProperties(obj)
+        If Not TypeOf obj Is IMapFrame Then Return Nothing
+        Return GetElementProperties(obj, SERIESKEY_PROPERTIES)
     End Function
 
     Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetKeyProperties(obj, Properties)
+        SetElementProperties(obj, SERIESKEY_PROPERTIES, Properties)
     End Sub
 
 End Class

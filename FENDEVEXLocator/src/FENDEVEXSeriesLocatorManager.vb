@@ -38,10 +38,10 @@ Public Class FENDEVEXSeriesLocatorManager
 
         Try
             m_bMapFrameSet = False
-            If HasLocatorProperties(MapFrame) = False Then
+            If HasElementProperties(MapFrame, LOCATOR_PROPERTIES) = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLocatorManager.SetMapFrame", "MapFrame has no series locator properties.")
             End If
-            pProperties = GetLocatorProperties(MapFrame)
+            pProperties = GetElementProperties(MapFrame, LOCATOR_PROPERTIES)
             m_pMapFrame = MapFrame
             m_sParentMapSeriesFrameName = pProperties.GetProperty("ParentMapSeriesFrameName")
             m_bHideMap = pProperties.GetProperty("HideMap")
@@ -52,7 +52,7 @@ Public Class FENDEVEXSeriesLocatorManager
     End Sub
 
     Public Function IsSeriesLocatorFrame(ByRef MapFrame As IMapFrame) As Boolean
-        IsSeriesLocatorFrame = HasLocatorProperties(MapFrame)
+        IsSeriesLocatorFrame = HasElementProperties(MapFrame, LOCATOR_PROPERTIES)
     End Function
 
     ''' <summary>
@@ -64,9 +64,9 @@ Public Class FENDEVEXSeriesLocatorManager
         Dim pMapSeriesManager As FENDEVEXMapSeriesManager
 
         CanDrawMap = False
-        If HasLocatorProperties(MapFrame) = False Then Exit Function
+        If HasElementProperties(MapFrame, LOCATOR_PROPERTIES) = False Then Exit Function
         Try
-            pParent = FindMapFrame(CStr(GetLocatorProperties(MapFrame).GetProperty("ParentMapSeriesFrameName")))
+            pParent = FindMapFrame(CStr(GetElementProperties(MapFrame, LOCATOR_PROPERTIES).GetProperty("ParentMapSeriesFrameName")), ActivePageLayout())
             If pParent Is Nothing Or pParent Is MapFrame Then Exit Function
             pMapSeriesManager = New FENDEVEXMapSeriesManager
             CanDrawMap = pMapSeriesManager.CanDrawPages(pParent)
@@ -80,11 +80,11 @@ Public Class FENDEVEXSeriesLocatorManager
     End Function
 
     Public Sub AddLocatorProperties(ByRef MapFrame As IMapFrame, ByRef LocatorProperties As IPropertySet)
-        SetLocatorProperties(MapFrame, LocatorProperties)
+        SetElementProperties(MapFrame, LOCATOR_PROPERTIES, LocatorProperties)
     End Sub
 
     Public Sub RemoveLocatorProperties(ByRef MapFrame As IMapFrame)
-        DeleteLocatorProperties(MapFrame)
+        DeleteElementProperties(MapFrame, LOCATOR_PROPERTIES)
     End Sub
 
     Private Sub CheckMapFrameSet(ByVal sMember As String)
@@ -104,7 +104,7 @@ Public Class FENDEVEXSeriesLocatorManager
     Public ReadOnly Property ParentMapSeriesFrame() As IMapFrame
         Get
             CheckMapFrameSet("ParentMapSeriesFrame")
-            ParentMapSeriesFrame = FindMapFrame(m_sParentMapSeriesFrameName)
+            ParentMapSeriesFrame = FindMapFrame(m_sParentMapSeriesFrameName, ActivePageLayout())
         End Get
     End Property
 
@@ -131,7 +131,7 @@ Public Class FENDEVEXSeriesLocatorManager
 
         Try
             CheckMapFrameSet("SetMapToPageNumber")
-            pParent = FindMapFrame(m_sParentMapSeriesFrameName)
+            pParent = FindMapFrame(m_sParentMapSeriesFrameName, ActivePageLayout())
             If pParent Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLocatorManager.SetMapToPageNumber", "Parent map series frame '" & m_sParentMapSeriesFrameName & "' not found on the layout.")
             End If

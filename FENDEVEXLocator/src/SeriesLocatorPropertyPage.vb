@@ -32,12 +32,12 @@ Public Class SeriesLocatorPropertyPage
     End Sub
 
     Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not HasLocatorProperties(obj) Then Return Nothing
-        Return GetLocatorProperties(obj)
+        If Not TypeOf obj Is IMapFrame Then Return Nothing
+        Return GetElementProperties(obj, LOCATOR_PROPERTIES)
     End Function
 
     Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetLocatorProperties(obj, Properties)
+        SetElementProperties(obj, LOCATOR_PROPERTIES, Properties)
     End Sub
 
 End Class

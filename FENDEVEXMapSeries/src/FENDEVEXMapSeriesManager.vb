@@ -63,11 +63,11 @@ Public Class FENDEVEXMapSeriesManager
 
         Try
             m_bMapFrameSet = False
-            If HasMapSeriesProperties(MapFrame) = False Then
+            If HasElementProperties(MapFrame, MAPSERIES_PROPERTIES) = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXMapSeriesManager.SetMapFrame", "MapFrame has no map series properties.")
             End If
             m_pMapFrame = MapFrame
-            m_pMapSeriesProperties = GetSeriesProperties(MapFrame)
+            m_pMapSeriesProperties = GetElementProperties(MapFrame, MAPSERIES_PROPERTIES)
 
             lVersion = m_pMapSeriesProperties.GetProperty("Version")
             sIndexLayerName = m_pMapSeriesProperties.GetProperty("IndexLayerName")
@@ -102,7 +102,7 @@ Public Class FENDEVEXMapSeriesManager
     End Sub
 
     Public Function IsMapSeriesFrame(ByRef MapFrame As IMapFrame) As Boolean
-        IsMapSeriesFrame = HasMapSeriesProperties(MapFrame)
+        IsMapSeriesFrame = HasElementProperties(MapFrame, MAPSERIES_PROPERTIES)
     End Function
 
     ''' <summary>
@@ -115,9 +115,9 @@ Public Class FENDEVEXMapSeriesManager
         Dim pQueryFilter As IQueryFilter
 
         CanDrawPages = False
-        If HasMapSeriesProperties(MapFrame) = False Then Exit Function
+        If HasElementProperties(MapFrame, MAPSERIES_PROPERTIES) = False Then Exit Function
         Try
-            pProperties = GetSeriesProperties(MapFrame)
+            pProperties = GetElementProperties(MapFrame, MAPSERIES_PROPERTIES)
             pIndexLayer = FindFeatureLayer(CStr(pProperties.GetProperty("IndexLayerName")), MapFrame.Map)
             If pIndexLayer Is Nothing Then Exit Function
             If pIndexLayer.FeatureClass Is Nothing Then Exit Function
@@ -136,13 +136,13 @@ Public Class FENDEVEXMapSeriesManager
     End Function
 
     Public Sub AddSeriesProperties(ByRef MapFrame As IMapFrame, ByRef SeriesProperties As IPropertySet)
-        If Not SetSeriesProperties(MapFrame, SeriesProperties) Then
+        If Not SetElementProperties(MapFrame, MAPSERIES_PROPERTIES, SeriesProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXMapSeriesManager.AddSeriesProperties", "Error attempting to set map series properties.")
         End If
     End Sub
 
     Public Sub RemoveSeriesProperties(ByRef MapFrame As IMapFrame)
-        DeleteSeriesProperties(MapFrame)
+        DeleteElementProperties(MapFrame, MAPSERIES_PROPERTIES)
     End Sub
 
     ''' <summary>

@@ -47,7 +47,7 @@ Public Class FENDEVEXPageIndexManager
 
         Try
             Reset()
-            pProperties = GetPageIndexProperties(IndexElement)
+            pProperties = GetElementProperties(IndexElement, PAGEINDEX_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.SetIndexElement", "Group element has no page index properties.")
             End If
@@ -73,7 +73,7 @@ Public Class FENDEVEXPageIndexManager
     End Sub
 
     Public Function IsPageIndexElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsPageIndexElement = HasPageIndexProperties(GroupElement)
+        IsPageIndexElement = HasElementProperties(GroupElement, PAGEINDEX_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetIndexElement: the element has page index properties naming a map series frame of the layout that can draw pages.</summary>
@@ -82,7 +82,7 @@ Public Class FENDEVEXPageIndexManager
         Dim sProblem As String = ""
 
         CanDrawIndex = False
-        pProperties = GetPageIndexProperties(IndexElement)
+        pProperties = GetElementProperties(IndexElement, PAGEINDEX_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawIndex = Not FindSeriesFrame(pProperties, sProblem) Is Nothing
@@ -104,20 +104,6 @@ Public Class FENDEVEXPageIndexManager
             sProblem = "Data frame '" & sName & "' is no map series frame that can draw pages."
         Else
             FindSeriesFrame = pMapFrame
-        End If
-    End Function
-
-    ''' <summary>The page name field the series sets (version 3 series properties with SetPageName); "" for none.</summary>
-    Private Function SeriesPageNameField(ByRef pMapFrame As IMapFrame) As String
-        Dim pSelriNexProperties As IPropertySet
-        Dim pSeriesProperties As IPropertySet
-
-        SeriesPageNameField = ""
-        pSelriNexProperties = CType(CType(pMapFrame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties")
-        pSeriesProperties = pSelriNexProperties.GetProperty("MapSeriesProperties")
-        If pSeriesProperties.GetProperty("Version") < 3 Then Exit Function
-        If pSeriesProperties.GetProperty("SetPageName") = True And pSeriesProperties.GetProperty("PageNameFieldName") <> "<None>" Then
-            SeriesPageNameField = pSeriesProperties.GetProperty("PageNameFieldName")
         End If
     End Function
 
@@ -227,13 +213,13 @@ Public Class FENDEVEXPageIndexManager
     End Function
 
     Public Sub AddPageIndexProperties(ByRef GroupElement As IGroupElement, ByRef PageIndexProperties As IPropertySet)
-        If Not SetPageIndexProperties(GroupElement, PageIndexProperties) Then
+        If Not SetElementProperties(GroupElement, PAGEINDEX_PROPERTIES, PageIndexProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.AddPageIndexProperties", "Error attempting to set page index properties.")
         End If
     End Sub
 
     Public Sub RemovePageIndexProperties(ByRef GroupElement As IGroupElement)
-        DeletePageIndexProperties(GroupElement)
+        DeleteElementProperties(GroupElement, PAGEINDEX_PROPERTIES)
     End Sub
 
 End Class

@@ -33,11 +33,11 @@ Public Class PageIndexPropertyPage
 
     Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
         If Not TypeOf obj Is IGroupElement Then Return Nothing
-        Return GetPageIndexProperties(obj)
+        Return GetElementProperties(obj, PAGEINDEX_PROPERTIES)
     End Function
 
     Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetPageIndexProperties(obj, Properties)
+        SetElementProperties(obj, PAGEINDEX_PROPERTIES, Properties)
     End Sub
 
 End Class

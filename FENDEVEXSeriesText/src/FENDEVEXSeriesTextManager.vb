@@ -50,7 +50,7 @@ Public Class FENDEVEXSeriesTextManager
 
         Try
             Reset()
-            pProperties = GetSeriesTextProperties(TextElement)
+            pProperties = GetElementProperties(TextElement, SERIESTEXT_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXSeriesTextManager.SetTextElement", "Text element has no series text properties.")
             End If
@@ -90,7 +90,7 @@ Public Class FENDEVEXSeriesTextManager
     End Sub
 
     Public Function IsSeriesTextElement(ByRef TextElement As ITextElement) As Boolean
-        IsSeriesTextElement = HasSeriesTextProperties(TextElement)
+        IsSeriesTextElement = HasElementProperties(TextElement, SERIESTEXT_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetTextElement: the element has series text properties whose source is on the layout and can give its text type.</summary>
@@ -99,7 +99,7 @@ Public Class FENDEVEXSeriesTextManager
         Dim pSource As Object = Nothing
 
         CanDrawText = False
-        pProperties = GetSeriesTextProperties(TextElement)
+        pProperties = GetElementProperties(TextElement, SERIESTEXT_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawText = Len(FindSource(pProperties, pSource)) = 0
@@ -258,13 +258,13 @@ Public Class FENDEVEXSeriesTextManager
     End Function
 
     Public Sub AddSeriesTextProperties(ByRef TextElement As ITextElement, ByRef SeriesTextProperties As IPropertySet)
-        If Not SetSeriesTextProperties(TextElement, SeriesTextProperties) Then
+        If Not SetElementProperties(TextElement, SERIESTEXT_PROPERTIES, SeriesTextProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXSeriesTextManager.AddSeriesTextProperties", "Error attempting to set series text properties.")
         End If
     End Sub
 
     Public Sub RemoveSeriesTextProperties(ByRef TextElement As ITextElement)
-        DeleteSeriesTextProperties(TextElement)
+        DeleteElementProperties(TextElement, SERIESTEXT_PROPERTIES)
     End Sub
 
 End Class

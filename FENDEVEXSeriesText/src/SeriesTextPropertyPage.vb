@@ -33,11 +33,11 @@ Public Class SeriesTextPropertyPage
 
     Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
         If Not TypeOf obj Is ITextElement Then Return Nothing
-        Return GetSeriesTextProperties(obj)
+        Return GetElementProperties(obj, SERIESTEXT_PROPERTIES)
     End Function
 
     Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetSeriesTextProperties(obj, Properties)
+        SetElementProperties(obj, SERIESTEXT_PROPERTIES, Properties)
     End Sub
 
 End Class

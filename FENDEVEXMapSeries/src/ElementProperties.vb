@@ -1,0 +1,164 @@
+''' <summary>
+''' What the engines share: each keeps its properties on the element, whose CustomProperty holds
+''' "SelriNexProperties", which holds one set per engine under the engine's name ("MapSeriesProperties",
+''' "AnchorProperties", ...); and the layout and layers they look things up in. Each engine project
+''' compiles this file (linked from FENDEVEXMapSeries), so the helpers stay Friend to each assembly.
+''' </summary>
+Module ElementProperties
+
+    ''' <summary>The element's "SelriNexProperties" set; made (with the custom property) where missing when bMake.</summary>
+    Private Function SelriNexProperties(ByVal pElement As Object, ByVal bMake As Boolean) As IPropertySet
+        Dim pElementProperties As IElementProperties
+        Dim pCustomProperties As IPropertySet
+
+        SelriNexProperties = Nothing
+        If Not TypeOf pElement Is IElementProperties Then Exit Function
+        pElementProperties = pElement
+        If TypeOf pElementProperties.CustomProperty Is IPropertySet Then
+            pCustomProperties = pElementProperties.CustomProperty
+        ElseIf bMake Then
+            pCustomProperties = New PropertySet
+            pElementProperties.CustomProperty = pCustomProperties
+        Else
+            Exit Function
+        End If
+
+        ' A missing key raises inside GetProperty.
+        Try
+            SelriNexProperties = pCustomProperties.GetProperty("SelriNexProperties")
+        Catch ex As Exception
+            SelriNexProperties = Nothing
+        End Try
+        If SelriNexProperties Is Nothing And bMake Then
+            SelriNexProperties = New PropertySet
+            pCustomProperties.SetProperty("SelriNexProperties", SelriNexProperties)
+        End If
+    End Function
+
+    ''' <summary>The element's set of the name; Nothing when it has none, or the error sMissing raised where one is given.</summary>
+    Public Function GetElementProperties(ByVal pElement As Object, ByVal sName As String, Optional ByVal sMissing As String = "") As IPropertySet
+        Dim pSelriNexProperties As IPropertySet
+
+        GetElementProperties = Nothing
+        pSelriNexProperties = SelriNexProperties(pElement, False)
+        If Not pSelriNexProperties Is Nothing Then
+            Try
+                If TypeOf pSelriNexProperties.GetProperty(sName) Is IPropertySet Then
+                    GetElementProperties = pSelriNexProperties.GetProperty(sName)
+                End If
+            Catch ex As Exception
+                GetElementProperties = Nothing
+            End Try
+        End If
+        If GetElementProperties Is Nothing And Len(sMissing) > 0 Then Err.Raise(vbObjectError + 513, sName, sMissing)
+    End Function
+
+    Public Function HasElementProperties(ByVal pElement As Object, ByVal sName As String) As Boolean
+        HasElementProperties = Not GetElementProperties(pElement, sName) Is Nothing
+    End Function
+
+    ''' <summary>Stores the set under the name, replacing any earlier one; other keys are kept. False where the object has no custom property.</summary>
+    Public Function SetElementProperties(ByVal pElement As Object, ByVal sName As String, ByVal pProperties As IPropertySet) As Boolean
+        Dim pSelriNexProperties As IPropertySet
+
+        SetElementProperties = False
+        pSelriNexProperties = SelriNexProperties(pElement, True)
+        If pSelriNexProperties Is Nothing Then Exit Function
+        pSelriNexProperties.SetProperty(sName, pProperties)
+        SetElementProperties = True
+    End Function
+
+    ''' <summary>Only the set of the name is removed; the "SelriNexProperties" set stays on the element.</summary>
+    Public Sub DeleteElementProperties(ByVal pElement As Object, ByVal sName As String)
+        If HasElementProperties(pElement, sName) Then
+            SelriNexProperties(pElement, False).RemoveProperty(sName)
+        End If
+    End Sub
+
+    ''' <summary>The page layout of the running application's document.</summary>
+    Public Function ActivePageLayout() As IPageLayout
+        Dim pApp As IApplication
+
+        pApp = CreateObject("esriFramework.AppRef")
+        ActivePageLayout = CType(pApp.Document, IMxDocument).PageLayout
+    End Function
+
+    ''' <summary>
+    ''' The map frame of the element name on the layout, at its top level or one level inside group
+    ''' and enum elements; Nothing when there is none.
+    ''' </summary>
+    Public Function FindMapFrame(ByVal sName As String, ByVal PageLayout As IPageLayout) As IMapFrame
+        Dim pGraphicsContainer As IGraphicsContainer
+        Dim pElement As IElement
+        Dim pSubElement As IElement
+        Dim pEnumElement As IEnumElement
+        Dim pGroupElement As IGroupElement
+        Dim i As Integer
+
+        FindMapFrame = Nothing
+        If Len(sName) = 0 Or PageLayout Is Nothing Then Exit Function
+        pGraphicsContainer = PageLayout
+        pGraphicsContainer.Reset()
+        pElement = pGraphicsContainer.Next
+        Do Until pElement Is Nothing
+            If IsMapFrameNamed(pElement, sName) Then Return pElement
+            If TypeOf pElement Is IEnumElement Then
+                pEnumElement = pElement
+                pEnumElement.Reset()
+                pSubElement = pEnumElement.Next
+                Do Until pSubElement Is Nothing
+                    If IsMapFrameNamed(pSubElement, sName) Then Return pSubElement
+                    pSubElement = pEnumElement.Next
+                Loop
+            ElseIf TypeOf pElement Is IGroupElement Then
+                pGroupElement = pElement
+                For i = 0 To pGroupElement.ElementCount - 1
+                    If IsMapFrameNamed(pGroupElement.Element(i), sName) Then Return pGroupElement.Element(i)
+                Next
+            End If
+            pElement = pGraphicsContainer.Next
+        Loop
+    End Function
+
+    Private Function IsMapFrameNamed(ByVal pElement As IElement, ByVal sName As String) As Boolean
+        If Not TypeOf pElement Is IMapFrame Then Return False
+        Return CType(pElement, IElementProperties).Name = sName
+    End Function
+
+    ''' <summary>
+    ''' The first feature layer of the name (case ignored), looking into group layers; Nothing when
+    ''' there is none.
+    ''' </summary>
+    Public Function FindFeatureLayer(ByVal sLayerName As String, ByVal pMap As IMap) As IFeatureLayer
+        Dim pEnumLayer As IEnumLayer
+        Dim pLayer As ILayer
+
+        FindFeatureLayer = Nothing
+        If Len(sLayerName) = 0 Or pMap Is Nothing Then Exit Function
+        pEnumLayer = pMap.Layers(Nothing, True)
+        pEnumLayer.Reset()
+        pLayer = pEnumLayer.Next
+        Do Until pLayer Is Nothing
+            If TypeOf pLayer Is IFeatureLayer Then
+                If UCase(pLayer.Name) = UCase(sLayerName) Then
+                    FindFeatureLayer = pLayer
+                    Exit Function
+                End If
+            End If
+            pLayer = pEnumLayer.Next
+        Loop
+    End Function
+
+    ''' <summary>The page name field a map series frame's series sets (version 3 series properties with SetPageName); "" for none.</summary>
+    Public Function SeriesPageNameField(ByVal pMapFrame As IMapFrame) As String
+        Dim pSeriesProperties As IPropertySet
+
+        SeriesPageNameField = ""
+        pSeriesProperties = GetElementProperties(pMapFrame, "MapSeriesProperties", "MapFrame has no map series properties.")
+        If pSeriesProperties.GetProperty("Version") < 3 Then Exit Function
+        If pSeriesProperties.GetProperty("SetPageName") = True And pSeriesProperties.GetProperty("PageNameFieldName") <> "<None>" Then
+            SeriesPageNameField = pSeriesProperties.GetProperty("PageNameFieldName")
+        End If
+    End Function
+
+End Module
