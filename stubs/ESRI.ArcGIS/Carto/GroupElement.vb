@@ -3,12 +3,10 @@ Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public Class GroupElement
-        Inherits ElementBase
-        Implements IGroupElement, IFrameElement
+        Inherits FrameElementBase
+        Implements IGroupElement
 
         Private ReadOnly m_children As New List(Of IElement)
-        Private m_draftMode As Boolean
-        Private m_border, m_background As Object
 
         Public Sub AddElement(Element As IElement) Implements IGroupElement.AddElement
             m_children.Add(Element)
@@ -77,39 +75,6 @@ Namespace ESRI.ArcGIS.Carto
             Next
             Return e
         End Function
-
-        Public ReadOnly Property [Object] As Object Implements IFrameElement.Object
-            Get
-                Return Nothing
-            End Get
-        End Property
-
-        Public Property DraftMode As Boolean Implements IFrameElement.DraftMode
-            Get
-                Return m_draftMode
-            End Get
-            Set(value As Boolean)
-                m_draftMode = value
-            End Set
-        End Property
-
-        Public Property Border As Object Implements IFrameElement.Border
-            Get
-                Return m_border
-            End Get
-            Set(value As Object)
-                m_border = value
-            End Set
-        End Property
-
-        Public Property Background As Object Implements IFrameElement.Background
-            Get
-                Return m_background
-            End Get
-            Set(value As Object)
-                m_background = value
-            End Set
-        End Property
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)
             Dim e = Bounds(t)

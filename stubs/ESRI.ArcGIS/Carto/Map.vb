@@ -19,12 +19,6 @@ Namespace ESRI.ArcGIS.Carto
         Private m_frameWidthInches As Double
         <NonSerialized> Private m_delayDrawing As Boolean
 
-        Private ReadOnly Property Transformation As DisplayTransformation
-            Get
-                Return CType(m_screenDisplay.DisplayTransformation, DisplayTransformation)
-            End Get
-        End Property
-
         Public Property Name As String Implements IMap.Name
             Get
                 Return m_name
@@ -151,16 +145,6 @@ Namespace ESRI.ArcGIS.Carto
             End Set
         End Property
 
-        ''' <summary>The extent shown: the one set, grown to the shape of the frame that shows it.</summary>
-        Public Overrides Property Extent As IEnvelope
-            Get
-                Return Transformation.FittedBounds
-            End Get
-            Set(value As IEnvelope)
-                Transformation.VisibleBounds = value
-            End Set
-        End Property
-
         ''' <summary>The union of the layers' extents unless set.</summary>
         Public Overrides Property FullExtent As IEnvelope
             Get
@@ -175,23 +159,6 @@ Namespace ESRI.ArcGIS.Carto
                 m_fullExtent = value
             End Set
         End Property
-
-        Private Shared Function MetersPerUnit(u As esriUnits) As Double
-            Select Case u
-                Case esriUnits.esriInches : Return 0.0254
-                Case esriUnits.esriPoints : Return 0.0254 / 72
-                Case esriUnits.esriFeet : Return 0.3048
-                Case esriUnits.esriYards : Return 0.9144
-                Case esriUnits.esriMiles : Return 1609.344
-                Case esriUnits.esriNauticalMiles : Return 1852
-                Case esriUnits.esriMillimeters : Return 0.001
-                Case esriUnits.esriCentimeters : Return 0.01
-                Case esriUnits.esriDecimeters : Return 0.1
-                Case esriUnits.esriKilometers : Return 1000
-                Case esriUnits.esriDecimalDegrees : Return 111319.49
-                Case Else : Return 1
-            End Select
-        End Function
 
         ''' <summary>The size on paper of the frame that shows this map (the host's data view uses its window at 96 dpi).</summary>
         Public Sub SetFrameSize(widthInches As Double, heightInches As Double)
@@ -212,7 +179,7 @@ Namespace ESRI.ArcGIS.Carto
             Get
                 Dim e = Extent
                 If e.IsEmpty Then Return 0
-                Return e.Width * MetersPerUnit(m_mapUnits) / 0.0254 / FrameWidthInches
+                Return e.Width * UnitConverter.MetersPer(m_mapUnits) / 0.0254 / FrameWidthInches
             End Get
             Set(value As Double)
                 Dim e = Extent

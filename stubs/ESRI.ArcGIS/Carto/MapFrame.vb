@@ -3,14 +3,16 @@ Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public Class MapFrame
-        Inherits ElementBase
+        Inherits FrameElementBase
         Implements IMapFrame
 
         Private m_map As IMap
         Private m_extentType As esriExtentTypeEnum = esriExtentTypeEnum.esriExtentDefault
-        Private m_draftMode As Boolean
-        Private m_border As Object = New SimpleLineSymbol()
-        Private m_background As Object = New SimpleFillSymbol() With {.Color = RgbColor.FromRgb(255, 255, 255), .Outline = Nothing}
+
+        Public Sub New()
+            m_border = New SimpleLineSymbol()
+            m_background = New SimpleFillSymbol() With {.Color = RgbColor.FromRgb(255, 255, 255), .Outline = Nothing}
+        End Sub
 
         Public Property Map As IMap Implements IMapFrame.Map
             Get
@@ -65,39 +67,10 @@ Namespace ESRI.ArcGIS.Carto
             End Set
         End Property
 
-        Public ReadOnly Property [Object] As Object Implements IFrameElement.Object
+        Public Overrides ReadOnly Property [Object] As Object
             Get
                 Return m_map
             End Get
-        End Property
-
-        Public Property DraftMode As Boolean Implements IFrameElement.DraftMode
-            Get
-                Return m_draftMode
-            End Get
-            Set(value As Boolean)
-                m_draftMode = value
-            End Set
-        End Property
-
-        ''' <summary>A line symbol drawn round the frame (Nothing for none).</summary>
-        Public Property Border As Object Implements IFrameElement.Border
-            Get
-                Return m_border
-            End Get
-            Set(value As Object)
-                m_border = value
-            End Set
-        End Property
-
-        ''' <summary>A fill symbol drawn behind the map (Nothing for none).</summary>
-        Public Property Background As Object Implements IFrameElement.Background
-            Get
-                Return m_background
-            End Get
-            Set(value As Object)
-                m_background = value
-            End Set
         End Property
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)

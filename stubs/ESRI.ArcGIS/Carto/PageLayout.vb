@@ -20,12 +20,6 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        Private ReadOnly Property Transformation As DisplayTransformation
-            Get
-                Return CType(m_screenDisplay.DisplayTransformation, DisplayTransformation)
-            End Get
-        End Property
-
         Private Function PageEnvelope() As IEnvelope
             Dim w, h As Double
             m_page.QuerySize(w, h)
@@ -56,15 +50,6 @@ Namespace ESRI.ArcGIS.Carto
             Get
                 Return Transformation.Scale / Transformation.Resolution * 100
             End Get
-        End Property
-
-        Public Overrides Property Extent As IEnvelope
-            Get
-                Return Transformation.FittedBounds
-            End Get
-            Set(value As IEnvelope)
-                Transformation.VisibleBounds = value
-            End Set
         End Property
 
         Public Overrides Property FullExtent As IEnvelope

@@ -29,7 +29,22 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        Public MustOverride Property Extent As IEnvelope Implements IActiveView.Extent
+        Protected ReadOnly Property Transformation As DisplayTransformation
+            Get
+                Return CType(m_screenDisplay.DisplayTransformation, DisplayTransformation)
+            End Get
+        End Property
+
+        ''' <summary>The extent shown: the one set, grown to the shape of the frame that shows it.</summary>
+        Public Property Extent As IEnvelope Implements IActiveView.Extent
+            Get
+                Return Transformation.FittedBounds
+            End Get
+            Set(value As IEnvelope)
+                Transformation.VisibleBounds = value
+            End Set
+        End Property
+
         Public MustOverride Property FullExtent As IEnvelope Implements IActiveView.FullExtent
         Public MustOverride Property FocusMap As IMap Implements IActiveView.FocusMap
         Public MustOverride Sub PrinterChanged(printer As IPrinter) Implements IActiveView.PrinterChanged

@@ -4,7 +4,7 @@ Namespace ESRI.ArcGIS.esriSystem
     Public Class UnitConverter
         Implements IUnitConverter
 
-        Private Shared Function MetersPer(u As esriUnits) As Double
+        Friend Shared Function MetersPer(u As esriUnits) As Double
             Select Case u
                 Case esriUnits.esriInches : Return 0.0254
                 Case esriUnits.esriPoints : Return 0.0254 / 72
