@@ -15,8 +15,6 @@ Public Class FENDEVEXDetailFrameManager
 
     ''' <summary>Name of the map frame RefreshDetailFrame puts into the group.</summary>
     Private Const DETAIL_MAP As String = "DETAILMAP"
-    ''' <summary>Name of the rectangle the insert command puts into the group: the place of the detail map.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
 
     Private m_bDetailFrameSet As Boolean
     Private m_pDetailFrame As IGroupElement
@@ -108,7 +106,7 @@ Public Class FENDEVEXDetailFrameManager
             If m_bDetailFrameSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.RefreshDetailFrame", "DetailFrame has not been set.")
             End If
-            RemoveDetailMap()
+            DeleteNamedElements(m_pDetailFrame, DETAIL_MAP)
             If PageNumber < 1 Or PageNumber > m_pMapSeriesManager.PageCount Then Exit Sub
             pExtent = DetailExtent(m_pMapSeriesManager.GetPageFeature(PageNumber))
             If pExtent Is Nothing Then Exit Sub
@@ -166,35 +164,11 @@ Public Class FENDEVEXDetailFrameManager
         Next
         pMapFrame = New MapFrame
         pElement = pMapFrame
-        pElement.Geometry = FrameEnvelope()
+        pElement.Geometry = FrameEnvelope(m_pDetailFrame)
         pMapFrame.Map = pMap
         CType(pMap, IActiveView).Extent = pExtent
         CType(pElement, IElementProperties).Name = DETAIL_MAP
         MakeDetailMap = pElement
-    End Function
-
-    Private Sub RemoveDetailMap()
-        Dim pMaps As New List(Of IElement)
-        Dim i As Integer
-
-        For i = 0 To m_pDetailFrame.ElementCount - 1
-            If CType(m_pDetailFrame.Element(i), IElementProperties).Name = DETAIL_MAP Then pMaps.Add(m_pDetailFrame.Element(i))
-        Next
-        For Each pElement As IElement In pMaps
-            m_pDetailFrame.DeleteElement(pElement)
-        Next
-    End Sub
-
-    ''' <summary>The frame rectangle's envelope; the group's own where it has none.</summary>
-    Private Function FrameEnvelope() As IEnvelope
-        Dim i As Integer
-
-        For i = 0 To m_pDetailFrame.ElementCount - 1
-            If CType(m_pDetailFrame.Element(i), IElementProperties).Name = FRAME_ENVELOPE Then
-                Return m_pDetailFrame.Element(i).Geometry.Envelope
-            End If
-        Next
-        Return CType(m_pDetailFrame, IElement).Geometry.Envelope
     End Function
 
     Public Function MakeDetailFrameProperties() As IPropertySet

@@ -13,8 +13,6 @@ Public Class FENDEVEXDynamicLegendManager
     Public Const EventsId As String = "637B2F1A-6B97-419F-878F-DD4109AB437F"
 #End Region
 
-    ''' <summary>The placeholder rectangle NewDynamicLegend puts in the group: the legend's box.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
     ''' <summary>Names of the patch and text elements RefreshLegend puts in the group.</summary>
     Private Const LEGEND_PATCH As String = "MLCLEGENDPATCH"
     Private Const LEGEND_TEXT As String = "MLCLEGENDTEXT"
@@ -211,17 +209,9 @@ Public Class FENDEVEXDynamicLegendManager
         Dim dTop As Double
         Dim i As Integer
 
-        pBox = Nothing
-        For i = m_pGroupElement.ElementCount - 1 To 0 Step -1
-            pElement = m_pGroupElement.Element(i)
-            Select Case CType(pElement, IElementProperties).Name
-                Case LEGEND_PATCH, LEGEND_TEXT
-                    m_pGroupElement.DeleteElement(pElement)
-                Case FRAME_ENVELOPE
-                    pBox = pElement.Geometry.Envelope
-            End Select
-        Next i
-        If pBox Is Nothing Then pBox = CType(m_pGroupElement, IElement).Geometry.Envelope
+        DeleteNamedElements(m_pGroupElement, LEGEND_PATCH)
+        DeleteNamedElements(m_pGroupElement, LEGEND_TEXT)
+        pBox = FrameEnvelope(m_pGroupElement)
         If pSymbols.Count = 0 Then Exit Sub
 
         pTextSymbol = New TextSymbol

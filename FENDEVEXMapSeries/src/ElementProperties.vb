@@ -149,6 +149,31 @@ Module ElementProperties
         Loop
     End Function
 
+    ''' <summary>The envelope of the group's frame rectangle (the element named MLCFRAMEENVELOPE in it); the group's own where it has none.</summary>
+    Public Function FrameEnvelope(ByVal pGroupElement As IGroupElement) As ESRI.ArcGIS.Geometry.IEnvelope
+        Dim i As Integer
+
+        For i = 0 To pGroupElement.ElementCount - 1
+            If CType(pGroupElement.Element(i), IElementProperties).Name = "MLCFRAMEENVELOPE" Then
+                Return pGroupElement.Element(i).Geometry.Envelope
+            End If
+        Next
+        Return CType(pGroupElement, IElement).Geometry.Envelope
+    End Function
+
+    ''' <summary>Removes the group's elements of the name.</summary>
+    Public Sub DeleteNamedElements(ByVal pGroupElement As IGroupElement, ByVal sName As String)
+        Dim pElements As New List(Of IElement)
+        Dim i As Integer
+
+        For i = 0 To pGroupElement.ElementCount - 1
+            If CType(pGroupElement.Element(i), IElementProperties).Name = sName Then pElements.Add(pGroupElement.Element(i))
+        Next
+        For Each pElement As IElement In pElements
+            pGroupElement.DeleteElement(pElement)
+        Next
+    End Sub
+
     ''' <summary>The page name field a map series frame's series sets (version 3 series properties with SetPageName); "" for none.</summary>
     Public Function SeriesPageNameField(ByVal pMapFrame As IMapFrame) As String
         Dim pSeriesProperties As IPropertySet

@@ -14,8 +14,6 @@ Public Class FENDEVEXPageIndexManager
 
     ''' <summary>Name of the text lines RefreshIndex puts into the group.</summary>
     Private Const INDEX_LINE As String = "PAGEINDEXLINE"
-    ''' <summary>Name of the rectangle the insert command puts into the group: the area the lines fill.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
 
     Private m_bIndexElementSet As Boolean
     Private m_pIndexElement As IGroupElement
@@ -130,8 +128,8 @@ Public Class FENDEVEXPageIndexManager
             If m_bIndexElementSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.RefreshIndex", "IndexElement has not been set.")
             End If
-            DeleteLines()
-            pFrame = FrameEnvelope()
+            DeleteNamedElements(m_pIndexElement, INDEX_LINE)
+            pFrame = FrameEnvelope(m_pIndexElement)
             lPageCount = m_pMapSeriesManager.PageCount
             dLineHeight = PointsToPageUnits(m_dFontSize * 1.2)
             lRows = Math.Max(1, Int(pFrame.Height / dLineHeight))
@@ -170,30 +168,6 @@ Public Class FENDEVEXPageIndexManager
         If Len(m_sPageNameFieldName) = 0 Then Return "Page " & lNumber
         pFeature = m_pMapSeriesManager.GetPageFeature(lPage)
         Return pFeature.Value(pFeature.Fields.FindField(m_sPageNameFieldName)) & "  " & lNumber
-    End Function
-
-    Private Sub DeleteLines()
-        Dim pLines As New List(Of IElement)
-        Dim i As Integer
-
-        For i = 0 To m_pIndexElement.ElementCount - 1
-            If CType(m_pIndexElement.Element(i), IElementProperties).Name = INDEX_LINE Then pLines.Add(m_pIndexElement.Element(i))
-        Next
-        For Each pElement As IElement In pLines
-            m_pIndexElement.DeleteElement(pElement)
-        Next
-    End Sub
-
-    ''' <summary>The frame rectangle's envelope; the group's own where it has none.</summary>
-    Private Function FrameEnvelope() As IEnvelope
-        Dim i As Integer
-
-        For i = 0 To m_pIndexElement.ElementCount - 1
-            If CType(m_pIndexElement.Element(i), IElementProperties).Name = FRAME_ENVELOPE Then
-                Return m_pIndexElement.Element(i).Geometry.Envelope
-            End If
-        Next
-        Return CType(m_pIndexElement, IElement).Geometry.Envelope
     End Function
 
     ''' <summary>A length in points in the layout's page units (inches unless centimetres or points).</summary>
