@@ -15,8 +15,6 @@ Public Class FENDEVEXDetailFrameManager
 
     ''' <summary>Name of the map frame RefreshDetailFrame puts into the group.</summary>
     Private Const DETAIL_MAP As String = "DETAILMAP"
-    ''' <summary>Name of the rectangle the insert command puts into the group: the place of the detail map.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
 
     Private m_bDetailFrameSet As Boolean
     Private m_pDetailFrame As IGroupElement
@@ -41,7 +39,7 @@ Public Class FENDEVEXDetailFrameManager
 
         Try
             m_bDetailFrameSet = False
-            pProperties = GetDetailFrameProperties(DetailFrame)
+            pProperties = GetElementProperties(DetailFrame, DETAILFRAME_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.SetDetailFrame", "Group element has no detail frame properties.")
             End If
@@ -60,7 +58,7 @@ Public Class FENDEVEXDetailFrameManager
     End Sub
 
     Public Function IsDetailFrameElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsDetailFrameElement = HasDetailFrameProperties(GroupElement)
+        IsDetailFrameElement = HasElementProperties(GroupElement, DETAILFRAME_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetDetailFrame: the element has detail frame properties whose map series frame and detail layer exist.</summary>
@@ -70,7 +68,7 @@ Public Class FENDEVEXDetailFrameManager
         Dim pLayer As IFeatureLayer = Nothing
 
         CanDrawDetails = False
-        pProperties = GetDetailFrameProperties(DetailFrame)
+        pProperties = GetElementProperties(DetailFrame, DETAILFRAME_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawDetails = Len(FindSources(pProperties, pMapFrame, pLayer)) = 0
@@ -108,7 +106,7 @@ Public Class FENDEVEXDetailFrameManager
             If m_bDetailFrameSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.RefreshDetailFrame", "DetailFrame has not been set.")
             End If
-            RemoveDetailMap()
+            DeleteNamedElements(m_pDetailFrame, DETAIL_MAP)
             If PageNumber < 1 Or PageNumber > m_pMapSeriesManager.PageCount Then Exit Sub
             pExtent = DetailExtent(m_pMapSeriesManager.GetPageFeature(PageNumber))
             If pExtent Is Nothing Then Exit Sub
@@ -166,35 +164,11 @@ Public Class FENDEVEXDetailFrameManager
         Next
         pMapFrame = New MapFrame
         pElement = pMapFrame
-        pElement.Geometry = FrameEnvelope()
+        pElement.Geometry = FrameEnvelope(m_pDetailFrame)
         pMapFrame.Map = pMap
         CType(pMap, IActiveView).Extent = pExtent
         CType(pElement, IElementProperties).Name = DETAIL_MAP
         MakeDetailMap = pElement
-    End Function
-
-    Private Sub RemoveDetailMap()
-        Dim pMaps As New List(Of IElement)
-        Dim i As Integer
-
-        For i = 0 To m_pDetailFrame.ElementCount - 1
-            If CType(m_pDetailFrame.Element(i), IElementProperties).Name = DETAIL_MAP Then pMaps.Add(m_pDetailFrame.Element(i))
-        Next
-        For Each pElement As IElement In pMaps
-            m_pDetailFrame.DeleteElement(pElement)
-        Next
-    End Sub
-
-    ''' <summary>The frame rectangle's envelope; the group's own where it has none.</summary>
-    Private Function FrameEnvelope() As IEnvelope
-        Dim i As Integer
-
-        For i = 0 To m_pDetailFrame.ElementCount - 1
-            If CType(m_pDetailFrame.Element(i), IElementProperties).Name = FRAME_ENVELOPE Then
-                Return m_pDetailFrame.Element(i).Geometry.Envelope
-            End If
-        Next
-        Return CType(m_pDetailFrame, IElement).Geometry.Envelope
     End Function
 
     Public Function MakeDetailFrameProperties() As IPropertySet
@@ -202,13 +176,13 @@ Public Class FENDEVEXDetailFrameManager
     End Function
 
     Public Sub AddDetailFrameProperties(ByRef GroupElement As IGroupElement, ByRef DetailFrameProperties As IPropertySet)
-        If Not SetDetailFrameProperties(GroupElement, DetailFrameProperties) Then
+        If Not SetElementProperties(GroupElement, DETAILFRAME_PROPERTIES, DetailFrameProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.AddDetailFrameProperties", "Error attempting to set detail frame properties.")
         End If
     End Sub
 
     Public Sub RemoveDetailFrameProperties(ByRef GroupElement As IGroupElement)
-        DeleteDetailFrameProperties(GroupElement)
+        DeleteElementProperties(GroupElement, DETAILFRAME_PROPERTIES)
     End Sub
 
 End Class

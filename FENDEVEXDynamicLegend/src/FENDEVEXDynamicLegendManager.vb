@@ -13,8 +13,6 @@ Public Class FENDEVEXDynamicLegendManager
     Public Const EventsId As String = "637B2F1A-6B97-419F-878F-DD4109AB437F"
 #End Region
 
-    ''' <summary>The placeholder rectangle NewDynamicLegend puts in the group: the legend's box.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
     ''' <summary>Names of the patch and text elements RefreshLegend puts in the group.</summary>
     Private Const LEGEND_PATCH As String = "MLCLEGENDPATCH"
     Private Const LEGEND_TEXT As String = "MLCLEGENDTEXT"
@@ -37,7 +35,7 @@ Public Class FENDEVEXDynamicLegendManager
 
         Try
             m_bElementSet = False
-            pProperties = GetDynamicLegendProperties(GroupElement)
+            pProperties = GetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES, "Element has no dynamic legend properties.")
             m_sMapSeriesFrameName = pProperties.GetProperty("MapSeriesFrameName")
             m_pGroupElement = GroupElement
             m_bElementSet = True
@@ -47,7 +45,7 @@ Public Class FENDEVEXDynamicLegendManager
     End Sub
 
     Public Function IsDynamicLegendElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsDynamicLegendElement = HasDynamicLegendProperties(GroupElement)
+        IsDynamicLegendElement = HasElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES)
     End Function
 
     ''' <summary>
@@ -56,9 +54,9 @@ Public Class FENDEVEXDynamicLegendManager
     ''' </summary>
     Public Function CanDrawDynamicLegend(ByRef GroupElement As IGroupElement) As Boolean
         CanDrawDynamicLegend = False
-        If HasDynamicLegendProperties(GroupElement) = False Then Exit Function
+        If HasElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES) = False Then Exit Function
         Try
-            CanDrawDynamicLegend = Not FindMapSeriesFrame(GetDynamicLegendProperties(GroupElement).GetProperty("MapSeriesFrameName")) Is Nothing
+            CanDrawDynamicLegend = Not FindMapSeriesFrame(GetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES).GetProperty("MapSeriesFrameName")) Is Nothing
         Catch ex As Exception
             CanDrawDynamicLegend = False
         End Try
@@ -69,13 +67,13 @@ Public Class FENDEVEXDynamicLegendManager
     End Function
 
     Public Sub AddDynamicLegendProperties(ByRef GroupElement As IGroupElement, ByRef DynamicLegendProperties As IPropertySet)
-        If Not SetDynamicLegendProperties(GroupElement, DynamicLegendProperties) Then
+        If Not SetElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES, DynamicLegendProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXDynamicLegendManager.AddDynamicLegendProperties", "Error attempting to set dynamic legend properties.")
         End If
     End Sub
 
     Public Sub RemoveDynamicLegendProperties(ByRef GroupElement As IGroupElement)
-        DeleteDynamicLegendProperties(GroupElement)
+        DeleteElementProperties(GroupElement, DYNAMICLEGEND_PROPERTIES)
     End Sub
 
     ''' <summary>
@@ -155,17 +153,13 @@ Public Class FENDEVEXDynamicLegendManager
     ''' element name; with no name, the first one that can draw pages.
     ''' </summary>
     Private Function FindMapSeriesFrame(ByVal sName As String) As IMapFrame
-        Dim pApplication As IApplication
-        Dim pMxDocument As IMxDocument
         Dim pGraphicsContainer As IGraphicsContainer
         Dim pElement As IElement
         Dim pGroupElement As IGroupElement
         Dim i As Integer
 
         FindMapSeriesFrame = Nothing
-        pApplication = CreateObject("esriFramework.AppRef")
-        pMxDocument = pApplication.Document
-        pGraphicsContainer = pMxDocument.PageLayout
+        pGraphicsContainer = ActivePageLayout()
         pGraphicsContainer.Reset()
         pElement = pGraphicsContainer.Next
         Do Until pElement Is Nothing
@@ -204,8 +198,6 @@ Public Class FENDEVEXDynamicLegendManager
     ''' where that many would not fit in the box.
     ''' </summary>
     Private Sub DrawEntries(ByRef pSymbols As List(Of ISymbol), ByRef pLabels As List(Of String))
-        Dim pApplication As IApplication
-        Dim pMxDocument As IMxDocument
         Dim pBox As IEnvelope
         Dim pElement As IElement
         Dim pPatch As IEnvelope
@@ -217,25 +209,15 @@ Public Class FENDEVEXDynamicLegendManager
         Dim dTop As Double
         Dim i As Integer
 
-        pBox = Nothing
-        For i = m_pGroupElement.ElementCount - 1 To 0 Step -1
-            pElement = m_pGroupElement.Element(i)
-            Select Case CType(pElement, IElementProperties).Name
-                Case LEGEND_PATCH, LEGEND_TEXT
-                    m_pGroupElement.DeleteElement(pElement)
-                Case FRAME_ENVELOPE
-                    pBox = pElement.Geometry.Envelope
-            End Select
-        Next i
-        If pBox Is Nothing Then pBox = CType(m_pGroupElement, IElement).Geometry.Envelope
+        DeleteNamedElements(m_pGroupElement, LEGEND_PATCH)
+        DeleteNamedElements(m_pGroupElement, LEGEND_TEXT)
+        pBox = FrameEnvelope(m_pGroupElement)
         If pSymbols.Count = 0 Then Exit Sub
 
-        pApplication = CreateObject("esriFramework.AppRef")
-        pMxDocument = pApplication.Document
         pTextSymbol = New TextSymbol
         pTextSymbol.HorizontalAlignment = esriTextHorizontalAlignment.esriTHALeft
         pTextSymbol.VerticalAlignment = esriTextVerticalAlignment.esriTVACenter
-        dRowHeight = CType(pMxDocument.PageLayout, IActiveView).ScreenDisplay.DisplayTransformation.FromPoints(pTextSymbol.Size * 2)
+        dRowHeight = CType(ActivePageLayout(), IActiveView).ScreenDisplay.DisplayTransformation.FromPoints(pTextSymbol.Size * 2)
         If dRowHeight * pSymbols.Count > pBox.Height Then dRowHeight = pBox.Height / pSymbols.Count
         dGap = dRowHeight / 5
 

@@ -14,8 +14,6 @@ Public Class FENDEVEXPageIndexManager
 
     ''' <summary>Name of the text lines RefreshIndex puts into the group.</summary>
     Private Const INDEX_LINE As String = "PAGEINDEXLINE"
-    ''' <summary>Name of the rectangle the insert command puts into the group: the area the lines fill.</summary>
-    Private Const FRAME_ENVELOPE As String = "MLCFRAMEENVELOPE"
 
     Private m_bIndexElementSet As Boolean
     Private m_pIndexElement As IGroupElement
@@ -47,7 +45,7 @@ Public Class FENDEVEXPageIndexManager
 
         Try
             Reset()
-            pProperties = GetPageIndexProperties(IndexElement)
+            pProperties = GetElementProperties(IndexElement, PAGEINDEX_PROPERTIES)
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.SetIndexElement", "Group element has no page index properties.")
             End If
@@ -73,7 +71,7 @@ Public Class FENDEVEXPageIndexManager
     End Sub
 
     Public Function IsPageIndexElement(ByRef GroupElement As IGroupElement) As Boolean
-        IsPageIndexElement = HasPageIndexProperties(GroupElement)
+        IsPageIndexElement = HasElementProperties(GroupElement, PAGEINDEX_PROPERTIES)
     End Function
 
     ''' <summary>Works without SetIndexElement: the element has page index properties naming a map series frame of the layout that can draw pages.</summary>
@@ -82,7 +80,7 @@ Public Class FENDEVEXPageIndexManager
         Dim sProblem As String = ""
 
         CanDrawIndex = False
-        pProperties = GetPageIndexProperties(IndexElement)
+        pProperties = GetElementProperties(IndexElement, PAGEINDEX_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
             CanDrawIndex = Not FindSeriesFrame(pProperties, sProblem) Is Nothing
@@ -104,20 +102,6 @@ Public Class FENDEVEXPageIndexManager
             sProblem = "Data frame '" & sName & "' is no map series frame that can draw pages."
         Else
             FindSeriesFrame = pMapFrame
-        End If
-    End Function
-
-    ''' <summary>The page name field the series sets (version 3 series properties with SetPageName); "" for none.</summary>
-    Private Function SeriesPageNameField(ByRef pMapFrame As IMapFrame) As String
-        Dim pSelriNexProperties As IPropertySet
-        Dim pSeriesProperties As IPropertySet
-
-        SeriesPageNameField = ""
-        pSelriNexProperties = CType(CType(pMapFrame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties")
-        pSeriesProperties = pSelriNexProperties.GetProperty("MapSeriesProperties")
-        If pSeriesProperties.GetProperty("Version") < 3 Then Exit Function
-        If pSeriesProperties.GetProperty("SetPageName") = True And pSeriesProperties.GetProperty("PageNameFieldName") <> "<None>" Then
-            SeriesPageNameField = pSeriesProperties.GetProperty("PageNameFieldName")
         End If
     End Function
 
@@ -144,8 +128,8 @@ Public Class FENDEVEXPageIndexManager
             If m_bIndexElementSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.RefreshIndex", "IndexElement has not been set.")
             End If
-            DeleteLines()
-            pFrame = FrameEnvelope()
+            DeleteNamedElements(m_pIndexElement, INDEX_LINE)
+            pFrame = FrameEnvelope(m_pIndexElement)
             lPageCount = m_pMapSeriesManager.PageCount
             dLineHeight = PointsToPageUnits(m_dFontSize * 1.2)
             lRows = Math.Max(1, Int(pFrame.Height / dLineHeight))
@@ -186,30 +170,6 @@ Public Class FENDEVEXPageIndexManager
         Return pFeature.Value(pFeature.Fields.FindField(m_sPageNameFieldName)) & "  " & lNumber
     End Function
 
-    Private Sub DeleteLines()
-        Dim pLines As New List(Of IElement)
-        Dim i As Integer
-
-        For i = 0 To m_pIndexElement.ElementCount - 1
-            If CType(m_pIndexElement.Element(i), IElementProperties).Name = INDEX_LINE Then pLines.Add(m_pIndexElement.Element(i))
-        Next
-        For Each pElement As IElement In pLines
-            m_pIndexElement.DeleteElement(pElement)
-        Next
-    End Sub
-
-    ''' <summary>The frame rectangle's envelope; the group's own where it has none.</summary>
-    Private Function FrameEnvelope() As IEnvelope
-        Dim i As Integer
-
-        For i = 0 To m_pIndexElement.ElementCount - 1
-            If CType(m_pIndexElement.Element(i), IElementProperties).Name = FRAME_ENVELOPE Then
-                Return m_pIndexElement.Element(i).Geometry.Envelope
-            End If
-        Next
-        Return CType(m_pIndexElement, IElement).Geometry.Envelope
-    End Function
-
     ''' <summary>A length in points in the layout's page units (inches unless centimetres or points).</summary>
     Private Function PointsToPageUnits(ByVal dPoints As Double) As Double
         Select Case ActivePageLayout().Page.Units
@@ -227,13 +187,13 @@ Public Class FENDEVEXPageIndexManager
     End Function
 
     Public Sub AddPageIndexProperties(ByRef GroupElement As IGroupElement, ByRef PageIndexProperties As IPropertySet)
-        If Not SetPageIndexProperties(GroupElement, PageIndexProperties) Then
+        If Not SetElementProperties(GroupElement, PAGEINDEX_PROPERTIES, PageIndexProperties) Then
             Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.AddPageIndexProperties", "Error attempting to set page index properties.")
         End If
     End Sub
 
     Public Sub RemovePageIndexProperties(ByRef GroupElement As IGroupElement)
-        DeletePageIndexProperties(GroupElement)
+        DeleteElementProperties(GroupElement, PAGEINDEX_PROPERTIES)
     End Sub
 
 End Class
