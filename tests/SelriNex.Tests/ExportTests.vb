@@ -52,8 +52,9 @@ Public Class ExportTests
                            Case "frmExport"
                                Dim dialog = CType(form, VelteTro.frmExport)
                                dialog.cmbExportType.Text = type
-                               ' Opened in the folder written to: Mono's dialog starts where it was last, which may be a folder gone.
-                               dialog.dlgExportSave.InitialDirectory = folder
+                               ' Opened in an empty folder: Mono's dialog starts where it was last, which may be a folder gone, and
+                               ' Save, clicked while it still lists a folder's files, may wait on its listing for ever.
+                               dialog.dlgExportSave.InitialDirectory = Directory.CreateDirectory(Path.Combine(folder, "dialog")).FullName
                                dialog.cmdBrowse.PerformClick()
                                If pages <> "" Then dialog.txtPrintPages.Text = pages
                                If naming IsNot Nothing Then dialog.cmdNamingOptions.PerformClick()
