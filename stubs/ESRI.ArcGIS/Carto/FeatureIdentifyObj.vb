@@ -22,8 +22,4 @@ Namespace ESRI.ArcGIS.Carto
         End Property
     End Class
 
-    Public Class FeatureIdentifyObjClass
-        Inherits FeatureIdentifyObj
-    End Class
-
 End Namespace

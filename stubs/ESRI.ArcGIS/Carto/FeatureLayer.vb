@@ -5,11 +5,10 @@ Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public Class FeatureLayer
-        Inherits LayerBase
-        Implements IGeoFeatureLayer, IFeatureLayerDefinition, IDataLayer2, IFeatureSelection, IIdentify, IDataset
+        Inherits DataLayerBase
+        Implements IGeoFeatureLayer, IFeatureLayerDefinition, IFeatureSelection, IIdentify
 
         Private m_featureClass As IFeatureClass
-        Private m_dataSourceName As IName
         Private m_selectable As Boolean = True
         Private m_displayField As String = ""
         Private m_definition As String = ""
@@ -59,17 +58,8 @@ Namespace ESRI.ArcGIS.Carto
             End Set
         End Property
 
-        Public Property DataSourceName As IName Implements IDataLayer.DataSourceName
-            Get
-                Return m_dataSourceName
-            End Get
-            Set(value As IName)
-                m_dataSourceName = value
-            End Set
-        End Property
-
         ''' <summary>Opens the data source named by DataSourceName (or the repair name given).</summary>
-        Public Function Connect(pOptRepairName As IName) As Boolean Implements IDataLayer.Connect
+        Public Overrides Function Connect(pOptRepairName As IName) As Boolean
             Dim n = If(pOptRepairName, m_dataSourceName)
             Try
                 FeatureClass = CType(n.Open(), IFeatureClass)
@@ -141,14 +131,26 @@ Namespace ESRI.ArcGIS.Carto
             m_selection = New SelectionSet()
         End Sub
 
-        Private Function SelectedIDs() As List(Of Integer)
+        ''' <summary>The IDs in a selection set.</summary>
+        Friend Shared Function IDsOf(selection As ISelectionSet) As List(Of Integer)
             Dim list As New List(Of Integer)
-            Dim ids = m_selection.IDs, id = ids.Next()
+            Dim ids = selection.IDs, id = ids.Next()
             While id <> -1
                 list.Add(id)
                 id = ids.Next()
             End While
             Return list
+        End Function
+
+        ''' <summary>The IDs found combined with the current ones as the method says.</summary>
+        Friend Shared Function Combine(current As List(Of Integer), found As List(Of Integer), method As esriSelectionResultEnum) As List(Of Integer)
+            Select Case method
+                Case esriSelectionResultEnum.esriSelectionResultAdd : Return current.Union(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultSubtract : Return current.Except(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultAnd : Return current.Intersect(found).ToList()
+                Case esriSelectionResultEnum.esriSelectionResultXOR : Return current.Except(found).Union(found.Except(current)).ToList()
+            End Select
+            Return found
         End Function
 
         ''' <summary>Selects the features that pass the filter (the first only when justOne), combined with the selection
@@ -161,14 +163,7 @@ Namespace ESRI.ArcGIS.Carto
                 found.Add(f.OID)
                 f = cursor.NextFeature()
             End While
-            Dim current = SelectedIDs()
-            Select Case Method
-                Case esriSelectionResultEnum.esriSelectionResultAdd : found = current.Union(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultSubtract : found = current.Except(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultAnd : found = current.Intersect(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultXOR : found = current.Except(found).Union(found.Except(current)).ToList()
-            End Select
-            m_selection = New SelectionSet(found)
+            m_selection = New SelectionSet(Combine(IDsOf(m_selection), found, Method))
         End Sub
 
         ''' <summary>The features whose shapes meet the geometry, or Nothing when none does.</summary>
@@ -185,30 +180,11 @@ Namespace ESRI.ArcGIS.Carto
         End Function
 #End Region
 
-#Region "IDataset (the layer's data)"
-        Private ReadOnly Property DatasetName As String Implements IDataset.Name
-            Get
-                Return Name
-            End Get
-        End Property
-
-        Private ReadOnly Property DatasetBrowseName As String Implements IDataset.BrowseName
-            Get
-                Return Name
-            End Get
-        End Property
-
-        Private ReadOnly Property DatasetWorkspace As IWorkspace Implements IDataset.Workspace
+        Protected Overrides ReadOnly Property DatasetWorkspace As IWorkspace
             Get
                 Return TryCast(m_featureClass, IDataset)?.Workspace
             End Get
         End Property
-
-        ''' <summary>A layer is not deleted as a dataset; its data stay.</summary>
-        Private Sub DatasetDelete() Implements IDataset.Delete
-            Throw New COMException("A layer cannot be deleted as a dataset: " & Name, &H80040219)
-        End Sub
-#End Region
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)
             Dim sym = TryCast(Symbol, SymbolBase)

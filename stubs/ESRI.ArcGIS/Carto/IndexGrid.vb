@@ -1,5 +1,5 @@
 ' Stands in for the host's map grids (Carto IMapGrids on MapFrame, IMapGrid, IIndexGrid, IndexGrid): a frame's
-' grids, and an index grid of columns and rows with their labels (by default A, B, C... across and 1, 2, 3... down).
+' grids, and an index grid of columns and rows with their labels (A, B, C... across and 1, 2, 3... down).
 Namespace ESRI.ArcGIS.Carto
 
     Public Interface IMapGrid
@@ -10,8 +10,8 @@ Namespace ESRI.ArcGIS.Carto
         Inherits IMapGrid
         Property ColumnCount As Integer
         Property RowCount As Integer
-        Property XLabel(index As Integer) As String
-        Property YLabel(index As Integer) As String
+        ReadOnly Property XLabel(index As Integer) As String
+        ReadOnly Property YLabel(index As Integer) As String
     End Interface
 
     Public Interface IMapGrids
@@ -26,8 +26,6 @@ Namespace ESRI.ArcGIS.Carto
 
         Private m_visible As Boolean = True
         Private m_columns, m_rows As Integer
-        Private ReadOnly m_xLabels As New Dictionary(Of Integer, String)
-        Private ReadOnly m_yLabels As New Dictionary(Of Integer, String)
 
         Public Property Visible As Boolean Implements IMapGrid.Visible
             Get
@@ -57,10 +55,9 @@ Namespace ESRI.ArcGIS.Carto
         End Property
 
         ''' <summary>The label of a column (0-based).</summary>
-        Public Property XLabel(index As Integer) As String Implements IIndexGrid.XLabel
+        Public ReadOnly Property XLabel(index As Integer) As String Implements IIndexGrid.XLabel
             Get
                 CheckIndex(index, m_columns)
-                If m_xLabels.ContainsKey(index) Then Return m_xLabels(index)
                 Dim s = "", n = index + 1
                 While n > 0
                     s = ChrW(AscW("A"c) + (n - 1) Mod 26) & s
@@ -68,32 +65,19 @@ Namespace ESRI.ArcGIS.Carto
                 End While
                 Return s
             End Get
-            Set(value As String)
-                CheckIndex(index, m_columns)
-                m_xLabels(index) = value
-            End Set
         End Property
 
         ''' <summary>The label of a row (0-based).</summary>
-        Public Property YLabel(index As Integer) As String Implements IIndexGrid.YLabel
+        Public ReadOnly Property YLabel(index As Integer) As String Implements IIndexGrid.YLabel
             Get
                 CheckIndex(index, m_rows)
-                Return If(m_yLabels.ContainsKey(index), m_yLabels(index), CStr(index + 1))
+                Return CStr(index + 1)
             End Get
-            Set(value As String)
-                CheckIndex(index, m_rows)
-                m_yLabels(index) = value
-            End Set
         End Property
 
         Private Shared Sub CheckIndex(index As Integer, count As Integer)
             If index < 0 OrElse index >= count Then Throw New COMException("Grid index out of range: " & index, &H80070057)
         End Sub
-    End Class
-
-    <Serializable>
-    Public Class IndexGridClass
-        Inherits IndexGrid
     End Class
 
     Partial Public Class MapFrame

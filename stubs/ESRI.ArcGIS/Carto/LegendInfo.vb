@@ -19,7 +19,7 @@ Namespace ESRI.ArcGIS.Carto
 
     Public Interface ILegendClass
         Property Label As String
-        Property Symbol As ISymbol
+        ReadOnly Property Symbol As ISymbol
     End Interface
 
     ''' <summary>A simple renderer's legend: one group of one class, its label and symbol the renderer's own.</summary>
@@ -74,13 +74,10 @@ Namespace ESRI.ArcGIS.Carto
                 End Set
             End Property
 
-            Public Property Symbol As ISymbol Implements ILegendClass.Symbol
+            Public ReadOnly Property Symbol As ISymbol Implements ILegendClass.Symbol
                 Get
                     Return m_renderer.Symbol
                 End Get
-                Set(value As ISymbol)
-                    m_renderer.Symbol = value
-                End Set
             End Property
         End Class
     End Class

@@ -58,14 +58,7 @@ Namespace ESRI.ArcGIS.Carto
         Private Shared Function Features(layer As IFeatureLayer, onlySelected As Boolean) As List(Of IFeature)
             Dim list As New List(Of IFeature)
             Dim selected = If(onlySelected, TryCast(layer, IFeatureSelection)?.SelectionSet, Nothing)
-            If selected IsNot Nothing AndAlso selected.Count > 0 Then
-                Dim ids = selected.IDs, id = ids.Next()
-                While id <> -1
-                    list.Add(layer.FeatureClass.GetFeature(id))
-                    id = ids.Next()
-                End While
-                Return list
-            End If
+            If selected IsNot Nothing AndAlso selected.Count > 0 Then Return FeatureLayer.IDsOf(selected).Select(Function(id) layer.FeatureClass.GetFeature(id)).ToList()
             Dim cursor = layer.FeatureClass.Search(Nothing, False)
             Dim f = cursor.NextFeature()
             While f IsNot Nothing
@@ -85,27 +78,9 @@ Namespace ESRI.ArcGIS.Carto
         Public Function [Select]() As ISelectionSet Implements IQueryByLayer.Select
             Dim others = Features(m_by, m_useSelected)
             Dim found = Features(m_from, False).Where(Function(f) others.Any(Function(o) Relates(f.Shape, o.Shape))).Select(Function(f) f.OID).ToList()
-            Dim current As New List(Of Integer)
             Dim sel = TryCast(m_from, IFeatureSelection)?.SelectionSet
-            If sel IsNot Nothing Then
-                Dim ids = sel.IDs, id = ids.Next()
-                While id <> -1
-                    current.Add(id)
-                    id = ids.Next()
-                End While
-            End If
-            Select Case m_result
-                Case esriSelectionResultEnum.esriSelectionResultAdd : found = current.Union(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultSubtract : found = current.Except(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultAnd : found = current.Intersect(found).ToList()
-                Case esriSelectionResultEnum.esriSelectionResultXOR : found = current.Except(found).Union(found.Except(current)).ToList()
-            End Select
-            Return New SelectionSet(found)
+            Return New SelectionSet(FeatureLayer.Combine(If(sel Is Nothing, New List(Of Integer), FeatureLayer.IDsOf(sel)), found, m_result))
         End Function
-    End Class
-
-    Public Class QueryByLayerClass
-        Inherits QueryByLayer
     End Class
 
 End Namespace

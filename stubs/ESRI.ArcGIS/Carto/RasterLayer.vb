@@ -4,11 +4,10 @@ Namespace ESRI.ArcGIS.Carto
 
     <Serializable>
     Public Class RasterLayer
-        Inherits LayerBase
-        Implements IRasterLayer, IDataLayer2, IDataset
+        Inherits DataLayerBase
+        Implements IRasterLayer
 
         Private m_filePath As String
-        Private m_dataSourceName As IName
 
         ''' <summary>The layer of a raster file, named after it; its data source a raster dataset name in the file's folder.</summary>
         Public Sub New(filePath As String)
@@ -25,17 +24,8 @@ Namespace ESRI.ArcGIS.Carto
             End Get
         End Property
 
-        Public Property DataSourceName As IName Implements IDataLayer.DataSourceName
-            Get
-                Return m_dataSourceName
-            End Get
-            Set(value As IName)
-                m_dataSourceName = value
-            End Set
-        End Property
-
         ''' <summary>Takes the file the data source name (or the repair name given) names, when it is there.</summary>
-        Public Function Connect(pOptRepairName As IName) As Boolean Implements IDataLayer.Connect
+        Public Overrides Function Connect(pOptRepairName As IName) As Boolean
             Dim n = TryCast(If(pOptRepairName, m_dataSourceName), IDatasetName)
             If n Is Nothing OrElse n.WorkspaceName Is Nothing Then Return False
             Dim file = n.WorkspaceName.PathName & "\" & n.Name
@@ -58,30 +48,6 @@ Namespace ESRI.ArcGIS.Carto
 
         Public Overrides Sub DrawOn(g As Graphics, t As DisplayTransformation)
         End Sub
-
-#Region "IDataset (the layer's data)"
-        Private ReadOnly Property DatasetName As String Implements IDataset.Name
-            Get
-                Return Name
-            End Get
-        End Property
-
-        Private ReadOnly Property DatasetBrowseName As String Implements IDataset.BrowseName
-            Get
-                Return Name
-            End Get
-        End Property
-
-        Private ReadOnly Property DatasetWorkspace As IWorkspace Implements IDataset.Workspace
-            Get
-                Return Nothing
-            End Get
-        End Property
-
-        Private Sub DatasetDelete() Implements IDataset.Delete
-            Throw New COMException("A layer cannot be deleted as a dataset: " & Name, &H80040219)
-        End Sub
-#End Region
     End Class
 
 End Namespace

@@ -27,9 +27,4 @@ Namespace ESRI.ArcGIS.Carto
         End Property
     End Class
 
-    <Serializable>
-    Public Class SimpleRendererClass
-        Inherits SimpleRenderer
-    End Class
-
 End Namespace

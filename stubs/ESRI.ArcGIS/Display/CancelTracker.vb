@@ -44,8 +44,4 @@ Namespace ESRI.ArcGIS.Display
         End Sub
     End Class
 
-    Public Class CancelTrackerClass
-        Inherits CancelTracker
-    End Class
-
 End Namespace

@@ -133,7 +133,6 @@ Namespace ESRI.ArcGIS.Display
     End Interface
 
     Public Enum esriScreenCache
-        esriAllScreenCaches = -2
         esriNoScreenCache = -1
     End Enum
 

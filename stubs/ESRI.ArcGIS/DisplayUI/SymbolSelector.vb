@@ -56,8 +56,4 @@ Namespace ESRI.ArcGIS.DisplayUI
         End Function
     End Class
 
-    Public Class SymbolSelectorClass
-        Inherits SymbolSelector
-    End Class
-
 End Namespace

@@ -24,9 +24,4 @@ Namespace ESRI.ArcGIS.Geometry
         End Sub
     End Class
 
-    <Serializable>
-    Public Class UnknownCoordinateSystemClass
-        Inherits UnknownCoordinateSystem
-    End Class
-
 End Namespace

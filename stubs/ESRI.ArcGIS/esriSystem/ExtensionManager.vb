@@ -13,8 +13,4 @@ Namespace ESRI.ArcGIS.esriSystem
         End Function
     End Class
 
-    Public Class ExtensionManagerClass
-        Inherits ExtensionManager
-    End Class
-
 End Namespace

@@ -27,8 +27,4 @@ Namespace ESRI.ArcGIS.esriSystem
         End Function
     End Class
 
-    Public Class UnitConverterClass
-        Inherits UnitConverter
-    End Class
-
 End Namespace
