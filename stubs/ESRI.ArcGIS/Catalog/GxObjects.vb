@@ -5,7 +5,6 @@ Namespace ESRI.ArcGIS.Catalog
     Public Interface IGxObject
         ReadOnly Property Category As String
         ReadOnly Property FullName As String
-        ReadOnly Property Name As String
     End Interface
 
     Public Interface IEnumGxObject
@@ -58,12 +57,6 @@ Namespace ESRI.ArcGIS.Catalog
         Public ReadOnly Property FullName As String Implements IGxObject.FullName
             Get
                 Return m_path
-            End Get
-        End Property
-
-        Public ReadOnly Property Name As String Implements IGxObject.Name
-            Get
-                Return m_path.Split("\"c, "/"c).Last()
             End Get
         End Property
     End Class

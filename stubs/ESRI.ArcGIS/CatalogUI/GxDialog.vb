@@ -82,8 +82,4 @@ Namespace ESRI.ArcGIS.CatalogUI
         End Function
     End Class
 
-    Public Class GxDialogClass
-        Inherits GxDialog
-    End Class
-
 End Namespace

@@ -16,10 +16,6 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
         End Property
     End Class
 
-    Public Class ScratchWorkspaceFactoryClass
-        Inherits ScratchWorkspaceFactory
-    End Class
-
     Public Class ScratchWorkspace
         Implements IWorkspace, IFeatureWorkspace
 

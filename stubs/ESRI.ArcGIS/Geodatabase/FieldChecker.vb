@@ -37,8 +37,4 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
     End Class
 
-    Public Class FieldCheckerClass
-        Inherits FieldChecker
-    End Class
-
 End Namespace

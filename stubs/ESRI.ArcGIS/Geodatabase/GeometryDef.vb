@@ -18,24 +18,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
-        Public ReadOnly Property SpatialReference As ISpatialReference
-            Get
-                Return m_spatialReference
-            End Get
-        End Property
-
-        Public ReadOnly Property HasM As Boolean
-            Get
-                Return m_hasM
-            End Get
-        End Property
-
-        Public ReadOnly Property HasZ As Boolean
-            Get
-                Return m_hasZ
-            End Get
-        End Property
-
         Private WriteOnly Property EditGeometryType As esriGeometryType Implements IGeometryDefEdit.GeometryType
             Set(value As esriGeometryType)
                 m_type = value
@@ -78,11 +60,6 @@ Namespace ESRI.ArcGIS.Geodatabase
                 m_avgNumPoints = value
             End Set
         End Property
-    End Class
-
-    <Serializable>
-    Public Class GeometryDefClass
-        Inherits GeometryDef
     End Class
 
 End Namespace

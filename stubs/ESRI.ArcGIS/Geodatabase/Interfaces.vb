@@ -162,12 +162,10 @@ Namespace ESRI.ArcGIS.Geodatabase
 
     Public Interface IEnumDataset
         Function [Next]() As IDataset
-        Sub Reset()
     End Interface
 
     Public Interface IRowBuffer
         Property Value(index As Integer) As Object
-        ReadOnly Property Fields As IFields
     End Interface
 
     Public Interface IFieldEdit

@@ -1,5 +1,5 @@
-' Stands in for the host's tables in a scratch workspace (Geodatabase ITable, IRowBuffer, insert and search cursors)
-' and its dataset lists (IEnumDataset): rows held in memory; where clauses go through DataTable.Select.
+' Stands in for the host's tables in a scratch workspace (Geodatabase ITable, IRowBuffer; cursors: RowCursor) and its
+' dataset lists (IEnumDataset): rows held in memory; where clauses go through DataTable.Select.
 Namespace ESRI.ArcGIS.Geodatabase
 
     Public Class MemoryTable
@@ -81,7 +81,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
 
         Public Function Search(QueryFilter As IQueryFilter, Recycling As Boolean) As ICursor Implements ITable.Search
-            Return New MemoryCursor(Query(QueryFilter), m_fields, Nothing)
+            Return New RowCursor(Query(QueryFilter), m_fields)
         End Function
 
         Public Function GetRow(OID As Integer) As IRow Implements ITable.GetRow
@@ -91,7 +91,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
 
         Public Function Insert(useBuffering As Boolean) As ICursor Implements ITable.Insert
-            Return New MemoryCursor(New List(Of IRow), m_fields, Me)
+            Return New RowCursor(New List(Of IRow), m_fields, Me)
         End Function
 
         Public Function CreateRowBuffer() As IRowBuffer Implements ITable.CreateRowBuffer
@@ -170,7 +170,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
-        Public ReadOnly Property Fields As IFields Implements IRow.Fields, IRowBuffer.Fields
+        Public ReadOnly Property Fields As IFields Implements IRow.Fields
             Get
                 Return m_table.Fields
             End Get
@@ -181,45 +181,6 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Return m_table
             End Get
         End Property
-    End Class
-
-    ''' <summary>Hands out a list of rows one by one; with a table given, it inserts into that table.</summary>
-    Public Class MemoryCursor
-        Implements ICursor
-
-        Private ReadOnly m_rows As List(Of IRow)
-        Private ReadOnly m_fields As IFields
-        Private ReadOnly m_insertInto As MemoryTable
-        Private m_position As Integer
-
-        Public Sub New(rows As List(Of IRow), fields As IFields, insertInto As MemoryTable)
-            m_rows = rows : m_fields = fields : m_insertInto = insertInto
-        End Sub
-
-        Public Function NextRow() As IRow Implements ICursor.NextRow
-            If m_position >= m_rows.Count Then Return Nothing
-            m_position += 1
-            Return m_rows(m_position - 1)
-        End Function
-
-        Public ReadOnly Property Fields As IFields Implements ICursor.Fields
-            Get
-                Return m_fields
-            End Get
-        End Property
-
-        Public Function FindField(name As String) As Integer Implements ICursor.FindField
-            Return m_fields.FindField(name)
-        End Function
-
-        Public Function InsertRow(buffer As IRowBuffer) As Object Implements ICursor.InsertRow
-            If m_insertInto Is Nothing Then Throw New COMException("Not an insert cursor", &H80040219)
-            Return m_insertInto.AddRow(buffer)
-        End Function
-
-        ''' <summary>Inserted rows are stored at once, so nothing waits here.</summary>
-        Public Sub Flush() Implements ICursor.Flush
-        End Sub
     End Class
 
     Public Class EnumDataset
@@ -237,10 +198,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             m_position += 1
             Return m_items(m_position - 1)
         End Function
-
-        Public Sub Reset() Implements IEnumDataset.Reset
-            m_position = 0
-        End Sub
     End Class
 
 End Namespace

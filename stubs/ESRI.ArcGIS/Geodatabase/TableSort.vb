@@ -108,13 +108,9 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public ReadOnly Property Rows As ICursor Implements ITableSort.Rows
             Get
                 If m_rows Is Nothing Then Throw New COMException("The table has not been sorted", &H80004005)
-                Return New MemoryCursor(New List(Of IRow)(m_rows), m_table.Fields, Nothing)
+                Return New RowCursor(m_rows, m_table.Fields)
             End Get
         End Property
-    End Class
-
-    Public Class TableSortClass
-        Inherits TableSort
     End Class
 
 End Namespace

@@ -7,12 +7,8 @@ Namespace ESRI.ArcGIS.Output
         Implements IExportAI
 
         Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
-            PageFormats.WritePostScript(page, fileName, True)
+            PageFormats.WritePostScript(page, fileName)
         End Sub
-    End Class
-
-    Public Class ExportAIClass
-        Inherits ExportAI
     End Class
 
 End Namespace

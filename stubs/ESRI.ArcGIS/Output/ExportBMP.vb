@@ -10,8 +10,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportBMPClass
-        Inherits ExportBMP
-    End Class
-
 End Namespace

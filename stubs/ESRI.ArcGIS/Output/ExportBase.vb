@@ -74,7 +74,7 @@ Namespace ESRI.ArcGIS.Output
         ''' <summary>Takes the settings a user saved for this exporter under the key (HKEY_CURRENT_USER\path\class name,
         ''' one value per property: Resolution, ResampleRatio, Quality, ...); none saved leaves the exporter as it is.</summary>
         Public Sub RestoreForCurrentUser(path As String) Implements ISettingsInRegistry.RestoreForCurrentUser
-            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(path & "\" & Me.GetType().Name.Replace("Class", ""))
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(path & "\" & Me.GetType().Name)
                 If key Is Nothing Then Return
                 For Each p In Me.GetType().GetProperties().Where(Function(x) x.CanWrite AndAlso (x.PropertyType.IsPrimitive OrElse x.PropertyType Is GetType(String)))
                     Dim v = key.GetValue(p.Name)

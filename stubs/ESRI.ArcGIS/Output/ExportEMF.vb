@@ -11,8 +11,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportEMFClass
-        Inherits ExportEMF
-    End Class
-
 End Namespace

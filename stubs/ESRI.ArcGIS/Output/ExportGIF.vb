@@ -10,8 +10,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportGIFClass
-        Inherits ExportGIF
-    End Class
-
 End Namespace

@@ -19,8 +19,4 @@ Namespace ESRI.ArcGIS.Output
         End Property
     End Class
 
-    Public Class ExportPDFClass
-        Inherits ExportPDF
-    End Class
-
 End Namespace

@@ -10,8 +10,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportPNGClass
-        Inherits ExportPNG
-    End Class
-
 End Namespace

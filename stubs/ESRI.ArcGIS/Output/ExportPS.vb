@@ -7,7 +7,7 @@ Namespace ESRI.ArcGIS.Output
         Implements IExportPS, IFontMapEnvironment
 
         Protected Overrides Sub WritePage(page As Bitmap, fileName As String)
-            PageFormats.WritePostScript(page, fileName, True)
+            PageFormats.WritePostScript(page, fileName)
         End Sub
 
         Private ReadOnly m_fontMaps As New FontMapCollection()
@@ -17,10 +17,6 @@ Namespace ESRI.ArcGIS.Output
                 Return m_fontMaps
             End Get
         End Property
-    End Class
-
-    Public Class ExportPSClass
-        Inherits ExportPS
     End Class
 
 End Namespace

@@ -11,8 +11,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportSVGClass
-        Inherits ExportSVG
-    End Class
-
 End Namespace

@@ -10,8 +10,4 @@ Namespace ESRI.ArcGIS.Output
         End Sub
     End Class
 
-    Public Class ExportTIFFClass
-        Inherits ExportTIFF
-    End Class
-
 End Namespace

@@ -5,17 +5,12 @@ Namespace ESRI.ArcGIS.Output
     Public Class FontMap
         Implements IFontMap2
 
-        Public ReadOnly Property FromFont As String = ""
-        Public ReadOnly Property ToFont As String = ""
+        Private m_fromFont As String = ""
+        Private m_toFont As String = ""
 
         Public Sub SetMapping(fromFont As String, toFont As String) Implements IFontMap2.SetMapping
-            _FromFont = fromFont : _ToFont = toFont
+            m_fromFont = fromFont : m_toFont = toFont
         End Sub
-    End Class
-
-    <Serializable>
-    Public Class FontMapClass
-        Inherits FontMap
     End Class
 
 End Namespace

@@ -1,8 +1,8 @@
 ' Stands in for the file writers of the host's exporters and printers: a drawn page (a bitmap at a resolution) written
 ' as PNG, JPEG, BMP, TIFF or GIF through System.Drawing, as PDF through PDFsharp (the page image on a page of the
 ' page's size), and, where neither writes the format, the page image inside the nearest container: SVG (the image
-' embedded as PNG), PostScript for EPS, AI and PostScript printers (the image through FlateDecode), EMF (the image as
-' one StretchDIBits record).
+' embedded as PNG), Encapsulated PostScript for EPS and AI (the image through FlateDecode), EMF (the image as one
+' StretchDIBits record).
 Imports System.Drawing.Imaging
 Imports System.Globalization
 Imports System.IO
@@ -105,15 +105,14 @@ Namespace ESRI.ArcGIS.Output
             End Using
         End Function
 
-        ''' <summary>A PostScript page holding the image at the page's size: Encapsulated (EPS, AI) or a print file.</summary>
-        Public Shared Sub WritePostScript(page As Bitmap, fileName As String, encapsulated As Boolean)
+        ''' <summary>An Encapsulated PostScript page (EPS, AI) holding the image at the page's size.</summary>
+        Public Shared Sub WritePostScript(page As Bitmap, fileName As String)
             Dim size = SizeInPoints(page)
             Dim sb As New StringBuilder()
-            sb.Append(If(encapsulated, "%!PS-Adobe-3.0 EPSF-3.0", "%!PS-Adobe-3.0")).Append(vbLf)
+            sb.Append("%!PS-Adobe-3.0 EPSF-3.0").Append(vbLf)
             sb.AppendFormat(Inv, "%%BoundingBox: 0 0 {0} {1}" & vbLf & "%%HiResBoundingBox: 0 0 {2:0.###} {3:0.###}" & vbLf,
                             Math.Ceiling(size.Width), Math.Ceiling(size.Height), size.Width, size.Height)
             sb.Append("%%LanguageLevel: 3" & vbLf & "%%Pages: 1" & vbLf & "%%EndComments" & vbLf & "%%Page: 1 1" & vbLf)
-            If Not encapsulated Then sb.AppendFormat(Inv, "<< /PageSize [{0:0.###} {1:0.###}] >> setpagedevice" & vbLf, size.Width, size.Height)
             sb.AppendFormat(Inv, "gsave" & vbLf & "{0:0.###} {1:0.###} scale" & vbLf & "/DeviceRGB setcolorspace" & vbLf &
                             "<< /ImageType 1 /Width {2} /Height {3} /BitsPerComponent 8 /Decode [0 1 0 1 0 1] /ImageMatrix [{2} 0 0 -{3} 0 {3}]" & vbLf &
                             "   /DataSource currentfile /ASCIIHexDecode filter /FlateDecode filter >> image" & vbLf,

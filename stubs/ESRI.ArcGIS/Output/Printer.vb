@@ -3,8 +3,7 @@
 ' its device context (see DeviceContexts), which IActiveView.Output draws into; FinishPrinting ends the job: into the
 ' file PrintToFile names when it names one, else as a spool file named after SpoolFileName in the spool folder
 ' (Printer.SpoolFolder: the environment variable ARCMAP_SPOOL, else "ArcMap Spool" in the temp folder; a second job of
-' the same name gets " (2)", and so on). The Windows printer (EmfPrinter) writes each sheet as a PNG picture, the
-' PostScript printer (PsPrinter) as a PostScript page.
+' the same name gets " (2)", and so on). The Windows printer (EmfPrinter) writes each sheet as a PNG picture.
 Imports System.IO
 
 Namespace ESRI.ArcGIS.Output
@@ -64,12 +63,6 @@ Namespace ESRI.ArcGIS.Output
                 Return If(String.IsNullOrEmpty(folder), Path.Combine(Path.GetTempPath(), "ArcMap Spool"), folder)
             End Get
         End Property
-
-        ''' <summary>The extension of the printer's files (with its dot).</summary>
-        Protected MustOverride ReadOnly Property Extension As String
-
-        ''' <summary>Writes a printed sheet into the file in the printer's language.</summary>
-        Protected MustOverride Sub WriteSheet(sheet As Bitmap, fileName As String)
 
         Public Property Paper As IPaper Implements IPrinter.Paper
             Get
@@ -133,7 +126,7 @@ Namespace ESRI.ArcGIS.Output
             If m_sheet Is Nothing Then Throw New InvalidOperationException("StartPrinting was not called.")
             Try
                 m_sheet.EndDrawing()
-                WriteSheet(m_sheet.Bitmap, If(m_printToFile <> "", m_printToFile, NextSpoolFile()))
+                PageFormats.WriteImage(m_sheet.Bitmap, If(m_printToFile <> "", m_printToFile, NextSpoolFile()), Imaging.ImageFormat.Png)
             Finally
                 m_sheet.Dispose()
                 m_sheet = Nothing
@@ -144,10 +137,10 @@ Namespace ESRI.ArcGIS.Output
             Dim folder = SpoolFolder
             Directory.CreateDirectory(folder)
             Dim name = String.Concat(If(m_spoolFileName = "", "Untitled", m_spoolFileName).Select(Function(c) If(Path.GetInvalidFileNameChars().Contains(c), "_"c, c)))
-            Dim file = Path.Combine(folder, name & Extension)
+            Dim file = Path.Combine(folder, name & ".png")
             Dim n = 2
             While IO.File.Exists(file)
-                file = Path.Combine(folder, name & " (" & n & ")" & Extension)
+                file = Path.Combine(folder, name & " (" & n & ").png")
                 n += 1
             End While
             Return file
@@ -170,39 +163,6 @@ Namespace ESRI.ArcGIS.Output
                 Return "Windows Printer"
             End Get
         End Property
-
-        Protected Overrides ReadOnly Property Extension As String
-            Get
-                Return ".png"
-            End Get
-        End Property
-
-        Protected Overrides Sub WriteSheet(sheet As Bitmap, fileName As String)
-            PageFormats.WriteImage(sheet, fileName, Imaging.ImageFormat.Png)
-        End Sub
-    End Class
-
-    ''' <summary>The PostScript printer: each sheet a PostScript page.</summary>
-    <Serializable>
-    Public Class PsPrinter
-        Inherits Printer
-        Implements IPsPrinter
-
-        Public Overrides ReadOnly Property DriverName As String
-            Get
-                Return "PostScript Printer"
-            End Get
-        End Property
-
-        Protected Overrides ReadOnly Property Extension As String
-            Get
-                Return ".ps"
-            End Get
-        End Property
-
-        Protected Overrides Sub WriteSheet(sheet As Bitmap, fileName As String)
-            PageFormats.WritePostScript(sheet, fileName, False)
-        End Sub
     End Class
 
 End Namespace
