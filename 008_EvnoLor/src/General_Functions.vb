@@ -215,28 +215,6 @@ Module General_Functions
 
     End Function
 
-    ''' <summary>
-    ''' A transformation that maps a box of width x height pixels onto the same pixels of the
-    ''' device context, so a symbol drawn into the box fills the image.
-    ''' </summary>
-    Public Function CreateTransFromDC(ByVal hDC As Integer, ByVal lWidth As Integer, ByVal lHeight As Integer) As ITransformation
-        Dim pEnvelope As IEnvelope = New EnvelopeClass()
-        pEnvelope.PutCoords(0, 0, lWidth, lHeight)
-
-        Dim DeviceRect As tagRECT
-        DeviceRect.left = 0
-        DeviceRect.top = 0
-        DeviceRect.right = lWidth
-        DeviceRect.bottom = lHeight
-
-        Dim pDisplayTransformation As IDisplayTransformation = New DisplayTransformation()
-        pDisplayTransformation.VisibleBounds = pEnvelope
-        pDisplayTransformation.Bounds = pEnvelope
-        pDisplayTransformation.DeviceFrame = DeviceRect
-
-        Return pDisplayTransformation
-    End Function
-
 
     ' Summary:
     '   Contains functions for retrieving "Series Index Properties" from a group element.

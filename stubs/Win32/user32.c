@@ -3,12 +3,25 @@
    for "user32". */
 
 /* user32 SetWindowLongA(hWnd, GWL_HWNDPARENT = -8, owner): makes a window owned by another. The windows here are
-   Mono's, which take no owner from outside, so the window stays as it is (shown, not owned); answers 0, no
-   previous value. */
+   Mono's, which take no owner from outside, so the window stays as it is (shown, not owned); the value is kept for
+   the window and index, and the call answers the one kept before (0 the first time). */
+static struct { int hWnd, nIndex, value; } window_longs[256];
+static int window_long_count = 0;
+
 int SetWindowLongA(int hWnd, int nIndex, int dwNewLong)
 {
-    (void)hWnd; (void)nIndex; (void)dwNewLong;
-    return 0;
+    int i, previous;
+    for (i = 0; i < window_long_count; i++)
+        if (window_longs[i].hWnd == hWnd && window_longs[i].nIndex == nIndex) break;
+    if (i == window_long_count) {
+        if (window_long_count == 256) return 0;
+        window_longs[window_long_count].hWnd = hWnd;
+        window_longs[window_long_count].nIndex = nIndex;
+        window_longs[window_long_count++].value = 0;
+    }
+    previous = window_longs[i].value;
+    window_longs[i].value = dwNewLong;
+    return previous;
 }
 
 /* user32 SystemParametersInfo for the font smoothing switch (SPI_GETFONTSMOOTHING 0x4A, SPI_SETFONTSMOOTHING 0x4B):
