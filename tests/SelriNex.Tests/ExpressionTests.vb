@@ -34,10 +34,8 @@ Public Class ExpressionTests
 
     <Fact>
     Public Sub BuilderMakesAnExpressionFromTheLayerTableThatLabelsEachRow()
-        Dim folder = ThematicSeriesTests.NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim table = CType(app.AddShapefile(ThematicSeriesTests.WriteTowns(folder, "towns")).FeatureClass, ITable)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim table = CType(f.App.AddShapefile(ThematicSeriesTests.WriteTowns(f.Folder, "towns")).FeatureClass, ITable)
             Dim words As Collection = Nothing, descriptions As Collection = Nothing
             ReservedWords(words, descriptions)
             ' The builder set up as EditExpression sets it up, shown without a modal loop.
@@ -74,16 +72,13 @@ Public Class ExpressionTests
             Assert.True(evaluator.VerifyExpression(table, expression))
             Dim labels = Rows(table).Select(Function(r, i) evaluator.MakeLabel(table, r, expression, PageValues(i + 1)))
             Assert.Equal({"MILL, page 1", "CHURCH, page 2", "FARM, page 3"}, labels)
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     ''' <summary>EditExpression shows its builder modally and keeps it to itself; the test answers it from the message loop's idle time.</summary>
     <Fact>
     Public Sub EditExpressionReturnsTheExpressionPassedInWhenTheBuilderIsCancelled()
-        Dim folder = ThematicSeriesTests.NewFolder()
+        Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
         Dim answer As EventHandler = Sub(sender, e)
                                          Dim builder As Object = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmExpressionBuilder")
@@ -107,7 +102,7 @@ Public Class ExpressionTests
 
     <Fact>
     Public Sub ModifiersApplyInTheOrderWrittenAndOtherTextStaysLiteral()
-        Dim folder = ThematicSeriesTests.NewFolder()
+        Dim folder = LayoutTests.NewFolder()
         Try
             ThematicSeriesTests.WriteTowns(folder, "towns")
             Dim ws = CType(New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(folder, 0), IFeatureWorkspace)
@@ -130,7 +125,7 @@ Public Class ExpressionTests
 
     <Fact>
     Public Sub UnknownOrGeometryFieldsBadBracketsOrModifiersAndEmptyExpressionsFail()
-        Dim folder = ThematicSeriesTests.NewFolder()
+        Dim folder = LayoutTests.NewFolder()
         Try
             ThematicSeriesTests.WriteTowns(folder, "towns")
             Dim ws = CType(New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(folder, 0), IFeatureWorkspace)

@@ -4,7 +4,6 @@ Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
 Imports FENDEVEXMapSeries
 Imports FENDEVEXGeoText
 Imports FENDEVEXPageIndex
@@ -20,14 +19,11 @@ Public Class GeoTextPageIndexDetailTests
     Private Const SeriesName As String = "Sheets Frame"
 
     Private Class Fixture
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Public ReadOnly App As MxApplication
+        Inherits MapSeriesTests.HostFixture
         Public ReadOnly Frame As IMapFrame
         Public ReadOnly GeoText As ITextElement
         Public ReadOnly PageIndex As IGroupElement
         Public ReadOnly DetailFrame As IGroupElement
-        Public ReadOnly Messages As New List(Of String)
 
         ''' <summary>
         ''' A started host with a map series frame over "sheets" (A1, A2, A3 at x = 0, 10, 20, named by NAME) that also
@@ -35,12 +31,6 @@ Public Class GeoTextPageIndexDetailTests
         ''' insert commands make them and given their engines' default properties pointed at that frame.
         ''' </summary>
         Public Sub New()
-            Directory.CreateDirectory(Folder)
-            HandledExceptionManager.Answer = Function(text)
-                                                 Messages.Add(text)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Frame = App.InsertDataFrame()
             CType(Frame, IElementProperties).Name = SeriesName
             App.AddShapefile(WriteFeatures("sheets", {Square(0, 0, 10), Square(10, 0, 10), Square(20, 0, 10)}, {"A1", "A2", "A3"}))
@@ -111,23 +101,11 @@ Public Class GeoTextPageIndexDetailTests
             Return Enumerable.Range(0, map.LayerCount).Select(Function(i) map.Layer(i)).OfType(Of IFeatureLayer)().Single(Function(l) l.Name = name)
         End Function
 
-        Public Function Props(element As Object, kind As String) As IPropertySet
-            Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty(kind)
-        End Function
-
         ''' <summary>Moves the series to a page as the renderer does, with the day key.</summary>
         Public Sub ToPage(page As Integer)
             Dim series As New FENDEVEXMapSeriesManager()
             series.SetMapFrame(Frame)
-            Dim key As New CDkey() With {.Modulus = 609}
-            series.SetMapToPageNumber(page, key.MakeKeyCode(Today, DateAdd(DateInterval.Day, 1, Today), "MLCLML28H83F"))
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            ComPropertySheet.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
+            series.SetMapToPageNumber(page, MapSeriesTests.DayKey())
         End Sub
     End Class
 

@@ -3,7 +3,6 @@ Imports NetTopologySuite.Features
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
 Imports FENDEVEXMapSeries
 Imports FENDEVEXDynamicLegend
 Imports FENDEVEXLegendLabeler
@@ -17,21 +16,12 @@ Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
 Public Class LegendTests
 
     Private Class Fixture
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Public ReadOnly App As MxApplication
+        Inherits MapSeriesTests.HostFixture
         Public ReadOnly Frame As IMapFrame
         Public ReadOnly Legend As IGroupElement
-        Public ReadOnly Messages As New List(Of String)
 
         ''' <summary>A started host with a map series frame over "sheets" and a dynamic legend made as NewDynamicLegend makes it.</summary>
         Public Sub New()
-            Directory.CreateDirectory(Folder)
-            HandledExceptionManager.Answer = Function(text)
-                                                 Messages.Add(text)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Frame = App.InsertDataFrame()
             CType(Frame, IElementProperties).Name = "Sheets Frame"
             Dim gf As New GeometryFactory()
@@ -77,7 +67,7 @@ Public Class LegendTests
         End Function
 
         Public Function LegendProperties() As IPropertySet
-            Return CType(CType(CType(Legend, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("DynamicLegendProperties")
+            Return Props(Legend, "DynamicLegendProperties")
         End Function
 
         ''' <summary>The legend drawn for a page as the renderer draws it: a new manager, the element set, the page refreshed.</summary>
@@ -95,12 +85,6 @@ Public Class LegendTests
         Public Function Members() As IEnumerable(Of IElement)
             Return Enumerable.Range(0, Legend.ElementCount).Select(Function(i) Legend.Element(i))
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
 
     ''' <summary>The page's area as the renderer gives it to the labeler for a layer using the map series polygon.</summary>
@@ -157,8 +141,7 @@ Public Class LegendTests
     <Fact>
     Public Sub DynamicLegendRulesDefaultPageHiddenLayersDefinitionQueryAndClassLabels()
         Using f As New Fixture()
-            Dim seriesProps = CType(CType(CType(f.Frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("MapSeriesProperties")
-            CType(seriesProps, IPropertySet).SetProperty("DefaultPage", 4)
+            f.Props(f.Frame, "MapSeriesProperties").SetProperty("DefaultPage", 4)
             f.RefreshLegend(0)
             Assert.Equal({"roads", "sheets"}, f.Entries())
 

@@ -3,7 +3,6 @@ Imports NetTopologySuite.Features
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
 Imports FENDEVEXMapSeries
 Imports FENDEVEXLocator
 Imports FENDEVEXKey
@@ -21,20 +20,11 @@ Public Class LocatorKeyAnchorTests
     Private Shared ReadOnly PageCentreX As Double() = {15, 35, 5, 25}
 
     Private Class Fixture
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Public ReadOnly App As MxApplication
+        Inherits MapSeriesTests.HostFixture
         Public ReadOnly Series, Locator, Key As IMapFrame
-        Public ReadOnly Messages As New List(Of String)
 
         ''' <summary>Three data frames over "sheets": "Series Frame" made a map series frame, "Locator Frame" and "Key Frame" plain.</summary>
         Public Sub New()
-            Directory.CreateDirectory(Folder)
-            HandledExceptionManager.Answer = Function(text)
-                                                 Messages.Add(text)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Dim shp = WriteSheets()
             Series = Frame("Series Frame", shp)
             Locator = Frame("Locator Frame", shp)
@@ -67,31 +57,11 @@ Public Class LocatorKeyAnchorTests
             Return shp
         End Function
 
-        Public Function Props(element As Object, kind As String) As IPropertySet
-            Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty(kind)
-        End Function
-
         Public Function PageSize() As Double()
             Dim w, h As Double
             App.MxDocument.PageLayout.Page.QuerySize(w, h)
             Return {w, h}
         End Function
-
-        ''' <summary>Opens the host's property sheet for one element, hands it to the answer and returns whether it was applied.</summary>
-        Public Function EditProperties(element As IElement, answer As Func(Of ComPropertySheet, DialogResult)) As Boolean
-            Dim sel = CType(App.MxDocument.PageLayout, IGraphicsContainerSelect)
-            sel.UnselectAllElements()
-            sel.SelectElement(element)
-            ComPropertySheet.Answer = answer
-            Return App.EditSelectedElementProperties()
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            ComPropertySheet.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
 
     Private Shared Function Grid(sheet As ComPropertySheet, title As String) As PropertySetGrid

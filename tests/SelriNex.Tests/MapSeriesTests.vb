@@ -14,21 +14,63 @@ Public Class MapSeriesTests
     ''' <summary>SHEET of the sheet at x = 0, 10, 20, 30: the page order the field gives differs from feature order.</summary>
     Private Shared ReadOnly SheetNumbers As Integer() = {3, 1, 4, 2}
 
-    Private Class Fixture
+    ''' <summary>A started host over a new folder, its error messages collected (unless told not to); Dispose takes back
+    ''' the answers given to the host's dialogs, shuts the host down and deletes the folder.</summary>
+    Friend Class HostFixture
         Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly Folder As String = LayoutTests.NewFolder()
         Public ReadOnly App As MxApplication
-        Public ReadOnly Frame As IMapFrame
         Public ReadOnly Messages As New List(Of String)
+
+        Public Sub New(Optional collectMessages As Boolean = True)
+            If collectMessages Then Messages = Answering()
+            App = MxApplication.Start()
+        End Sub
+
+        ''' <summary>Error messages are collected instead of shown.</summary>
+        Friend Shared Function Answering() As List(Of String)
+            Dim messages As New List(Of String)
+            HandledExceptionManager.Answer = Function(text)
+                                                 messages.Add(text)
+                                                 Return DialogResult.OK
+                                             End Function
+            Return messages
+        End Function
+
+        Friend Shared Sub Answered()
+            HandledExceptionManager.Answer = Nothing
+            ComPropertySheet.Answer = Nothing
+            ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
+            ESRI.ArcGIS.DisplayUI.SymbolSelector.Answer = Nothing
+        End Sub
+
+        ''' <summary>The element's SelriNex property set of a kind.</summary>
+        Public Function Props(element As Object, kind As String) As IPropertySet
+            Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty(kind)
+        End Function
+
+        ''' <summary>Opens the host's property sheet for one element, hands it to the answer and returns whether it was applied.</summary>
+        Public Function EditProperties(element As IElement, answer As Func(Of ComPropertySheet, DialogResult)) As Boolean
+            Dim sel = CType(App.MxDocument.PageLayout, IGraphicsContainerSelect)
+            sel.UnselectAllElements()
+            sel.SelectElement(element)
+            ComPropertySheet.Answer = answer
+            Return App.EditSelectedElementProperties()
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Answered()
+            App.Shutdown()
+            Directory.Delete(Folder, True)
+        End Sub
+    End Class
+
+    Private Class Fixture
+        Inherits HostFixture
+        Public ReadOnly Frame As IMapFrame
 
         ''' <summary>A started host with a data frame over "sheets" (and "lakes"), made a map series frame ordered by SHEET.</summary>
         Public Sub New(Optional makeSeries As Boolean = True)
-            Directory.CreateDirectory(Folder)
-            HandledExceptionManager.Answer = Function(text)
-                                                 Messages.Add(text)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Frame = App.InsertDataFrame()
             App.AddShapefile(WriteSquares("lakes", {5.0, 25.0}, 2, {7, 8}))
             App.AddShapefile(WriteSquares("sheets", {0.0, 10.0, 20.0, 30.0}, 10, SheetNumbers))
@@ -64,17 +106,10 @@ Public Class MapSeriesTests
             m.SetMapFrame(Frame)
             Return m
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            ComPropertySheet.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
 
     ''' <summary>The day key as the page renderer makes it.</summary>
-    Private Shared Function DayKey() As String
+    Friend Shared Function DayKey() As String
         Dim key As New CDkey() With {.Modulus = 609}
         Return key.MakeKeyCode(Today, DateAdd(DateInterval.Day, 1, Today), "MLCLML28H83F")
     End Function
@@ -234,8 +269,7 @@ Public Class MapSeriesTests
             f.App.OpenDocument(doc)
             Dim series As New BriteZa.FENDEVEXSeriesLayoutManager()
             Dim frame = CType(series.Template("SeriesLayout1"), ViewBase).Elements.OfType(Of IMapFrame)().Single(Function(fr) New FENDEVEXMapSeriesManager().IsMapSeriesFrame(fr))
-            Dim props = CType(CType(CType(frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("MapSeriesProperties")
-            CType(props, IPropertySet).SetProperty("StartingPage", 3)
+            f.Props(frame, "MapSeriesProperties").SetProperty("StartingPage", 3)
 
             Assert.Equal(6, series.TemplatePageCount("SeriesLayout1"))
             Assert.Equal({"Page 1 (1)", "Page 2 (2)"}, series.PartialTemplatePageNames("SeriesLayout1", 2).Cast(Of String)())

@@ -4,7 +4,6 @@ Imports NetTopologySuite.IO.Esri.Dbf
 Imports NetTopologySuite.IO.Esri.Dbf.Fields
 Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
 Imports EvnoLor
 Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
 
@@ -23,18 +22,12 @@ Public Class SeriesIndexTests
     End Structure
 
     Friend Class Fixture
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Public ReadOnly App As MxApplication
-        Public ReadOnly Messages As List(Of String)
+        Inherits MapSeriesTests.HostFixture
         Public Element As IGroupElement
 
         ''' <summary>A started host; the index table "index.dbf" of the listings is written into the folder.</summary>
         Public Sub New(listings As IEnumerable(Of Listing))
-            Directory.CreateDirectory(Folder)
             WriteTable(Folder, "index", listings)
-            Messages = Answering()
-            App = MxApplication.Start()
         End Sub
 
         Public Function NewIndexElement(width As Double, height As Double) As IGroupElement
@@ -54,30 +47,7 @@ Public Class SeriesIndexTests
             m.SetIndexElement(Element)
             Return m
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Answered()
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
-
-    ''' <summary>Error messages are collected instead of shown.</summary>
-    Friend Shared Function Answering() As List(Of String)
-        Dim messages As New List(Of String)
-        HandledExceptionManager.Answer = Function(text)
-                                             messages.Add(text)
-                                             Return DialogResult.OK
-                                         End Function
-        Return messages
-    End Function
-
-    Friend Shared Sub Answered()
-        HandledExceptionManager.Answer = Nothing
-        ComPropertySheet.Answer = Nothing
-        ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Nothing
-        ESRI.ArcGIS.DisplayUI.SymbolSelector.Answer = Nothing
-    End Sub
 
     ''' <summary>Writes NAME.dbf with the fields Listing, Page, Row and Column into the folder.</summary>
     Friend Shared Function WriteTable(folder As String, name As String, listings As IEnumerable(Of Listing)) As String
@@ -181,17 +151,6 @@ Public Class SeriesIndexTests
         Return LineHeight(10, True) + 0.2
     End Function
 
-    ''' <summary>The element's series index properties.</summary>
-    Private Shared Function GetSeriesIndexProperties(element As IGroupElement) As IPropertySet
-        Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("SeriesIndexProperties")
-    End Function
-
-    ''' <summary>The day key as the page renderer makes it.</summary>
-    Private Shared Function DayKey() As String
-        Dim key As New CDkey() With {.Modulus = 609}
-        Return key.MakeKeyCode(Today, DateAdd(DateInterval.Day, 1, Today), "MLCLML28H83F")
-    End Function
-
     ''' <summary>The drawn children of the index element of a name (ROWGROUP, BREAKGROUP, TITLEGROUP), top to bottom.</summary>
     Private Shared Function Drawn(group As IGroupElement, name As String) As List(Of IGroupElement)
         Return Enumerable.Range(0, group.ElementCount).Select(Function(i) group.Element(i)).
@@ -246,7 +205,7 @@ Public Class SeriesIndexTests
             Assert.Contains("Error communicating", Assert.Single(f.Messages))
             Assert.Empty(Drawn(f.Element, "ROWGROUP"))
 
-            manager.SetIndexToPageNumber(2, DayKey())
+            manager.SetIndexToPageNumber(2, MapSeriesTests.DayKey())
             Dim rows = Drawn(f.Element, "ROWGROUP")
             Assert.Equal(manager.FirstListing(2), " " & Texts(rows.First())(0))
             Assert.Equal(manager.LastListing(2), " " & Texts(rows.Last())(0))
@@ -274,7 +233,7 @@ Public Class SeriesIndexTests
             Dim manager = f.Manager()
             Assert.Equal(2, CInt(manager.PageCount))
             Assert.Equal({" Main 006", " Main 006"}, {manager.FirstListing(2), manager.LastListing(2)})
-            manager.SetIndexToPageNumber(2, DayKey())
+            manager.SetIndexToPageNumber(2, MapSeriesTests.DayKey())
             Assert.Equal("Main 006", Texts(Assert.Single(Drawn(f.Element, "ROWGROUP")))(0))
 
             f.NewIndexElement(9, TitleHeight() + 5 * RowHeight() + RowHeight() / 2)
@@ -282,7 +241,7 @@ Public Class SeriesIndexTests
             manager = f.Manager()
             Assert.Equal(1, CInt(manager.PageCount))
             Assert.Equal(" Main 006", manager.LastListing(1))
-            manager.SetIndexToPageNumber(1, DayKey())
+            manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
             Dim rows = Drawn(f.Element, "ROWGROUP")
             Assert.Equal(listings.Select(Function(l) l.Name), rows.Select(Function(r) Texts(r)(0)).OrderBy(Function(t) t))
             ' The second column under its own title, 4.1 inches to the right.
@@ -321,7 +280,7 @@ Public Class SeriesIndexTests
             f.SetUpIndex()
             Dim manager = f.Manager()
             Assert.Equal(1, CInt(manager.PageCount))
-            manager.SetIndexToPageNumber(1, DayKey())
+            manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
             Dim column = Function(x As Double) Drawn(f.Element, "BREAKGROUP").Concat(Drawn(f.Element, "ROWGROUP")).
                 Where(Function(e) Math.Abs(CType(e, IElement).Geometry.Envelope.XMin - x) < 0.000001).
                 OrderByDescending(Function(e) CType(e, IElement).Geometry.Envelope.YMax).Select(Function(e) Texts(e)(0)).ToArray()
@@ -346,7 +305,7 @@ Public Class SeriesIndexTests
                                         p.SetProperty("SortAscending", False)
                                     End Sub)
             Dim manager = f.Manager()
-            manager.SetIndexToPageNumber(1, DayKey())
+            manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
             Dim drawnRows = Drawn(f.Element, "BREAKGROUP").Concat(Drawn(f.Element, "ROWGROUP")).
                 OrderByDescending(Function(e) CType(e, IElement).Geometry.Envelope.YMax).Select(Function(e) Texts(e)(0))
             Assert.Equal({"B", "Birch Rd", "A", "Ash St", "12 Oak St"}, drawnRows)
@@ -368,8 +327,8 @@ Public Class SeriesIndexTests
                                                           p.SetProperty("CombineWithNewLine", newLine)
                                                           p.SetProperty("CombineFirstAndLast", firstAndLast)
                                                       End Sub)
-                              CType(CType(GetSeriesIndexProperties(f.Element).GetProperty("ColumnsProperties"), IPropertySet).GetProperty("Page"), IPropertySet).SetProperty("Expression", "$$PAGE_NUMBER")
-                              f.Manager().SetIndexToPageNumber(1, DayKey())
+                              CType(CType(f.Props(f.Element, "SeriesIndexProperties").GetProperty("ColumnsProperties"), IPropertySet).GetProperty("Page"), IPropertySet).SetProperty("Expression", "$$PAGE_NUMBER")
+                              f.Manager().SetIndexToPageNumber(1, MapSeriesTests.DayKey())
                           End Sub
             Dim rows = Function() Drawn(f.Element, "ROWGROUP").Select(Function(r) String.Join("|", Texts(r))).ToArray()
             combine(False, False)
@@ -391,7 +350,7 @@ Public Class SeriesIndexTests
             For Each leftToRight In {True, False}
                 f.NewIndexElement(5, 4)
                 f.SetUpIndex(configure:=Sub(p) p.SetProperty("DisplayLeftToRight", leftToRight))
-                f.Manager().SetIndexToPageNumber(1, DayKey())
+                f.Manager().SetIndexToPageNumber(1, MapSeriesTests.DayKey())
                 For Each group In Drawn(f.Element, "ROWGROUP").Concat(Drawn(f.Element, "TITLEGROUP"))
                     Dim cells = Enumerable.Range(0, group.ElementCount).Select(Function(i) CType(group.Element(i), IElement).Geometry.Envelope.XMin).ToArray()
                     Assert.Equal(If(leftToRight, {1.0, 3.0}, {4.0, 2.0}), cells)
@@ -414,7 +373,7 @@ Public Class SeriesIndexTests
                 Dim manager As New EvnoLorManager()
                 Assert.False(manager.CanDrawIndex(f.Element))
                 manager.SetIndexElement(f.Element)
-                manager.SetIndexToPageNumber(1, DayKey())
+                manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
                 Assert.Contains("properties have not been set", Assert.Single(f.Messages))
                 Assert.Equal(1, f.Element.ElementCount)
             Next
@@ -430,7 +389,7 @@ Public Class SeriesIndexTests
             Dim manager = f.Manager()
             Assert.Equal(1S, manager.DefaultPage)
             Assert.ThrowsAny(Of Exception)(Sub() manager.SetDefaultPageNumber(2, "wrong"))
-            manager.SetDefaultPageNumber(2, DayKey())
+            manager.SetDefaultPageNumber(2, MapSeriesTests.DayKey())
             Dim document = Path.Combine(f.Folder, "index.mxd")
             f.App.SaveAsDocument(document)
             f.App.NewDocument()
@@ -557,7 +516,7 @@ Public Class SeriesIndexTests
                 RemoveHandler Application.Idle, answer
             End Try
 
-            Dim props = GetSeriesIndexProperties(element)
+            Dim props = f.Props(element, "SeriesIndexProperties")
             Dim columns = CType(props.GetProperty("ColumnsProperties"), IPropertySet)
             Dim column = Function(name As String) CType(columns.GetProperty(name), IPropertySet)
             Assert.Equal(HostPath(Path.Combine(f.Folder, "index.dbf")), props.GetProperty("IndexDatabaseFile"))
@@ -575,7 +534,7 @@ Public Class SeriesIndexTests
 
             manager = New EvnoLorManager()
             manager.SetIndexElement(element)
-            manager.SetIndexToPageNumber(1, DayKey())
+            manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
             Assert.Equal({"Page", "Listing", "Town"}, Texts(Assert.Single(Drawn(element, "TITLEGROUP"))))
             Assert.Equal({"1 4-1", "Main 003", "MAIN 003"}, Texts(Drawn(element, "ROWGROUP")(0)))
             Assert.Equal(2S, manager.DefaultPage)
@@ -590,7 +549,7 @@ Public Class SeriesIndexTests
     <Fact>
     Public Sub ColumnsFromTheMapSeriesIndexFeaturesTakeTheSeriesPageNumberAndTheGridsLabels()
         Using toc As New TocTests.Fixture()
-            Dim messages = Answering()
+            Dim messages = MapSeriesTests.HostFixture.Answering()
             Try
                 Dim listings = {New Listing("Ash St", 2, 1, 0), New Listing("Birch Rd", 4, 0, 2), New Listing("Cedar Ln", 1, 3, 1)}
                 Dim table = HostPath(WriteTable(toc.Folder, "index", listings))
@@ -612,11 +571,11 @@ Public Class SeriesIndexTests
                 Dim manager As New EvnoLorManager()
                 Assert.True(manager.CanDrawIndex(element))
                 manager.SetIndexElement(element)
-                manager.SetIndexToPageNumber(1, DayKey())
+                manager.SetIndexToPageNumber(1, MapSeriesTests.DayKey())
                 Assert.Equal({({"Ash St", "2 p. 6 A2", "2"}), ({"Birch Rd", "4 p. 8 C1", "4"}), ({"Cedar Ln", "1 p. 5 B4", "1"})}, Drawn(element, "ROWGROUP").Select(Function(r) Texts(r)))
                 Assert.Empty(messages)
             Finally
-                Answered()
+                MapSeriesTests.HostFixture.Answered()
             End Try
         End Using
     End Sub

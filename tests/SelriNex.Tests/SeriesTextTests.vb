@@ -4,7 +4,6 @@ Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
 Imports FENDEVEXMapSeries
 Imports FENDEVEXSeriesText
 Imports ElveVex
@@ -21,12 +20,9 @@ Public Class SeriesTextTests
     Private Const IndexName As String = "Series Index 1"
 
     Private Class Fixture
-        Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Public ReadOnly App As MxApplication
+        Inherits MapSeriesTests.HostFixture
         Public ReadOnly Series, Themes As IMapFrame
         Public ReadOnly Index As IGroupElement
-        Public ReadOnly Messages As New List(Of String)
 
         ''' <summary>
         ''' A started host with a map series frame over "sheets" (ordered by SHEET: North, Middle, South; named by NAME;
@@ -34,12 +30,6 @@ Public Class SeriesTextTests
         ''' index listing six streets from a dBASE table, two to a page (Listing without breaks, then Page).
         ''' </summary>
         Public Sub New()
-            Directory.CreateDirectory(Folder)
-            HandledExceptionManager.Answer = Function(text)
-                                                 Messages.Add(text)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Dim gf As New GeometryFactory()
 
             Series = Frame(SeriesName)
@@ -109,26 +99,6 @@ Public Class SeriesTextTests
             manager.AddSeriesTextProperties(text, props)
             Return text
         End Function
-
-        Public Function Props(element As Object, kind As String) As IPropertySet
-            Return CType(CType(CType(element, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty(kind)
-        End Function
-
-        ''' <summary>Opens the host's property sheet for one element, hands it to the answer and returns whether it was applied.</summary>
-        Public Function EditProperties(element As IElement, answer As Func(Of ComPropertySheet, DialogResult)) As Boolean
-            Dim sel = CType(App.MxDocument.PageLayout, IGraphicsContainerSelect)
-            sel.UnselectAllElements()
-            sel.SelectElement(element)
-            ComPropertySheet.Answer = answer
-            Return App.EditSelectedElementProperties()
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            ComPropertySheet.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
 
     Private Shared Function Grid(sheet As ComPropertySheet) As PropertySetGrid

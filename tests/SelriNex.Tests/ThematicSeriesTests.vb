@@ -5,7 +5,6 @@ Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Framework
 Imports ElveVex
-Imports FENDEVEXExceptionHandler
 Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
 
 ''' <summary>Thematic series (002_ElveVex): frames made thematic, themes edited on the page and in the theme editor, themes drawn.</summary>
@@ -27,12 +26,6 @@ Public Class ThematicSeriesTests
         Dim shp = Path.Combine(folder, name & ".shp")
         Shapefile.WriteAllFeatures(features, shp)
         Return shp
-    End Function
-
-    Friend Shared Function NewFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
     End Function
 
     ''' <summary>A new data frame holding rivers, roads and towns (map order: towns, roads, rivers).</summary>
@@ -185,10 +178,8 @@ Public Class ThematicSeriesTests
 #Region "Jobs"
     <Fact>
     Public Sub DataFrameIsMadeThematicFoundAgainAfterSaveAndRemoved()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim app = f.App, frame = FrameWithLayers(f.App, f.Folder)
             Dim ids = GiveLayerIDs(frame.Map)
             Dim mgr = CType(Components.Create("FENDEVEXThematicSeriesFrame.FENDEVEXThematicSeriesManager"), FENDEVEXThematicSeriesManager)
             Assert.False(mgr.IsThematicSeriesFrame(frame))
@@ -197,11 +188,11 @@ Public Class ThematicSeriesTests
             Assert.False(mgr.CanDrawThemes(frame))
             StoreThemes(frame, ("THEME1", "Towns only", True, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(0), True}, {ids(1), False}, {ids(2), False}})))
 
-            Dim doc = Path.Combine(folder, "thematic.mxd")
+            Dim doc = Path.Combine(f.Folder, "thematic.mxd")
             app.SaveDocument(doc)
             app.NewDocument()
             app.OpenDocument(doc)
-            Dim reopened = CType(app.MxDocument.PageLayout, ViewBase).Elements.OfType(Of IMapFrame)().Single(Function(f) f.Map.Name = "New Data Frame")
+            Dim reopened = CType(app.MxDocument.PageLayout, ViewBase).Elements.OfType(Of IMapFrame)().Single(Function(fr) fr.Map.Name = "New Data Frame")
             Assert.True(mgr.IsThematicSeriesFrame(reopened))
             Assert.True(mgr.CanDrawThemes(reopened))
             Assert.Equal(ids, LayerIDs(reopened.Map))
@@ -216,18 +207,13 @@ Public Class ThematicSeriesTests
             Assert.Equal(0, CType(custom.GetProperty("SelriNexProperties"), IPropertySet).Count)
             CType(app.MxDocument.PageLayout, IGraphicsContainerSelect).SelectElement(CType(reopened, IElement))
             Assert.False(app.EditSelectedElementProperties())
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub ThemeEditorStoresLayerVisibilityOrderExtentAndCustomTexts()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim frame = FrameWithLayers(f.App, f.Folder)
             Dim ids = GiveLayerIDs(frame.Map)
             Dim dlg = ShowThemeDialog(frame, CType(CallGeneral("NewThemeProperties"), IPropertySet), "Theme 1")
             dlg.tvwLayers.Nodes(ids(1)).Checked = False
@@ -261,18 +247,13 @@ Public Class ThematicSeriesTests
             Dim ext = CType(theme.GetProperty("Extent"), IEnvelope)
             Assert.Equal({10.0, 20.0, 30.5, 40.0}, {ext.XMin, ext.YMin, ext.XMax, ext.YMax})
             Assert.Equal("North sheet", CType(theme.GetProperty("CustomTexts"), IPropertySet).GetProperty("CustomText1"))
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub PropertySheetThemesPageCopiesDisablesReordersAndActivatesThemesAndOKStoresThem()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim app = f.App, frame = FrameWithLayers(f.App, f.Folder)
             Dim ids = GiveLayerIDs(frame.Map)
             StoreThemes(frame, ("THEME1", "Theme 1", True, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(0), True}}, customText1:="First")))
             Dim edit = Sub(page As ThematicSeriesPropertyPage)
@@ -300,18 +281,13 @@ Public Class ThematicSeriesTests
             Assert.Equal(1, CInt(mgr.PageCount))
             Assert.Equal("THEME2", CStr(mgr.ThemeID(1)))
             Assert.Equal("First", mgr.CustomTextByName("Custom Text 1", "THEME2"))
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub DrawingThemeKSetsTheLayersVisibilityOrderAndExtent()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim app = f.App, frame = FrameWithLayers(f.App, f.Folder)
             Dim map = frame.Map
             Dim ids = GiveLayerIDs(map)
             CType(map, IMapBookmarks).AddBookmark(New AOIBookmark() With {.Name = "Harbour", .Location = Envelope(-5, -5, 5, 5)})
@@ -331,25 +307,16 @@ Public Class ThematicSeriesTests
             mgr.SetMapToThemeName("All")
             Assert.Equal({True, True, True}, Visibility(map))
             Assert.Equal({-5.0, -5.0, 5.0, 5.0}, VisibleBounds(map))
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 #End Region
 
 #Region "Rules"
     <Fact>
     Public Sub PagesCountOnlyEnabledThemesAndPageNDrawsTheNthOfThem()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Dim shown As New List(Of String)
-        HandledExceptionManager.Answer = Function(text)
-                                             shown.Add(text)
-                                             Return DialogResult.OK
-                                         End Function
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture()
+            Dim frame = FrameWithLayers(f.App, f.Folder)
+            Dim shown = f.Messages
             Dim map = frame.Map
             Dim ids = GiveLayerIDs(map)
             Dim mgr As New FENDEVEXThematicSeriesManager()
@@ -375,19 +342,13 @@ Public Class ThematicSeriesTests
             mgr.SetMapToPageNumber(3)
             Assert.Contains("Page number out of range", Assert.Single(shown))
             Assert.Equal({True, False, False}, Visibility(map))
-        Finally
-            HandledExceptionManager.Answer = Nothing
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub PageKeepsTheActiveThemeOnlyWhileItIsCheckedAndCanDrawOnlyWithACheckedTheme()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim app = f.App, frame = FrameWithLayers(f.App, f.Folder)
             StoreThemes(frame, ("THEME1", "One", True, MakeTheme(New Dictionary(Of String, Boolean))),
                                ("THEME2", "Two", True, MakeTheme(New Dictionary(Of String, Boolean))),
                                ("THEME3", "Three", True, MakeTheme(New Dictionary(Of String, Boolean))))
@@ -405,18 +366,13 @@ Public Class ThematicSeriesTests
             EditInPropertySheet(app, frame, Sub(page) page.tvwThemes.Nodes("THEME2").Checked = False)
             Assert.Equal("", Series(frame).GetProperty("ActiveTheme"))
             Assert.False(New FENDEVEXThematicSeriesManager().CanDrawThemes(frame))
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub StoredVbaMacroTypeIsKeptWhenThePageIsEdited()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim app = f.App, frame = FrameWithLayers(f.App, f.Folder)
             StoreThemes(frame, ("THEME1", "One", True, MakeTheme(New Dictionary(Of String, Boolean))))
             Series(frame).SetProperty("MacroType", "VBA")
             EditInPropertySheet(app, frame, Sub(page)
@@ -428,18 +384,13 @@ Public Class ThematicSeriesTests
             Dim mgr As New FENDEVEXThematicSeriesManager()
             mgr.SetMapFrame(frame)
             Assert.Equal("VBA", mgr.MacroType())
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub ExtentOptionNewLayerOptionOrManageVisibilityChangedAloneIsStoredOnOK()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim frame = FrameWithLayers(f.App, f.Folder)
             GiveLayerIDs(frame.Map)
             Dim changes As (Change As Action(Of Object), Key As String, Expected As Object)() = {
                 (Sub(d) d.optExtentBookmark.Checked = True, "ThemeExtentOpt", 2S),
@@ -451,34 +402,24 @@ Public Class ThematicSeriesTests
                 dlg.cmdOK.PerformClick()
                 Assert.Equal(c.Expected, CType(dlg.m_pThemeProperties, IPropertySet).GetProperty(c.Key))
             Next
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub ExtentBoxesShowTheStoredExtentInTheNumberFormat()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim frame = FrameWithLayers(f.App, f.Folder)
             Dim dlg = ShowThemeDialog(frame, MakeTheme(New Dictionary(Of String, Boolean), extent:=Envelope(1234.5, -250.125, 5678, 900)), "Theme 1")
             Assert.Equal({1234.5.ToString("N2"), (-250.125).ToString("N2"), 5678.0.ToString("N2"), 900.0.ToString("N2")},
                          {dlg.txtStartCoordX.Text, dlg.txtStartCoordY.Text, dlg.txtEndCoordX.Text, dlg.txtEndCoordY.Text})
             dlg.Close()
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub NegativeCoordinatesCanBeTypedButOnlyOneLeadingMinus()
-        Dim folder = NewFolder()
-        Dim app = MxApplication.Start()
-        Try
-            Dim frame = FrameWithLayers(app, folder)
+        Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
+            Dim frame = FrameWithLayers(f.App, f.Folder)
             Dim dlg = ShowThemeDialog(frame, MakeTheme(New Dictionary(Of String, Boolean)), "Theme 1")
             dlg.SSTabThemeProps.SelectedIndex = 2
             dlg.optExtentManual.Checked = True
@@ -487,10 +428,7 @@ Public Class ThematicSeriesTests
             Assert.Equal("-12.5", dlg.txtStartCoordX.Text)
             dlg.cmdOK.PerformClick()
             Assert.Equal(-12.5, CType(CType(dlg.m_pThemeProperties, IPropertySet).GetProperty("Extent"), IEnvelope).XMin)
-        Finally
-            app.Shutdown()
-            Directory.Delete(folder, True)
-        End Try
+        End Using
     End Sub
 #End Region
 
