@@ -28,7 +28,7 @@ Public Class BookTests
     End Function
 
     ''' <summary>Edits a copy of the section's properties and stores it, as the Section Properties dialog does.</summary>
-    Private Shared Sub EditSection(books As FENDEVEXBookLayoutManager, section As String, edit As Action(Of IPropertySet))
+    Friend Shared Sub EditSection(books As FENDEVEXBookLayoutManager, section As String, edit As Action(Of IPropertySet))
         Dim props = CType(New ObjectCopy().Copy(books.SectionProperties(section)), IPropertySet)
         edit(props)
         books.UpdateSectionProperties(section, props)
@@ -161,7 +161,7 @@ Public Class BookTests
             Assert.Equal(keys(2), b.SectionProperties(section).GetProperty("MasterTemplate"))
             Assert.Equal(Pages(b, Sheets), Pages(b, section))
             Assert.NotSame(b.Template(Sheet), b.Template(keys(0)))
-            Assert.Equal({"Sheet"}, TocTests.Texts(b.Template(keys(0))))
+            Assert.Equal({"Sheet"}, LayoutTests.Texts(b.Template(keys(0))))
 
             section = PastTheGate(b, "AddCopiedSection", "BookLayout2", b.CopySection(Sheets))
             Assert.Equal({"BookLayout2Section2", "Sheets"}, {section, b.SectionName(section)})
@@ -196,7 +196,7 @@ Public Class BookTests
             Assert.Equal({"Field Guide", "Atlas"}, b.BookKeys.Cast(Of String)().Select(Function(k) b.BookName(k)))
             Assert.Equal({"Sheets", "Appendix"}, b.SectionKeys("BookLayout1").Cast(Of String)().Select(Function(k) b.SectionName(k)))
             Assert.Equal(before, Pages(b, Sheets))
-            Assert.Equal({"Key", "Key to the sheets"}, TocTests.Texts(b.Template(Key)).OrderBy(Function(t) t))
+            Assert.Equal({"Key", "Key to the sheets"}, LayoutTests.Texts(b.Template(Key)).OrderBy(Function(t) t))
             Assert.Equal({Key, "SectionTemplate"}, {f.Toc.ActiveKey, f.Toc.ActiveType})
             Assert.Equal("Key (Active)", f.Node(Key).Text)
         End Using

@@ -77,6 +77,11 @@ Public Class CommandTests
         Return CType(app.MxDocument.PageLayout, ViewBase).Elements
     End Function
 
+    ''' <summary>The control's controls and theirs, each before its own.</summary>
+    Friend Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(AllControls(k)))
+    End Function
+
     ''' <summary>Selects just these elements of the page layout.</summary>
     Friend Shared Sub SelectOnly(app As MxApplication, ParamArray elements As IElement())
         Dim selection = CType(app.MxDocument.PageLayout, IGraphicsContainerSelect)

@@ -37,10 +37,6 @@ Public Class ExportTests
         Return Path.Combine(folder, name).Replace("/"c, "\"c)
     End Function
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(AllControls(k)))
-    End Function
-
     ''' <summary>
     ''' Runs Layout, Export as the user does: the type picked, the file typed into the save dialog, the page range, the
     ''' naming options checked in their dialog, any other choice, then OK.
@@ -112,20 +108,7 @@ Public Class ExportTests
             Assert.Equal(4, png.Select(Function(n) Convert.ToBase64String(File.ReadAllBytes(Path.Combine(f.Folder, n)))).Distinct().Count())
 
             Export(f.App, f.Folder, d, "PDF (*.pdf)", "atlas.pdf")
-            Dim merged = Path.Combine(f.Folder, "atlas.pdf")
-            Dim pages = 0
-            For wait = 1 To 600
-                If File.Exists(merged) Then
-                    Try
-                        pages = PdfPages(merged)
-                        Exit For
-                    Catch ex As Exception
-                        ' Not yet written whole.
-                    End Try
-                End If
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal(4, pages)
+            Assert.Equal(4, ToolsBrowserTests.MergedWidths(Path.Combine(f.Folder, "atlas.pdf"))?.Length)
             Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(f.Folder, ".pdf", ".py"))
             Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
             Assert.Equal("15|Sheet: East Vale||sheets", f.Shown())
@@ -174,10 +157,10 @@ Public Class ExportTests
     Public Sub ExportOfBookPagesNamesThemBySectionTemplateAndBookPage()
         Using f As New TocTests.Fixture(), d As New Answers()
             Activate(f, "BookLayout1Section1Template1")
-            Dim section = CType(New ObjectCopy().Copy(f.Books.SectionProperties("BookLayout1Section1")), IPropertySet)
-            section.SetProperty("ContinuePageNumbers", False)
-            section.SetProperty("NewPageNumber", 6)
-            f.Books.UpdateSectionProperties("BookLayout1Section1", section)
+            BookTests.EditSection(f.Books, "BookLayout1Section1", Sub(section)
+                                                                    section.SetProperty("ContinuePageNumbers", False)
+                                                                    section.SetProperty("NewPageNumber", 6)
+                                                                End Sub)
             Export(f.App, f.Folder, d, "PNG (*.png)", "atlas.png", "7-9", {"chkSectionName", "chkTemplateName"})
             Dim names = {"atlas_Sheets_Sheet_7.png", "atlas_Sheets_Sheet_8.png", "atlas_Sheets_Sheet_9.png"}
             Assert.Equal(names, Written(f.Folder, ".png"))

@@ -1,7 +1,4 @@
 Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
 Imports ESRI.ArcGIS.Framework
 Imports FENDEVEXExceptionHandler
 Imports FENDEVEXMapSeries
@@ -34,8 +31,8 @@ Public Class PageRendererTests
             App = MxApplication.Start()
             Dim frame = App.InsertDataFrame()
             CType(frame, IElementProperties).Name = "Sheets Frame"
-            App.AddShapefile(Write("sheets", {0, 10, 20, 30}, 10, Names))
-            App.AddShapefile(Write("lakes", {2, 22}, 2, {"Mere", "Loch"}))
+            App.AddShapefile(TocTests.WriteSquares(Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "NAME", Names))
+            App.AddShapefile(TocTests.WriteSquares(Path.Combine(Folder, "lakes.shp"), {2, 22}, 2, "NAME", {"Mere", "Loch"}))
             Dim series As New FENDEVEXMapSeriesManager()
             Dim props = series.MakeSeriesProperties()
             props.SetProperty("IndexLayerName", "sheets")
@@ -72,15 +69,6 @@ Public Class PageRendererTests
             file.Save(doc)
             App.OpenDocument(doc)
         End Sub
-
-        Private Function Write(name As String, xs As Integer(), size As Double, values As String()) As String
-            Dim gf As New GeometryFactory()
-            Dim features = xs.Select(Function(x, i) CType(New Feature(gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, size), New Coordinate(x + size, size), New Coordinate(x + size, 0), New Coordinate(x, 0)}),
-                                                                      New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", values(i)}})), IFeature))
-            Dim shp = Path.Combine(Folder, name & ".shp")
-            Shapefile.WriteAllFeatures(features, shp)
-            Return shp
-        End Function
 
         ''' <summary>A named group holding the invisible 2 x 2 square NewPageIndex and NewDynamicLegend start from.</summary>
         Private Function Placeholder(name As String, x As Double, y As Double) As IGroupElement
@@ -164,10 +152,10 @@ Public Class PageRendererTests
     Public Sub PreviewStepsABookSectionTemplateWithItsSectionsPageNumbers()
         Using f As New TocTests.Fixture(), d As New Answers()
             Activate(f, "BookLayout1Section1Template1")
-            Dim section = CType(New ObjectCopy().Copy(f.Books.SectionProperties("BookLayout1Section1")), IPropertySet)
-            section.SetProperty("ContinuePageNumbers", False)
-            section.SetProperty("NewPageNumber", 6)
-            f.Books.UpdateSectionProperties("BookLayout1Section1", section)
+            BookTests.EditSection(f.Books, "BookLayout1Section1", Sub(section)
+                                                                    section.SetProperty("ContinuePageNumbers", False)
+                                                                    section.SetProperty("NewPageNumber", 6)
+                                                                End Sub)
             Dim title = Elements(f.App).OfType(Of ITextElement)().Single(), frame = Elements(f.App).OfType(Of IMapFrame)().Single()
             Dim anchor As New FENDEVEXAnchorManager()
             Dim props = anchor.MakeAnchorProperties()

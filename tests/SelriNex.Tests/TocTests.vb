@@ -74,8 +74,8 @@ Public Class TocTests
             Dim pageLayouts = {"Overview", "Detail", "Index"}.Select(Function(n) MakeLayout(n)).ToArray()
             Dim file As New DocumentFile() With {.PageLayout = pageLayouts(0), .FocusMap = pageLayouts(0).FocusMap}
             file.Maps.Add(file.FocusMap)
-            file.Streams("FENDEVEXLayouts") = LayoutStream("PageLayout", {"Overview", "Detail", "Index"}, pageLayouts)
-            file.Streams("FENDEVEXSeries") = LayoutStream("SeriesLayout", {"Town Series", "Road Series"}, {MakeLayout("Town Series"), MakeLayout("Road Series", sheets, "")})
+            file.Streams("FENDEVEXLayouts") = LayoutTests.LayoutStream("PageLayout", {"Overview", "Detail", "Index"}, pageLayouts)
+            file.Streams("FENDEVEXSeries") = LayoutTests.LayoutStream("SeriesLayout", {"Town Series", "Road Series"}, {MakeLayout("Town Series"), MakeLayout("Road Series", sheets, "")})
 
             Dim books As New VariantStream()
             books.Write(1S)
@@ -118,32 +118,9 @@ Public Class TocTests
             Next
         End Sub
 
-        Private Shared Function LayoutStream(keyPrefix As String, names As String(), layouts As PageLayout()) As VariantStream
-            Dim stream As New VariantStream()
-            stream.Write(1S)
-            stream.Write(1S)
-            stream.Write(names.Length)
-            For i = 0 To names.Length - 1
-                stream.Write(keyPrefix & (i + 1))
-                stream.Write(names(i))
-                stream.Write(layouts(i))
-                stream.Write("")
-            Next
-            Return stream
-        End Function
-
         ''' <summary>Four square sheets numbered by SHEET.</summary>
         Private Function WriteSheets() As String
-            Dim gf As New GeometryFactory()
-            Dim features As New List(Of NetTopologySuite.Features.IFeature)
-            For i = 0 To 3
-                Dim x = i * 10.0
-                Dim square = gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, 10), New Coordinate(x + 10, 10), New Coordinate(x + 10, 0), New Coordinate(x, 0)})
-                features.Add(New NtsFeature(square, New NetTopologySuite.Features.AttributesTable(New Dictionary(Of String, Object) From {{"SHEET", i + 1}})))
-            Next
-            Dim shp = Path.Combine(Folder, "sheets.shp")
-            Shapefile.WriteAllFeatures(features, shp)
-            Return shp
+            Return WriteSquares(Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "SHEET", {1, 2, 3, 4})
         End Function
 
         ''' <summary>A page with a data frame and the layout's name as a text; with a shapefile, the frame shows it and
@@ -190,8 +167,13 @@ Public Class TocTests
         Return alternate
     End Function
 
-    Friend Shared Function Texts(layout As IPageLayout) As String()
-        Return CType(layout, ViewBase).Elements.OfType(Of ITextElement)().Select(Function(t) t.Text).ToArray()
+    ''' <summary>Writes the shapefile: a square of the size at each x (from y = 0), its field holding the value at the same place.</summary>
+    Friend Shared Function WriteSquares(shp As String, xs As Double(), size As Double, field As String, values As Object()) As String
+        Dim gf As New GeometryFactory()
+        Dim features = xs.Select(Function(x, i) CType(New NtsFeature(gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, size), New Coordinate(x + size, size), New Coordinate(x + size, 0), New Coordinate(x, 0)}),
+                                                                    New NetTopologySuite.Features.AttributesTable(New Dictionary(Of String, Object) From {{field, values(i)}})), NetTopologySuite.Features.IFeature))
+        Shapefile.WriteAllFeatures(features, shp)
+        Return shp
     End Function
 
     <Fact>
@@ -257,7 +239,7 @@ Public Class TocTests
             f.Click("SeriesLayout2", f.Window.mnuSeriesTemplateActivate)
             Assert.Same(f.Series.Template("SeriesLayout2"), f.App.MxDocument.PageLayout)
             Assert.Equal({"SeriesLayout2", "SeriesLayout", "Road Series"}, {f.Toc.ActiveKey, f.Toc.ActiveType, f.Toc.ActiveName})
-            Assert.Equal({"Detail", "North arrow"}, Texts(f.Pages.Layout("PageLayout2")).OrderBy(Function(t) t))
+            Assert.Equal({"Detail", "North arrow"}, LayoutTests.Texts(f.Pages.Layout("PageLayout2")).OrderBy(Function(t) t))
             Assert.Equal("Detail", f.Node("PageLayout2").Text)
 
             f.App.InsertText("Scale bar")
@@ -265,7 +247,7 @@ Public Class TocTests
             Assert.Same(f.Books.Template("BookLayout1Section1Template2"), f.App.MxDocument.PageLayout)
             Assert.Equal({"BookLayout1Section1Template2", "SectionTemplate"}, {f.Toc.ActiveKey, f.Toc.ActiveType})
             Assert.Equal("Cover (Active)", f.Node("BookLayout1Section1Template2").Text)
-            Assert.Equal({"Road Series", "Scale bar"}, Texts(f.Series.Template("SeriesLayout2")).OrderBy(Function(t) t))
+            Assert.Equal({"Road Series", "Scale bar"}, LayoutTests.Texts(f.Series.Template("SeriesLayout2")).OrderBy(Function(t) t))
 
             ' Other parts switch by key through new managers: SetCurrent, then Activate.
             f.App.InsertText("Legend")
@@ -273,7 +255,7 @@ Public Class TocTests
             other.SetCurrent("PageLayout1")
             other.Activate()
             Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
-            Assert.Equal({"Cover", "Legend"}, Texts(f.Books.Template("BookLayout1Section1Template2")).OrderBy(Function(t) t))
+            Assert.Equal({"Cover", "Legend"}, LayoutTests.Texts(f.Books.Template("BookLayout1Section1Template2")).OrderBy(Function(t) t))
             Assert.Equal("Overview (Active)", f.Node("PageLayout1").Text)
             ' A book or section is no layout: activating it changes nothing.
             other.SetCurrent("BookLayout1")

@@ -15,15 +15,6 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Class ToolsBrowserTests
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each child As Control In c.Controls
-            Yield child
-            For Each x In AllControls(child)
-                Yield x
-            Next
-        Next
-    End Function
-
     ''' <summary>Answers the toolkit's open or save dialog: goes to "/" and types the files (in the host's backslash form), then Open/Save.</summary>
     Private Shared Sub ChooseFiles(dialog As Form, ParamArray files As String())
         Dim box = AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
@@ -55,7 +46,7 @@ Public Class ToolsBrowserTests
     End Function
 
     ''' <summary>The pages' widths of the PDF once the merge started in the background has written it (or Nothing).</summary>
-    Private Shared Function MergedWidths(file As String) As Double()
+    Friend Shared Function MergedWidths(file As String) As Double()
         Dim limit = Date.Now.AddSeconds(60)
         Do
             Try
@@ -78,8 +69,7 @@ Public Class ToolsBrowserTests
     ''' </summary>
     <Fact>
     Public Sub MergePdfsMergesTheListedFilesInTheirOrder()
-        Dim folder = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
+        Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
         Try
             Dim files = {("a", 1, 200), ("b", 2, 300), ("c", 3, 400), ("d", 1, 500)}.Select(Function(x) MakePdf(Path.Combine(folder, x.Item1 & ".pdf"), x.Item2, x.Item3)).ToArray()
@@ -169,10 +159,10 @@ Public Class ToolsBrowserTests
             Assert.Equal({"Atlas_Appendix_Notes", "Atlas_Sheets_Cover", "Atlas_Sheets_Key", "Atlas_Sheets_Sheet", "Map Series Layouts_Town Series", "Page Layouts_Detail"},
                          Directory.GetFiles(output).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Equal("PageLayout1", f.Toc.ActiveKey)
-            Assert.Equal({"Overview"}, TocTests.Texts(f.App.MxDocument.PageLayout))
+            Assert.Equal({"Overview"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
 
             f.App.OpenDocument(Path.Combine(output, "Atlas_Sheets_Key"))
-            Assert.Equal({"Key"}, TocTests.Texts(f.App.MxDocument.PageLayout))
+            Assert.Equal({"Key"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
             Assert.Equal("BookLayout1Section1Template3", f.Toc.ActiveKey)
             Assert.Empty(d.Errors)
         End Using
@@ -266,8 +256,7 @@ Public Class ToolsBrowserTests
     ''' </summary>
     <Fact>
     Public Sub MergePdfsWithoutPythonWritesTheScriptAndSaysSo()
-        Dim folder = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
+        Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
         Try
             Using d As New Answers()

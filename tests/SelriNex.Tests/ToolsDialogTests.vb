@@ -1,8 +1,5 @@
 Imports System.IO
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
 Imports SelriNex.Tests.CommandTests
-Imports NtsFeature = NetTopologySuite.Features.Feature
 
 ''' <summary>
 ''' The Tools menu's dialogs of part 007 (Copy Layers, Search and Replace Text, Replace Dataset Paths) as the
@@ -14,10 +11,7 @@ Public Class ToolsDialogTests
     ''' <summary>Writes a shapefile of one square at x into the folder (made if missing).</summary>
     Private Shared Function WriteShapefile(folder As String, name As String, Optional x As Double = 0) As String
         Directory.CreateDirectory(folder)
-        Dim square = New GeometryFactory().CreatePolygon({New Coordinate(x, 0), New Coordinate(x, 5), New Coordinate(x + 5, 5), New Coordinate(x + 5, 0), New Coordinate(x, 0)})
-        Dim shp = Path.Combine(folder, name & ".shp")
-        Shapefile.WriteAllFeatures({New NtsFeature(square, New NetTopologySuite.Features.AttributesTable(New Dictionary(Of String, Object) From {{"ID", 1}}))}, shp)
-        Return shp
+        Return TocTests.WriteSquares(Path.Combine(folder, name & ".shp"), {x}, 5, "ID", {1})
     End Function
 
     Private Shared Function FeatureLayerOf(shp As String) As FeatureLayer
@@ -179,9 +173,9 @@ Public Class ToolsDialogTests
             sheet = f.Books.Template("BookLayout1Section1Template1")
             frame = CType(sheet, ViewBase).Elements.OfType(Of IMapFrame)().Single()
             layer = CType(frame.Map.Layer(0), FeatureLayer)
-            Assert.Equal({"Tile", "Tile frame", "Tiles", "Map Tiles"}, {TocTests.Texts(sheet).Single(), CType(frame, IElementProperties).Name, layer.Name, CType(layer.Renderer, ISimpleRenderer).Label})
-            Assert.Contains("Tile list", TocTests.Texts(f.App.MxDocument.PageLayout))
-            Assert.Equal({"Key"}, TocTests.Texts(f.Books.Template("BookLayout1Section1Template3")))
+            Assert.Equal({"Tile", "Tile frame", "Tiles", "Map Tiles"}, {LayoutTests.Texts(sheet).Single(), CType(frame, IElementProperties).Name, layer.Name, CType(layer.Renderer, ISimpleRenderer).Label})
+            Assert.Contains("Tile list", LayoutTests.Texts(f.App.MxDocument.PageLayout))
+            Assert.Equal({"Key"}, LayoutTests.Texts(f.Books.Template("BookLayout1Section1Template3")))
             Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
         End Using
     End Sub
@@ -209,7 +203,7 @@ Public Class ToolsDialogTests
             Assert.Empty(d.Errors)
             Assert.Equal({False}, enabled)
             Dim templates = {1, 2, 3}.Select(Function(i) f.Books.Template("BookLayout1Section1Template" & i)).ToArray()
-            Assert.Equal({"Tile", "Cover", "Legend"}, templates.Select(Function(t) TocTests.Texts(t).Single()))
+            Assert.Equal({"Tile", "Cover", "Legend"}, templates.Select(Function(t) LayoutTests.Texts(t).Single()))
             Assert.Equal({"sheets", "sheets"}, {templates(0), templates(2)}.Select(Function(t) FrameMap(t).Layer(0).Name))
         End Using
     End Sub
