@@ -256,11 +256,10 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ReplacePathsReconnectsARasterLayerByItsFilePath()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim hostForm = Function(p As String) "\\" & p.Substring(1).Replace("/"c, "\"c)
             Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
             Directory.CreateDirectory(before)
             IO.File.WriteAllBytes(Path.Combine(before, "dem.tif"), {0})
-            Dim raster As New RasterLayer(hostForm(Path.Combine(before, "dem.tif")))
+            Dim raster As New RasterLayer(SeriesIndexTests.HostPath(Path.Combine(before, "dem.tif")))
             f.App.MxDocument.FocusMap.AddLayer(raster)
             Directory.Move(before, after)
             Dim listed As String() = Nothing
@@ -268,15 +267,15 @@ Public Class ToolsDialogTests
                            Dim dialog = CType(form, VelteTro.frmReplacePaths)
                            dialog.CmdListCurrent.PerformClick()
                            listed = dialog.lstExistingPaths.Items.Cast(Of String)().ToArray()
-                           dialog.txtSearchPath.Text = hostForm(before)
-                           dialog.TxtReplacePath.Text = hostForm(after)
+                           dialog.txtSearchPath.Text = SeriesIndexTests.HostPath(before)
+                           dialog.TxtReplacePath.Text = SeriesIndexTests.HostPath(after)
                            dialog.cmdOK.PerformClick()
                        End Sub
             Click(f.App, "VelteTro.ReplacePathsInLayouts")
             Assert.Empty(d.Errors)
-            Assert.Equal({hostForm(before).ToUpper()}, listed)
+            Assert.Equal({SeriesIndexTests.HostPath(before).ToUpper()}, listed)
             Assert.True(raster.Valid)
-            Assert.Equal(hostForm(Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
+            Assert.Equal(SeriesIndexTests.HostPath(Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
         End Using
     End Sub
 
