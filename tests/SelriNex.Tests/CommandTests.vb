@@ -82,6 +82,15 @@ Public Class CommandTests
         Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(AllControls(k)))
     End Function
 
+    ''' <summary>Lets Mono's file dialog list its folder before a button is clicked: its listing thread, still running,
+    ''' may be waited on for ever by the button or call into the dialog once it is gone.</summary>
+    Friend Shared Sub LetDialogList()
+        For i = 1 To 25
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
     ''' <summary>Selects just these elements of the page layout.</summary>
     Friend Shared Sub SelectOnly(app As MxApplication, ParamArray elements As IElement())
         Dim selection = CType(app.MxDocument.PageLayout, IGraphicsContainerSelect)

@@ -48,8 +48,7 @@ Public Class ExportTests
                            Case "frmExport"
                                Dim dialog = CType(form, VelteTro.frmExport)
                                dialog.cmbExportType.Text = type
-                               ' Opened in an empty folder: Mono's dialog starts where it was last, which may be a folder gone, and
-                               ' Save, clicked while it still lists a folder's files, may wait on its listing for ever.
+                               ' Opened in an empty folder: Mono's dialog starts where it was last, which may be a folder gone.
                                dialog.dlgExportSave.InitialDirectory = Directory.CreateDirectory(Path.Combine(folder, "dialog")).FullName
                                dialog.cmdBrowse.PerformClick()
                                If pages <> "" Then dialog.txtPrintPages.Text = pages
@@ -64,6 +63,7 @@ Public Class ExportTests
                            Case Else
                                ' The save dialog: the file name box is the lower of its two boxes above the type box.
                                AllControls(form).OfType(Of ComboBox)().OrderByDescending(Function(c) c.Top).ElementAt(1).Text = HostPath(folder, file)
+                               LetDialogList()
                                AllControls(form).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
                        End Select
                    End Sub

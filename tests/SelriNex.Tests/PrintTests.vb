@@ -22,6 +22,7 @@ Public Class PrintTests
             d.OnForm = Sub(form)
                            Dim dialog = TryCast(form, VelteTro.frmPrint)
                            If dialog Is Nothing Then
+                               LetDialogList()
                                form.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
                                Return
                            End If

@@ -19,8 +19,10 @@ Public Class ToolsBrowserTests
     Private Shared Sub ChooseFiles(dialog As Form, ParamArray files As String())
         Dim box = AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
         Dim ok = AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+        LetDialogList()
         box.Text = "/"
         ok.PerformClick()
+        LetDialogList()
         box.Text = String.Join(" ", files.Select(Function(f) If(files.Length > 1, """" & f.Replace("/"c, "\"c) & """", f.Replace("/"c, "\"c))))
         ok.PerformClick()
     End Sub
