@@ -28,15 +28,7 @@ Public Class AnchorPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Anchor")
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        Return GetElementProperties(obj, ANCHOR_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, ANCHOR_PROPERTIES, Properties)
+        MyBase.New("Anchor", ANCHOR_PROPERTIES, GetType(IElementProperties))
     End Sub
 
 End Class

@@ -43,10 +43,7 @@ Public Class FENDEVEXAnchorManager
 
         Try
             m_bElementSet = False
-            If HasElementProperties(Element, ANCHOR_PROPERTIES) = False Then
-                Err.Raise(vbObjectError + 513, "FENDEVEXAnchorManager.SetAnchorElement", "Element has no anchor properties.")
-            End If
-            pProperties = GetElementProperties(Element, ANCHOR_PROPERTIES)
+            pProperties = GetElementProperties(Element, ANCHOR_PROPERTIES, "Element has no anchor properties.")
             m_pElement = Element
             m_sAnchorTo = pProperties.GetProperty("AnchorTo")
             m_sAnchorToPosition = pProperties.GetProperty("AnchorToPosition")

@@ -32,30 +32,12 @@ Module General_Functions
 
     ''' <summary>
     ''' The element of the name on the running application's page layout (the one the page
-    ''' renderer draws), looking one level into group elements as the renderer does; Nothing when
-    ''' there is none.
+    ''' renderer draws; see FindElement); Nothing when there is none.
     ''' </summary>
     Public Function FindLayoutElement(ByVal sName As String) As IElement
-        Dim pGraphicsContainer As IGraphicsContainer
-        Dim pElement As IElement
-        Dim pGroupElement As IGroupElement
-        Dim i As Integer
-
         FindLayoutElement = Nothing
         If Len(sName) = 0 Then Exit Function
-        pGraphicsContainer = ActivePageLayout()
-        pGraphicsContainer.Reset()
-        pElement = pGraphicsContainer.Next
-        Do Until pElement Is Nothing
-            If CType(pElement, IElementProperties).Name = sName Then Return pElement
-            If TypeOf pElement Is IGroupElement Then
-                pGroupElement = pElement
-                For i = 0 To pGroupElement.ElementCount - 1
-                    If CType(pGroupElement.Element(i), IElementProperties).Name = sName Then Return pGroupElement.Element(i)
-                Next
-            End If
-            pElement = pGraphicsContainer.Next
-        Loop
+        FindLayoutElement = FindElement(ActivePageLayout(), Function(pElement) CType(pElement, IElementProperties).Name = sName)
     End Function
 
 End Module

@@ -84,10 +84,10 @@ Public Class FENDEVEXDetailFrameManager
     Private Function FindSources(ByRef pProperties As IPropertySet, ByRef pMapFrame As IMapFrame, ByRef pDetailLayer As IFeatureLayer) As String
         Dim sMapFrameName As String = pProperties.GetProperty("MapSeriesFrameName")
         Dim sLayerName As String = pProperties.GetProperty("DetailLayerName")
+        Dim sProblem As String = ""
 
-        pMapFrame = FindMapFrame(sMapFrameName, ActivePageLayout())
-        If pMapFrame Is Nothing Then Return "Map series frame '" & sMapFrameName & "' not found on the layout."
-        If New FENDEVEXMapSeriesManager().CanDrawPages(pMapFrame) = False Then Return "Data frame '" & sMapFrameName & "' is no map series frame that can draw pages."
+        pMapFrame = FindSeriesFrame(sMapFrameName, sProblem)
+        If pMapFrame Is Nothing Then Return sProblem
         pDetailLayer = FindFeatureLayer(sLayerName, pMapFrame.Map)
         If pDetailLayer Is Nothing Then Return "Detail layer '" & sLayerName & "' not found in map series frame '" & sMapFrameName & "'."
         If pDetailLayer.FeatureClass Is Nothing Then Return "Detail layer '" & sLayerName & "' has no data."
@@ -118,27 +118,9 @@ Public Class FENDEVEXDetailFrameManager
 
     ''' <summary>The envelope of the detail features (definition query applied) meeting the page's feature, with the margin; Nothing when there are none.</summary>
     Private Function DetailExtent(ByRef pPageFeature As IFeature) As IEnvelope
-        Dim pSpatialFilter As ISpatialFilter
-        Dim pFeatureCursor As IFeatureCursor
-        Dim pFeature As IFeature
-        Dim pEnvelope As IEnvelope = Nothing
+        Dim pEnvelope As IEnvelope
 
-        pSpatialFilter = New SpatialFilter
-        pSpatialFilter.Geometry = pPageFeature.Shape
-        pSpatialFilter.SpatialRel = esriSpatialRelEnum.esriSpatialRelIntersects
-        If TypeOf m_pDetailLayer Is IFeatureLayerDefinition Then
-            pSpatialFilter.WhereClause = CType(m_pDetailLayer, IFeatureLayerDefinition).DefinitionExpression
-        End If
-        pFeatureCursor = m_pDetailLayer.FeatureClass.Search(pSpatialFilter, False)
-        pFeature = pFeatureCursor.NextFeature
-        Do Until pFeature Is Nothing
-            If pEnvelope Is Nothing Then
-                pEnvelope = pFeature.ShapeCopy.Envelope
-            Else
-                pEnvelope.Union(pFeature.Shape.Envelope)
-            End If
-            pFeature = pFeatureCursor.NextFeature
-        Loop
+        pEnvelope = FeaturesEnvelope(m_pDetailLayer, pPageFeature.Shape)
         If Not pEnvelope Is Nothing Then
             pEnvelope.Expand(pEnvelope.Width * m_dMarginPercent / 100, pEnvelope.Height * m_dMarginPercent / 100, False)
         End If

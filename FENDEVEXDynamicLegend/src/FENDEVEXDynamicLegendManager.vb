@@ -137,59 +137,22 @@ Public Class FENDEVEXDynamicLegendManager
     End Sub
 
     Private Function HasFeaturesInside(ByRef pLayer As IFeatureLayer, ByRef pArea As IGeometry) As Boolean
-        Dim pSpatialFilter As ISpatialFilter
-
-        pSpatialFilter = New SpatialFilter
-        pSpatialFilter.Geometry = pArea
-        pSpatialFilter.SpatialRel = esriSpatialRelEnum.esriSpatialRelIntersects
-        If TypeOf pLayer Is IFeatureLayerDefinition Then
-            pSpatialFilter.WhereClause = CType(pLayer, IFeatureLayerDefinition).DefinitionExpression
-        End If
-        HasFeaturesInside = pLayer.FeatureClass.FeatureCount(pSpatialFilter) > 0
+        HasFeaturesInside = pLayer.FeatureClass.FeatureCount(LayerFilter(pLayer, pArea)) > 0
     End Function
 
     ''' <summary>
-    ''' The map series frame of the document's layout (top level or one level into groups) by its
-    ''' element name; with no name, the first one that can draw pages.
+    ''' The map series frame of the document's layout (see FindElement) by its element name; with
+    ''' no name, the first one that can draw pages.
     ''' </summary>
     Private Function FindMapSeriesFrame(ByVal sName As String) As IMapFrame
-        Dim pGraphicsContainer As IGraphicsContainer
-        Dim pElement As IElement
-        Dim pGroupElement As IGroupElement
-        Dim i As Integer
-
-        FindMapSeriesFrame = Nothing
-        pGraphicsContainer = ActivePageLayout()
-        pGraphicsContainer.Reset()
-        pElement = pGraphicsContainer.Next
-        Do Until pElement Is Nothing
-            If IsSeriesFrameNamed(pElement, sName) Then
-                FindMapSeriesFrame = pElement
-                Exit Function
-            End If
-            If TypeOf pElement Is IGroupElement Then
-                pGroupElement = pElement
-                For i = 0 To pGroupElement.ElementCount - 1
-                    If IsSeriesFrameNamed(pGroupElement.Element(i), sName) Then
-                        FindMapSeriesFrame = pGroupElement.Element(i)
-                        Exit Function
-                    End If
-                Next i
-            End If
-            pElement = pGraphicsContainer.Next
-        Loop
+        FindMapSeriesFrame = FindElement(ActivePageLayout(), Function(pElement) IsSeriesFrameNamed(pElement, sName))
     End Function
 
-    Private Function IsSeriesFrameNamed(ByRef pElement As IElement, ByVal sName As String) As Boolean
-        Dim pMapSeriesManager As FENDEVEXMapSeriesManager
-        Dim pMapFrame As IMapFrame
-
+    Private Function IsSeriesFrameNamed(ByVal pElement As IElement, ByVal sName As String) As Boolean
         IsSeriesFrameNamed = False
         If Not TypeOf pElement Is IMapFrame Then Exit Function
         If Len(sName) > 0 And CType(pElement, IElementProperties).Name <> sName Then Exit Function
-        pMapFrame = pElement
-        pMapSeriesManager = New FENDEVEXMapSeriesManager
-        IsSeriesFrameNamed = pMapSeriesManager.IsMapSeriesFrame(pMapFrame) And pMapSeriesManager.CanDrawPages(pMapFrame)
+        IsSeriesFrameNamed = New FENDEVEXMapSeriesManager().CanDrawPages(pElement)
     End Function
 
     ''' <summary>

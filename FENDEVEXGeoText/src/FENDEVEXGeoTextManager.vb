@@ -106,7 +106,6 @@ Public Class FENDEVEXGeoTextManager
     ''' current extent.
     ''' </summary>
     Public Sub UpdateText()
-        Dim pSpatialFilter As ISpatialFilter
         Dim pFeatureCursor As IFeatureCursor
         Dim pFeature As IFeature
         Dim vValue As Object
@@ -116,13 +115,7 @@ Public Class FENDEVEXGeoTextManager
             If m_bTextElementSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXGeoTextManager.UpdateText", "TextElement has not been set.")
             End If
-            pSpatialFilter = New SpatialFilter
-            pSpatialFilter.Geometry = CType(m_pMapFrame.Map, IActiveView).Extent
-            pSpatialFilter.SpatialRel = esriSpatialRelEnum.esriSpatialRelIntersects
-            If TypeOf m_pLayer Is IFeatureLayerDefinition Then
-                pSpatialFilter.WhereClause = CType(m_pLayer, IFeatureLayerDefinition).DefinitionExpression
-            End If
-            pFeatureCursor = m_pLayer.FeatureClass.Search(pSpatialFilter, False)
+            pFeatureCursor = m_pLayer.FeatureClass.Search(LayerFilter(m_pLayer, CType(m_pMapFrame.Map, IActiveView).Extent), False)
             pFeature = pFeatureCursor.NextFeature
             Do Until pFeature Is Nothing
                 vValue = pFeature.Value(m_lFieldIndex)

@@ -38,10 +38,7 @@ Public Class FENDEVEXSeriesKeyManager
 
         Try
             m_bKeyFrameSet = False
-            If HasElementProperties(MapFrame, SERIESKEY_PROPERTIES) = False Then
-                Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.SetKeyFrame", "MapFrame has no series key properties.")
-            End If
-            pProperties = GetElementProperties(MapFrame, SERIESKEY_PROPERTIES)
+            pProperties = GetElementProperties(MapFrame, SERIESKEY_PROPERTIES, "MapFrame has no series key properties.")
             m_pMapFrame = MapFrame
             sIndexLayerName = pProperties.GetProperty("IndexLayerName")
             m_bAutoRefresh = pProperties.GetProperty("AutoRefresh")
@@ -96,14 +93,6 @@ Public Class FENDEVEXSeriesKeyManager
         End If
     End Sub
 
-    ''' <summary>The layer's definition query as a filter.</summary>
-    Private Function LayerFilter(ByVal pLayer As IFeatureLayer) As IQueryFilter
-        LayerFilter = New QueryFilter
-        If TypeOf pLayer Is IFeatureLayerDefinition Then
-            LayerFilter.WhereClause = CType(pLayer, IFeatureLayerDefinition).DefinitionExpression
-        End If
-    End Function
-
     ''' <summary>True when the key map follows every page the renderer draws.</summary>
     Public ReadOnly Property AutoRefresh() As Boolean
         Get
@@ -117,20 +106,12 @@ Public Class FENDEVEXSeriesKeyManager
     ''' features (its definition query applied). A failure changes nothing and is reported in a dialog.
     ''' </summary>
     Public Sub RefreshMap()
-        Dim pFeatureCursor As IFeatureCursor
-        Dim pFeature As IFeature
         Dim pExtent As IEnvelope
 
         Try
             CheckKeyFrameSet("RefreshMap")
-            pExtent = New Envelope
-            pFeatureCursor = m_pIndexLayer.FeatureClass.Search(LayerFilter(m_pIndexLayer), False)
-            pFeature = pFeatureCursor.NextFeature
-            Do Until pFeature Is Nothing
-                pExtent.Union(pFeature.ShapeCopy.Envelope)
-                pFeature = pFeatureCursor.NextFeature
-            Loop
-            If pExtent.IsEmpty Then
+            pExtent = FeaturesEnvelope(m_pIndexLayer)
+            If pExtent Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXSeriesKeyManager.RefreshMap", "Index layer '" & m_pIndexLayer.Name & "' has no features.")
             End If
             CType(m_pMapFrame.Map, IActiveView).Extent = pExtent

@@ -28,16 +28,7 @@ Public Class SeriesKeyPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Series Key Map")
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not TypeOf obj Is IMapFrame Then Return Nothing
-        Return GetElementProperties(obj, SERIESKEY_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, SERIESKEY_PROPERTIES, Properties)
+        MyBase.New("Series Key Map", SERIESKEY_PROPERTIES, GetType(IMapFrame))
     End Sub
 
 End Class

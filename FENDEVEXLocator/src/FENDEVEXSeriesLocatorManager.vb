@@ -38,10 +38,7 @@ Public Class FENDEVEXSeriesLocatorManager
 
         Try
             m_bMapFrameSet = False
-            If HasElementProperties(MapFrame, LOCATOR_PROPERTIES) = False Then
-                Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLocatorManager.SetMapFrame", "MapFrame has no series locator properties.")
-            End If
-            pProperties = GetElementProperties(MapFrame, LOCATOR_PROPERTIES)
+            pProperties = GetElementProperties(MapFrame, LOCATOR_PROPERTIES, "MapFrame has no series locator properties.")
             m_pMapFrame = MapFrame
             m_sParentMapSeriesFrameName = pProperties.GetProperty("ParentMapSeriesFrameName")
             m_bHideMap = pProperties.GetProperty("HideMap")
@@ -61,15 +58,13 @@ Public Class FENDEVEXSeriesLocatorManager
     ''' </summary>
     Public Function CanDrawMap(ByRef MapFrame As IMapFrame) As Boolean
         Dim pParent As IMapFrame
-        Dim pMapSeriesManager As FENDEVEXMapSeriesManager
+        Dim sProblem As String = ""
 
         CanDrawMap = False
         If HasElementProperties(MapFrame, LOCATOR_PROPERTIES) = False Then Exit Function
         Try
-            pParent = FindMapFrame(CStr(GetElementProperties(MapFrame, LOCATOR_PROPERTIES).GetProperty("ParentMapSeriesFrameName")), ActivePageLayout())
-            If pParent Is Nothing Or pParent Is MapFrame Then Exit Function
-            pMapSeriesManager = New FENDEVEXMapSeriesManager
-            CanDrawMap = pMapSeriesManager.CanDrawPages(pParent)
+            pParent = FindSeriesFrame(CStr(GetElementProperties(MapFrame, LOCATOR_PROPERTIES).GetProperty("ParentMapSeriesFrameName")), sProblem)
+            CanDrawMap = Not pParent Is Nothing And Not pParent Is MapFrame
         Catch ex As Exception
             CanDrawMap = False
         End Try

@@ -28,16 +28,7 @@ Public Class SeriesLocatorPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Series Locator")
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not TypeOf obj Is IMapFrame Then Return Nothing
-        Return GetElementProperties(obj, LOCATOR_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, LOCATOR_PROPERTIES, Properties)
+        MyBase.New("Series Locator", LOCATOR_PROPERTIES, GetType(IMapFrame))
     End Sub
 
 End Class

@@ -83,35 +83,57 @@ Module ElementProperties
         ActivePageLayout = CType(pApp.Document, IMxDocument).PageLayout
     End Function
 
-    ''' <summary>
-    ''' The map frame of the element name on the layout, at its top level or one level inside group
-    ''' and enum elements; Nothing when there is none. The layout's cursor stays where it was.
-    ''' </summary>
+    ''' <summary>The map frame of the element name on the layout (see FindElement); Nothing when there is none.</summary>
     Public Function FindMapFrame(ByVal sName As String, ByVal PageLayout As IPageLayout) As IMapFrame
-        Dim pGraphicsContainer As IGraphicsContainer
+        FindMapFrame = Nothing
+        If Len(sName) = 0 Or PageLayout Is Nothing Then Exit Function
+        FindMapFrame = FindElement(PageLayout, Function(pElement) IsMapFrameNamed(pElement, sName))
+    End Function
+
+    ''' <summary>
+    ''' The map series frame of the element name on the running application's layout; Nothing, with
+    ''' the reason in sProblem, when there is none that can draw pages.
+    ''' </summary>
+    Public Function FindSeriesFrame(ByVal sName As String, ByRef sProblem As String) As IMapFrame
+        Dim pMapFrame As IMapFrame
+
+        FindSeriesFrame = Nothing
+        pMapFrame = FindMapFrame(sName, ActivePageLayout())
+        If pMapFrame Is Nothing Then
+            sProblem = "Map series frame '" & sName & "' not found on the layout."
+        ElseIf New FENDEVEXMapSeries.FENDEVEXMapSeriesManager().CanDrawPages(pMapFrame) = False Then
+            sProblem = "Data frame '" & sName & "' is no map series frame that can draw pages."
+        Else
+            FindSeriesFrame = pMapFrame
+        End If
+    End Function
+
+    ''' <summary>
+    ''' The first element of the layout that Matches takes, at its top level or one level inside
+    ''' group and enum elements; Nothing when there is none. The layout's cursor stays where it was.
+    ''' </summary>
+    Public Function FindElement(ByVal PageLayout As IPageLayout, ByVal Matches As Func(Of IElement, Boolean)) As IElement
         Dim pElement As IElement
         Dim pSubElement As IElement
         Dim pEnumElement As IEnumElement
         Dim pGroupElement As IGroupElement
         Dim i As Integer
 
-        FindMapFrame = Nothing
-        If Len(sName) = 0 Or PageLayout Is Nothing Then Exit Function
-        pGraphicsContainer = PageLayout
-        For Each pElement In LayoutElements(pGraphicsContainer)
-            If IsMapFrameNamed(pElement, sName) Then Return pElement
+        FindElement = Nothing
+        For Each pElement In LayoutElements(PageLayout)
+            If Matches(pElement) Then Return pElement
             If TypeOf pElement Is IEnumElement Then
                 pEnumElement = pElement
                 pEnumElement.Reset()
                 pSubElement = pEnumElement.Next
                 Do Until pSubElement Is Nothing
-                    If IsMapFrameNamed(pSubElement, sName) Then Return pSubElement
+                    If Matches(pSubElement) Then Return pSubElement
                     pSubElement = pEnumElement.Next
                 Loop
             ElseIf TypeOf pElement Is IGroupElement Then
                 pGroupElement = pElement
                 For i = 0 To pGroupElement.ElementCount - 1
-                    If IsMapFrameNamed(pGroupElement.Element(i), sName) Then Return pGroupElement.Element(i)
+                    If Matches(pGroupElement.Element(i)) Then Return pGroupElement.Element(i)
                 Next
             End If
         Next
@@ -170,6 +192,42 @@ Module ElementProperties
             End If
             pLayer = pEnumLayer.Next
         Loop
+    End Function
+
+    ''' <summary>The layer's definition query as a filter; a filter of the features meeting pArea where one is given.</summary>
+    Public Function LayerFilter(ByVal pLayer As IFeatureLayer, Optional ByVal pArea As ESRI.ArcGIS.Geometry.IGeometry = Nothing) As IQueryFilter
+        Dim pSpatialFilter As ISpatialFilter
+
+        If pArea Is Nothing Then
+            LayerFilter = New QueryFilter
+        Else
+            pSpatialFilter = New SpatialFilter
+            pSpatialFilter.Geometry = pArea
+            pSpatialFilter.SpatialRel = esriSpatialRelEnum.esriSpatialRelIntersects
+            LayerFilter = pSpatialFilter
+        End If
+        If TypeOf pLayer Is IFeatureLayerDefinition Then
+            LayerFilter.WhereClause = CType(pLayer, IFeatureLayerDefinition).DefinitionExpression
+        End If
+    End Function
+
+    ''' <summary>The envelope of the layer's features (its definition query applied; those meeting pArea where one is given); Nothing when there are none.</summary>
+    Public Function FeaturesEnvelope(ByVal pLayer As IFeatureLayer, Optional ByVal pArea As ESRI.ArcGIS.Geometry.IGeometry = Nothing) As ESRI.ArcGIS.Geometry.IEnvelope
+        Dim pFeatureCursor As IFeatureCursor
+        Dim pFeature As IFeature
+        Dim pEnvelope As ESRI.ArcGIS.Geometry.IEnvelope = Nothing
+
+        pFeatureCursor = pLayer.FeatureClass.Search(LayerFilter(pLayer, pArea), False)
+        pFeature = pFeatureCursor.NextFeature
+        Do Until pFeature Is Nothing
+            If pEnvelope Is Nothing Then
+                pEnvelope = pFeature.ShapeCopy.Envelope
+            Else
+                pEnvelope.Union(pFeature.Shape.Envelope)
+            End If
+            pFeature = pFeatureCursor.NextFeature
+        Loop
+        FeaturesEnvelope = pEnvelope
     End Function
 
     ''' <summary>The envelope of the group's frame rectangle (the element named MLCFRAMEENVELOPE in it); the group's own where it has none.</summary>

@@ -63,11 +63,8 @@ Public Class FENDEVEXMapSeriesManager
 
         Try
             m_bMapFrameSet = False
-            If HasElementProperties(MapFrame, MAPSERIES_PROPERTIES) = False Then
-                Err.Raise(vbObjectError + 513, "FENDEVEXMapSeriesManager.SetMapFrame", "MapFrame has no map series properties.")
-            End If
+            m_pMapSeriesProperties = GetElementProperties(MapFrame, MAPSERIES_PROPERTIES, "MapFrame has no map series properties.")
             m_pMapFrame = MapFrame
-            m_pMapSeriesProperties = GetElementProperties(MapFrame, MAPSERIES_PROPERTIES)
 
             lVersion = m_pMapSeriesProperties.GetProperty("Version")
             sIndexLayerName = m_pMapSeriesProperties.GetProperty("IndexLayerName")
@@ -112,7 +109,6 @@ Public Class FENDEVEXMapSeriesManager
     Public Function CanDrawPages(ByRef MapFrame As IMapFrame) As Boolean
         Dim pProperties As IPropertySet
         Dim pIndexLayer As IFeatureLayer
-        Dim pQueryFilter As IQueryFilter
 
         CanDrawPages = False
         If HasElementProperties(MapFrame, MAPSERIES_PROPERTIES) = False Then Exit Function
@@ -121,11 +117,7 @@ Public Class FENDEVEXMapSeriesManager
             pIndexLayer = FindFeatureLayer(CStr(pProperties.GetProperty("IndexLayerName")), MapFrame.Map)
             If pIndexLayer Is Nothing Then Exit Function
             If pIndexLayer.FeatureClass Is Nothing Then Exit Function
-            pQueryFilter = New QueryFilter
-            If TypeOf pIndexLayer Is IFeatureLayerDefinition Then
-                pQueryFilter.WhereClause = CType(pIndexLayer, IFeatureLayerDefinition).DefinitionExpression
-            End If
-            CanDrawPages = pIndexLayer.FeatureClass.FeatureCount(pQueryFilter) > 0
+            CanDrawPages = pIndexLayer.FeatureClass.FeatureCount(LayerFilter(pIndexLayer)) > 0
         Catch ex As Exception
             CanDrawPages = False
         End Try
@@ -151,7 +143,6 @@ Public Class FENDEVEXMapSeriesManager
     ''' </summary>
     Private Function ListPages(ByRef pIndexLayer As IFeatureLayer, ByVal sOrderFieldName As String) As List(Of Integer)
         Dim pFeatureClass As IFeatureClass
-        Dim pQueryFilter As IQueryFilter
         Dim pFeatureCursor As IFeatureCursor
         Dim pFeature As IFeature
         Dim lFieldIndex As Integer
@@ -167,11 +158,7 @@ Public Class FENDEVEXMapSeriesManager
             End If
         End If
 
-        pQueryFilter = New QueryFilter
-        If TypeOf pIndexLayer Is IFeatureLayerDefinition Then
-            pQueryFilter.WhereClause = CType(pIndexLayer, IFeatureLayerDefinition).DefinitionExpression
-        End If
-        pFeatureCursor = pFeatureClass.Search(pQueryFilter, False)
+        pFeatureCursor = pFeatureClass.Search(LayerFilter(pIndexLayer), False)
         pFeature = pFeatureCursor.NextFeature
         Do Until pFeature Is Nothing
             pOIDs.Add(pFeature.OID)

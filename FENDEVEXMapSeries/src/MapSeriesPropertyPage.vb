@@ -28,17 +28,8 @@ Public Class MapSeriesPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Map Series")
+        MyBase.New("Map Series", MAPSERIES_PROPERTIES, GetType(IMapFrame))
         Me.Size = New System.Drawing.Size(420, 460)
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not TypeOf obj Is IMapFrame Then Return Nothing
-        Return GetElementProperties(obj, MAPSERIES_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, MAPSERIES_PROPERTIES, Properties)
     End Sub
 
 End Class

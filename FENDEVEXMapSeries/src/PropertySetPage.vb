@@ -1,7 +1,7 @@
 ''' <summary>
 ''' An element property page that edits one engine's property set in a PropertySetGrid, on a copy
-''' stored back on Apply. An engine's page names the set an object carries (PropertiesOf) and
-''' stores an edited set (StoreProperties).
+''' stored back on Apply. An engine's page names its title, the set (kept on the element as
+''' ElementProperties keeps it) and the kind of element that carries it.
 ''' </summary>
 Public MustInherit Class PropertySetPage
     Inherits System.Windows.Forms.UserControl
@@ -14,20 +14,25 @@ Public MustInherit Class PropertySetPage
     Private m_dirtyFlag As Boolean = False
     Private m_pageTitle As String
     Private m_pageSite As IComPropertyPageSite
+    Private m_sPropertiesName As String
+    Private m_tElement As Type
 
-    Protected Sub New(ByVal sTitle As String)
+    Protected Sub New(ByVal sTitle As String, ByVal sPropertiesName As String, ByVal tElement As Type)
         MyBase.New()
         m_grdProperties = New PropertySetGrid
         m_grdProperties.Dock = DockStyle.Fill
         Me.Controls.Add(m_grdProperties)
         Me.Size = New System.Drawing.Size(420, 300)
         m_pageTitle = sTitle
+        m_sPropertiesName = sPropertiesName
+        m_tElement = tElement
     End Sub
 
     ''' <summary>The page's property set on the object; Nothing where it has none.</summary>
-    Protected MustOverride Function PropertiesOf(ByVal obj As Object) As IPropertySet
-
-    Protected MustOverride Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
+    Private Function PropertiesOf(ByVal obj As Object) As IPropertySet
+        If Not m_tElement.IsInstanceOfType(obj) Then Return Nothing
+        Return GetElementProperties(obj, m_sPropertiesName)
+    End Function
 
     Private Sub SetPageDirty(ByVal dirty As Boolean)
         If m_dirtyFlag <> dirty Then
@@ -93,7 +98,7 @@ Public MustInherit Class PropertySetPage
             HandledExceptionManager.ShowDialog("The " & LCase(m_pageTitle) & " properties could not be applied." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
             Exit Sub
         End Try
-        StoreProperties(m_pObject, New ObjectCopy().Copy(m_pProperties))
+        SetElementProperties(m_pObject, m_sPropertiesName, New ObjectCopy().Copy(m_pProperties))
 
         pApp = CreateObject("esriFramework.AppRef")
         pUID = New UID

@@ -49,7 +49,7 @@ Public Class FENDEVEXPageIndexManager
             If pProperties Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.SetIndexElement", "Group element has no page index properties.")
             End If
-            pMapFrame = FindSeriesFrame(pProperties, sProblem)
+            pMapFrame = FindSeriesFrame(pProperties.GetProperty("MapSeriesFrameName"), sProblem)
             If pMapFrame Is Nothing Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXPageIndexManager.SetIndexElement", sProblem)
             End If
@@ -83,26 +83,10 @@ Public Class FENDEVEXPageIndexManager
         pProperties = GetElementProperties(IndexElement, PAGEINDEX_PROPERTIES)
         If pProperties Is Nothing Then Exit Function
         Try
-            CanDrawIndex = Not FindSeriesFrame(pProperties, sProblem) Is Nothing
+            CanDrawIndex = Not FindSeriesFrame(pProperties.GetProperty("MapSeriesFrameName"), sProblem) Is Nothing
         Catch ex As Exception
             CanDrawIndex = False
         End Try
-    End Function
-
-    ''' <summary>The map series frame of MapSeriesFrameName on the document's layout; Nothing, with the reason, when there is none that can draw pages.</summary>
-    Private Function FindSeriesFrame(ByRef pProperties As IPropertySet, ByRef sProblem As String) As IMapFrame
-        Dim sName As String = pProperties.GetProperty("MapSeriesFrameName")
-        Dim pMapFrame As IMapFrame
-
-        FindSeriesFrame = Nothing
-        pMapFrame = FindMapFrame(sName, ActivePageLayout())
-        If pMapFrame Is Nothing Then
-            sProblem = "Map series frame '" & sName & "' not found on the layout."
-        ElseIf New FENDEVEXMapSeriesManager().CanDrawPages(pMapFrame) = False Then
-            sProblem = "Data frame '" & sName & "' is no map series frame that can draw pages."
-        Else
-            FindSeriesFrame = pMapFrame
-        End If
     End Function
 
     ''' <summary>

@@ -28,16 +28,7 @@ Public Class PageIndexPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Page Index")
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not TypeOf obj Is IGroupElement Then Return Nothing
-        Return GetElementProperties(obj, PAGEINDEX_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, PAGEINDEX_PROPERTIES, Properties)
+        MyBase.New("Page Index", PAGEINDEX_PROPERTIES, GetType(IGroupElement))
     End Sub
 
 End Class

@@ -119,6 +119,7 @@ Public Class FENDEVEXSeriesTextManager
         Dim pMapFrame As IMapFrame
         Dim pGroupElement As IGroupElement
         Dim sTextTypes As String
+        Dim sProblem As String = ""
 
         pSource = Nothing
         Select Case sSourceType
@@ -126,9 +127,8 @@ Public Class FENDEVEXSeriesTextManager
                 sTextTypes = "PageNumber"
             Case "MapSeriesFrame"
                 sName = pProperties.GetProperty("ParentMapSeriesFrameName")
-                pMapFrame = FindMapFrame(sName, ActivePageLayout())
-                If pMapFrame Is Nothing Then Return "Map series frame '" & sName & "' not found on the layout."
-                If New FENDEVEXMapSeriesManager().CanDrawPages(pMapFrame) = False Then Return "Data frame '" & sName & "' is no map series frame that can draw pages."
+                pMapFrame = FindSeriesFrame(sName, sProblem)
+                If pMapFrame Is Nothing Then Return sProblem
                 If sTextType = "PageName" And Len(SeriesPageNameField(pMapFrame)) = 0 Then Return "Map series frame '" & sName & "' sets no page names."
                 pSource = pMapFrame
                 sTextTypes = "PageNumber PageName"

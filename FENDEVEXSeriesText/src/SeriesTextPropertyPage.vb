@@ -28,16 +28,7 @@ Public Class SeriesTextPropertyPage
 #End Region
 
     Public Sub New()
-        MyBase.New("Series Text")
-    End Sub
-
-    Protected Overrides Function PropertiesOf(ByVal obj As Object) As IPropertySet
-        If Not TypeOf obj Is ITextElement Then Return Nothing
-        Return GetElementProperties(obj, SERIESTEXT_PROPERTIES)
-    End Function
-
-    Protected Overrides Sub StoreProperties(ByVal obj As Object, ByVal Properties As IPropertySet)
-        SetElementProperties(obj, SERIESTEXT_PROPERTIES, Properties)
+        MyBase.New("Series Text", SERIESTEXT_PROPERTIES, GetType(ITextElement))
     End Sub
 
 End Class
