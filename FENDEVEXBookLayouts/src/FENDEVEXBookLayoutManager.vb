@@ -415,18 +415,9 @@ Public Class FENDEVEXBookLayoutManager
     ''' </summary>
     Public ReadOnly Property TemplateDefaultPage(ByVal TemplateKey As String) As Integer
         Get
-            Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
-
             TemplateDefaultPage = 1
             If Not BookCollection.IsTemplate(TemplateKey) Then Exit Property
-            For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
-                pMapSeriesManager.SetMapFrame(pMapFrame)
-                Try
-                    Return pMapSeriesManager.DefaultPage
-                Catch ex As Exception
-                    ' A series that can not be read (SetMapFrame has said why) keeps page 1.
-                End Try
-            Next
+            TemplateDefaultPage = New FENDEVEXMapSeriesManager().LayoutDefaultPage(BookCollection.GetTemplateLayout(TemplateKey))
         End Get
     End Property
 
@@ -434,16 +425,8 @@ Public Class FENDEVEXBookLayoutManager
     ''' Makes the page the default page of each map series frame of the template.
     ''' </summary>
     Public Sub SetTemplateDefaultPage(ByRef TemplateKey As String, ByRef PageNumber As Integer)
-        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
-        Dim pProps As IPropertySet
-
         If Not BookCollection.IsTemplate(TemplateKey) Then Exit Sub
-        For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
-            pProps = CType(CType(pMapFrame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties")
-            pProps = pProps.GetProperty("MapSeriesProperties")
-            pProps.SetProperty("DefaultPage", PageNumber)
-            pMapSeriesManager.AddSeriesProperties(pMapFrame, pProps)
-        Next
+        Call New FENDEVEXMapSeriesManager().SetLayoutDefaultPage(BookCollection.GetTemplateLayout(TemplateKey), PageNumber)
     End Sub
 
     ''' <summary>
@@ -630,44 +613,10 @@ Public Class FENDEVEXBookLayoutManager
     End Function
 
     ''' <summary>
-    ''' The pages of the template: the last page of its map series frames (StartingPage + PageCount - 1),
-    ''' else one.
+    ''' The pages of the template: the last page of its map series frames, else one.
     ''' </summary>
     Private Function CountTemplatePages(ByVal TemplateKey As String) As Integer
-        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
-        Dim lLastPage As Integer
-
-        CountTemplatePages = 1
-        For Each pMapFrame As IMapFrame In MapSeriesFrames(TemplateKey)
-            pMapSeriesManager.Reset()
-            pMapSeriesManager.SetMapFrame(pMapFrame)
-            Try
-                lLastPage = pMapSeriesManager.StartingPage + pMapSeriesManager.PageCount - 1
-                If lLastPage > CountTemplatePages Then CountTemplatePages = lLastPage
-            Catch ex As Exception
-                ' A series that can not be read (SetMapFrame has said why) adds no pages.
-            End Try
-        Next
-    End Function
-
-    ''' <summary>
-    ''' The map frames on the template's page that are map series frames.
-    ''' </summary>
-    Private Function MapSeriesFrames(ByVal TemplateKey As String) As List(Of IMapFrame)
-        Dim pGraphicsContainer As IGraphicsContainer
-        Dim pElement As IElement
-        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
-
-        MapSeriesFrames = New List(Of IMapFrame)
-        pGraphicsContainer = CType(BookCollection.GetTemplateLayout(TemplateKey), IGraphicsContainer)
-        pGraphicsContainer.Reset()
-        pElement = pGraphicsContainer.Next
-        Do While Not pElement Is Nothing
-            If TypeOf pElement Is IMapFrame Then
-                If pMapSeriesManager.IsMapSeriesFrame(pElement) Then MapSeriesFrames.Add(pElement)
-            End If
-            pElement = pGraphicsContainer.Next
-        Loop
+        CountTemplatePages = New FENDEVEXMapSeriesManager().LayoutPageCount(BookCollection.GetTemplateLayout(TemplateKey))
     End Function
 
     Private Function AllSectionKeys() As Collection

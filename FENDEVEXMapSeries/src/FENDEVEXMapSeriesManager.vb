@@ -137,6 +137,65 @@ Public Class FENDEVEXMapSeriesManager
         DeleteElementProperties(MapFrame, MAPSERIES_PROPERTIES)
     End Sub
 
+    ''' <summary>The map series frames on a layout (a series or book template's page), in its element order.</summary>
+    Public Function LayoutMapSeriesFrames(ByVal Layout As IGraphicsContainer) As List(Of IMapFrame)
+        Dim pElement As IElement
+
+        LayoutMapSeriesFrames = New List(Of IMapFrame)
+        Layout.Reset()
+        pElement = Layout.Next
+        Do While Not pElement Is Nothing
+            If TypeOf pElement Is IMapFrame Then
+                If IsMapSeriesFrame(pElement) Then LayoutMapSeriesFrames.Add(pElement)
+            End If
+            pElement = Layout.Next
+        Loop
+    End Function
+
+    ''' <summary>The pages of a layout: the last page of its map series frames (StartingPage + PageCount - 1), else one.</summary>
+    Public Function LayoutPageCount(ByVal Layout As IGraphicsContainer) As Integer
+        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
+        Dim lLastPage As Integer
+
+        LayoutPageCount = 1
+        For Each pMapFrame As IMapFrame In LayoutMapSeriesFrames(Layout)
+            pMapSeriesManager.Reset()
+            pMapSeriesManager.SetMapFrame(pMapFrame)
+            Try
+                lLastPage = pMapSeriesManager.StartingPage + pMapSeriesManager.PageCount - 1
+                If lLastPage > LayoutPageCount Then LayoutPageCount = lLastPage
+            Catch ex As Exception
+                ' A series that can not be read (SetMapFrame has said why) adds no pages.
+            End Try
+        Next
+    End Function
+
+    ''' <summary>The default page of the layout's first map series frame (the page the layout shows when it is refreshed), else 1.</summary>
+    Public Function LayoutDefaultPage(ByVal Layout As IGraphicsContainer) As Integer
+        Dim pMapSeriesManager As New FENDEVEXMapSeriesManager
+
+        LayoutDefaultPage = 1
+        For Each pMapFrame As IMapFrame In LayoutMapSeriesFrames(Layout)
+            pMapSeriesManager.SetMapFrame(pMapFrame)
+            Try
+                Return pMapSeriesManager.DefaultPage
+            Catch ex As Exception
+                ' A series that can not be read (SetMapFrame has said why) keeps page 1.
+            End Try
+        Next
+    End Function
+
+    ''' <summary>Makes the page the default page of each map series frame of the layout.</summary>
+    Public Sub SetLayoutDefaultPage(ByVal Layout As IGraphicsContainer, ByVal PageNumber As Integer)
+        Dim pProps As IPropertySet
+
+        For Each pMapFrame As IMapFrame In LayoutMapSeriesFrames(Layout)
+            pProps = GetElementProperties(pMapFrame, MAPSERIES_PROPERTIES)
+            pProps.SetProperty("DefaultPage", PageNumber)
+            AddSeriesProperties(pMapFrame, pProps)
+        Next
+    End Sub
+
     ''' <summary>
     ''' The OIDs of the index layer's features (its definition query applied), ordered by the field
     ''' values ("&lt;None&gt;": feature order); equal values keep feature order.
