@@ -1,7 +1,3 @@
-Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.esriSystem
-Imports FENDEVEXMapSeries
-
 ''' <summary>
 ''' The pages of a series template: the pages of the map series frames on its layout, up to the last
 ''' page any of them reaches (StartingPage + PageCount - 1). A template without map series frames has

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The Layouts table of contents for the other parts: the active layout (the one the document shows), the

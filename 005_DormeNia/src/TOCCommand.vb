@@ -1,11 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
-Imports ESRI.ArcGIS.ADF.BaseClasses
-Imports ESRI.ArcGIS.ADF.CATIDs
-Imports ESRI.ArcGIS.esriSystem
-Imports ESRI.ArcGIS.Framework
 
 ''' <summary>
 ''' View menu: shows the Layouts table of contents, or hides it when it is shown (Checked while shown).

@@ -2,13 +2,6 @@ Option Strict Off
 Option Explicit On
 Option Compare Text
 
-Imports ESRI.ArcGIS.ArcMapUI
-Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.esriSystem
-Imports ESRI.ArcGIS.Framework
-Imports SelteVia
-Imports BriteZa
-Imports FENDEVEXBookLayouts
 
 ''' <summary>
 ''' The state of the Layouts table of contents, one for the application, so that every DormeNiaManager

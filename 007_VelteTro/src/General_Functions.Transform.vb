@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ESRI.ArcGIS.Display
-Imports ESRI.ArcGIS.Geometry
 
 Partial Module General_Functions
 

@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ESRI.ArcGIS.Output
-Imports ESRI.ArcGIS.Display
 ''' <summary>
 ''' Edits the options of an exporter that the export reads: its resolution and, for the vector
 ''' formats (EMF, EPS, AI, PDF, SVG), the resample ratio of the raster output in them. OK writes

@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports ESRI.ArcGIS.ArcMapUI
-Imports ESRI.ArcGIS.Framework
 ''' <summary>
 ''' Steps the active layout through its pages with the page renderer; the layout view shows each
 ''' page. Closing the dialog puts the layout back on its default page.

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports FENDEVEXExceptionHandler
 ''' <summary>
 ''' Writes the organization name and serial number where the licence check (SelteVia's
 ''' Common_Functions.LicenseLevel) reads them, then shows the level the check now answers. A serial

@@ -1,5 +1,3 @@
-Imports ESRI.ArcGIS.Geodatabase
-
 ''' <summary>
 ''' Sort order for the listings: two values that are both numbers are ordered by their value, so
 ''' "9" comes before "10". Anything else is ordered as text without regard to case, with numbers

@@ -1,10 +1,4 @@
 Option Compare Text
-Imports System.Runtime.InteropServices
-Imports ESRI.ArcGIS.Framework
-Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.esriSystem
-Imports ESRI.ArcGIS.ArcMapUI
-Imports FENDEVEXMapSeries
 ''' <summary>
 ''' Map books: books of sections of templates (page layouts). Keys are unique across all books: a section's
 ''' key is its book's key and "Section" n, a template's key its section's key and "Template" n, so every key

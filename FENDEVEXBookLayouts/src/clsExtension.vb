@@ -1,8 +1,3 @@
-Imports System.Runtime.InteropServices
-Imports ESRI.ArcGIS.ADF.CATIDs
-Imports ESRI.ArcGIS.ArcMapUI
-Imports ESRI.ArcGIS.esriSystem
-Imports ESRI.ArcGIS.Framework
 ''' <summary>
 ''' Keeps the map books in the document: started by ArcMap (MxExtension), it saves the book collection with
 ''' the document and loads it back, and starts a new document with none.

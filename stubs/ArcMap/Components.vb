@@ -1,8 +1,5 @@
 ' The host's component registry: loads the product's assemblies from the program's folder, calls their
 ' registration functions as COM registration would, and finds classes by ProgID or class GUID.
-Imports System.IO
-Imports System.Reflection
-Imports System.Runtime.InteropServices
 
 Public NotInheritable Class Components
 
@@ -12,7 +9,7 @@ Public NotInheritable Class Components
 
     ''' <summary>The folder the host program was started from (its original place, also when shadow-copied).</summary>
     Public Shared Function ProgramFolder() As String
-        Return Path.GetDirectoryName(New Uri(GetType(Components).Assembly.CodeBase).LocalPath)
+        Return System.IO.Path.GetDirectoryName(New Uri(GetType(Components).Assembly.CodeBase).LocalPath)
     End Function
 
     ''' <summary>Loads every product assembly (*.dll) of the folder once and calls each public ComRegisterFunction with its type.</summary>
@@ -21,7 +18,7 @@ Public NotInheritable Class Components
         s_loaded = True
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf Resolve
         For Each file In Directory.GetFiles(folder, "*.dll").OrderBy(Function(f) f)
-            Dim name = Path.GetFileNameWithoutExtension(file)
+            Dim name = System.IO.Path.GetFileNameWithoutExtension(file)
             If s_skip.Any(Function(p) name.StartsWith(p, StringComparison.OrdinalIgnoreCase)) Then Continue For
             ' An assembly already loaded (a test's reference, a shadow copy) is used as it is, so its Shared state stays one.
             Dim asm = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(Function(a) a.GetName().Name.Equals(name, StringComparison.OrdinalIgnoreCase))

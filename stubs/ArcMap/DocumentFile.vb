@@ -1,7 +1,5 @@
 ' The host's document file: one BinaryFormatter graph of the document's maps, page layout (with its elements and
 ' their custom properties), layers (with their data-source paths) and each extension's persisted stream.
-Imports System.IO
-Imports System.Runtime.Serialization.Formatters.Binary
 
 <Serializable>
 Public Class DocumentFile

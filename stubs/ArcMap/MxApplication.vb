@@ -1,8 +1,5 @@
 ' The running application of the host stand-in (IApplication, IMxApplication): holds the one document, starts
 ' the extensions, creates the commands, and does File New/Open/Save, Add Data, Insert Data Frame and Insert Text.
-Imports System.IO
-Imports ESRI.ArcGIS.DataSourcesFile
-Imports ESRI.ArcGIS.Geodatabase
 
 Public Class MxApplication
     Implements IApplication, IMxApplication, IMxApplication2, ITemplates, IStatusBar
@@ -202,9 +199,9 @@ Public Class MxApplication
 #Region "Data and elements"
     ''' <summary>Adds a shapefile to the focus map as a feature layer.</summary>
     Public Function AddShapefile(shpPath As String) As IFeatureLayer
-        Dim ws = CType(New ShapefileWorkspaceFactory().OpenFromFile(Path.GetDirectoryName(Path.GetFullPath(shpPath)), 0), IFeatureWorkspace)
+        Dim ws = CType(New ShapefileWorkspaceFactory().OpenFromFile(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(shpPath)), 0), IFeatureWorkspace)
         Dim layer As New FeatureLayer()
-        layer.FeatureClass = ws.OpenFeatureClass(Path.GetFileNameWithoutExtension(shpPath))
+        layer.FeatureClass = ws.OpenFeatureClass(System.IO.Path.GetFileNameWithoutExtension(shpPath))
         m_document.FocusMap.AddLayer(layer)
         m_document.UpdateContents()
         CType(m_document.ActiveView, IActiveView).Refresh()
@@ -364,7 +361,7 @@ Public Class MxApplication
 
     Private ReadOnly Property TemplateItem(index As Integer) As String Implements ITemplates.Item
         Get
-            If index = 0 Then Return Path.Combine(Components.ProgramFolder(), "Normal.mxt")
+            If index = 0 Then Return System.IO.Path.Combine(Components.ProgramFolder(), "Normal.mxt")
             Return If(m_documentPath = "", m_document.Title, m_documentPath)
         End Get
     End Property

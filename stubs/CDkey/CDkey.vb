@@ -1,8 +1,5 @@
 ' Stands in for the CDkey licence-key component: MakeKeyCode makes a key code from a name, an expiry date and a
 ' product code under the Modulus; Status makes it again to tell whether a key is okay, expired or invalid.
-Imports System.Globalization
-Imports System.Security.Cryptography
-Imports System.Text
 
 Public Class CDkey
 

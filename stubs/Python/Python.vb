@@ -5,8 +5,6 @@
 ' del; blank lines and comments. The pages are merged with PDFsharp. As on Windows, "\" in a path is a separator. Like the interpreter, it reads the whole script
 ' first (a statement it does not know is a SyntaxError and nothing runs), and stops at the first error with a
 ' traceback and exit code 1.
-Imports PdfSharp.Pdf
-Imports PdfSharp.Pdf.IO
 
 Module Python
 

@@ -1,6 +1,5 @@
 ' Stands in for the Windows Script Host's shell object (ProgID WScript.Shell): RegRead, reading the registry
 ' (Mono's emulated registry here).
-Imports Microsoft.Win32
 
 <Runtime.InteropServices.ProgId("WScript.Shell")>
 Public Class WshShell

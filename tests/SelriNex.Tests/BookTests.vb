@@ -1,9 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports DormeNia
-Imports FENDEVEXBookLayouts
-Imports Fixture = SelriNex.Tests.TocTests.Fixture
-
 ''' <summary>
 ''' Map books (FENDEVEXBookLayouts): books of sections of templates, the page order of a section following its
 ''' properties (as frmSectionProperties edits them), and the books kept in the document. The document is the TOC
@@ -183,7 +177,7 @@ Public Class BookTests
             EditSection(b, Sheets, Sub(p) p.SetProperty(Cover, TocTests.AlternateSet("Add", "AddAtPage", 2, "SubstituteAlternating", 1)))
             f.Click(Key, f.Window.mnuActivateTemplate)
             f.App.InsertText("Key to the sheets")
-            Dim saved = Path.Combine(f.Folder, "saved.mxd")
+            Dim saved = System.IO.Path.Combine(f.Folder, "saved.mxd")
             f.App.SaveDocument(saved)
             Dim before = Pages(b, Sheets)
 

@@ -1,13 +1,3 @@
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
-Imports FENDEVEXMapSeries
-Imports FENDEVEXLocator
-Imports FENDEVEXKey
-Imports FENDEVEXGeoText
-Imports FENDEVEXSeriesText
-Imports FENDEVEXAnchor
-Imports ElveVex
-
 ''' <summary>
 ''' The commands of part 007 (VelteTro) as the host's menus run them, in a host started on the TOC tests' document
 ''' (page, series and book layouts). The message boxes and dialogs they open are answered from the box's own message

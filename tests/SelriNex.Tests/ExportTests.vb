@@ -1,11 +1,3 @@
-Imports System.IO
-Imports System.Drawing
-Imports System.Runtime.InteropServices
-Imports PdfSharp.Pdf.IO
-Imports ESRI.ArcGIS.ADF.CATIDs
-Imports SelriNex.Tests.CommandTests
-Imports SelriNex.Tests.PageRendererTests
-
 ''' <summary>
 ''' Layout, Export (part 007) on a series layout: one file per page, named as the dialog builds the names, and the PDF
 ''' merge script run through the host's Python. Paths are given in the host's backslash form.
@@ -34,7 +26,7 @@ Public Class ExportTests
 
     ''' <summary>The path in the host's backslash form (\dir\file; Mono opens it as /dir/file under MONO_IOMAP=all).</summary>
     Private Shared Function HostPath(folder As String, name As String) As String
-        Return Path.Combine(folder, name).Replace("/"c, "\"c)
+        Return System.IO.Path.Combine(folder, name).Replace("/"c, "\"c)
     End Function
 
     ''' <summary>
@@ -49,7 +41,7 @@ Public Class ExportTests
                                Dim dialog = CType(form, VelteTro.frmExport)
                                dialog.cmbExportType.Text = type
                                ' Opened in an empty folder: Mono's dialog starts where it was last, which may be a folder gone.
-                               dialog.dlgExportSave.InitialDirectory = Directory.CreateDirectory(Path.Combine(folder, "dialog")).FullName
+                               dialog.dlgExportSave.InitialDirectory = Directory.CreateDirectory(System.IO.Path.Combine(folder, "dialog")).FullName
                                dialog.cmdBrowse.PerformClick()
                                If pages <> "" Then dialog.txtPrintPages.Text = pages
                                If naming IsNot Nothing Then dialog.cmdNamingOptions.PerformClick()
@@ -78,7 +70,7 @@ Public Class ExportTests
     End Sub
 
     Private Shared Function Written(folder As String, ParamArray extensions As String()) As String()
-        Return Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).Where(Function(n) extensions.Contains(Path.GetExtension(n))).OrderBy(Function(n) n).ToArray()
+        Return System.IO.Directory.GetFiles(folder).Select(Function(p) System.IO.Path.GetFileName(p)).Where(Function(n) extensions.Contains(System.IO.Path.GetExtension(n))).OrderBy(Function(n) n).ToArray()
     End Function
 
     Private Shared Function PdfPages(file As String) As Integer
@@ -101,16 +93,16 @@ Public Class ExportTests
             Dim png = {"sheets_East_Vale_2.png", "sheets_North_Ridge_1.png", "sheets_South_Bay_3.png", "sheets_West_End_4.png"}
             Assert.Equal(png, Written(f.Folder, ".png"))
             For Each name In png
-                Using image = Bitmap.FromFile(Path.Combine(f.Folder, name))
+                Using image = Bitmap.FromFile(System.IO.Path.Combine(f.Folder, name))
                     Assert.Equal(New Size(CInt(w * 96), CInt(h * 96)), image.Size)
                 End Using
             Next
-            Assert.Equal(4, png.Select(Function(n) Convert.ToBase64String(File.ReadAllBytes(Path.Combine(f.Folder, n)))).Distinct().Count())
+            Assert.Equal(4, png.Select(Function(n) Convert.ToBase64String(System.IO.File.ReadAllBytes(System.IO.Path.Combine(f.Folder, n)))).Distinct().Count())
 
             Export(f.App, f.Folder, d, "PDF (*.pdf)", "atlas.pdf")
-            Assert.Equal(4, ToolsBrowserTests.MergedWidths(Path.Combine(f.Folder, "atlas.pdf"))?.Length)
+            Assert.Equal(4, ToolsBrowserTests.MergedWidths(System.IO.Path.Combine(f.Folder, "atlas.pdf"))?.Length)
             Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(f.Folder, ".pdf", ".py"))
-            Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
+            Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(System.IO.Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
             Assert.Equal("15|Sheet: East Vale||sheets", f.Shown())
             Assert.Empty(d.Errors)
         End Using
@@ -138,7 +130,7 @@ Public Class ExportTests
                                                                        x.cmbExportType.Text = "TerraGo GeoPDF (*.pdf)"
                                                                        x.cmbExportType.Text = "PNG (*.png)"
                                                                    End Sub)
-                Using page As New Bitmap(Path.Combine(f.Folder, "plan_5.png"))
+                Using page As New Bitmap(System.IO.Path.Combine(f.Folder, "plan_5.png"))
                     Dim drawn = From x In Enumerable.Range(0, page.Width \ 4) From y In Enumerable.Range(0, page.Height \ 4) Where page.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()
                     Assert.NotEmpty(drawn)
                 End Using

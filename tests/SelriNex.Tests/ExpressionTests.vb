@@ -1,7 +1,3 @@
-Imports System.IO
-Imports ESRI.ArcGIS.Geodatabase
-Imports LorlaVan
-
 ''' <summary>Label expressions (001_LorlaVan): built in the expression builder against a layer's table, verified, made into labels.</summary>
 Public Class ExpressionTests
 

@@ -1,15 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Display
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXMapSeries
-Imports FENDEVEXGeoText
-Imports FENDEVEXPageIndex
-Imports FENDEVEXDetailFrame
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-
 ''' <summary>
 ''' The geo-text, page index and detail frame engines on a map series of three sheets, driven through their managers
 ''' the way the page renderer drives them.
@@ -76,8 +64,8 @@ Public Class GeoTextPageIndexDetailTests
         End Function
 
         Private Function WriteFeatures(name As String, shapes As Geometry(), names As String()) As String
-            Dim features = shapes.Select(Function(s, i) CType(New Feature(s, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", names(i)}})), IFeature))
-            Dim shp = Path.Combine(Folder, name & ".shp")
+            Dim features = shapes.Select(Function(s, i) CType(New NetTopologySuite.Features.Feature(s, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", names(i)}})), NetTopologySuite.Features.IFeature))
+            Dim shp = System.IO.Path.Combine(Folder, name & ".shp")
             Shapefile.WriteAllFeatures(features, shp)
             Return shp
         End Function

@@ -1,8 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-
 ''' <summary>The host stand-in started in this process: the product's menus, and a document saved and reopened.</summary>
 Public Class HostTests
 
@@ -41,7 +36,7 @@ Public Class HostTests
 
     <Fact>
     Public Sub DocumentWithDataFrameLayerAndTextSavesAndReopensWhole()
-        Dim folder = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Dim folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim app = MxApplication.Start()
         Try
@@ -52,7 +47,7 @@ Public Class HostTests
             Dim props As New PropertySet()
             props.SetProperty("SelriNexProperties", "kept")
             CType(text, IElementProperties).CustomProperty = props
-            Dim doc = Path.Combine(folder, "parcels.mxd")
+            Dim doc = System.IO.Path.Combine(folder, "parcels.mxd")
             app.SaveDocument(doc)
 
             app.NewDocument()
@@ -82,13 +77,13 @@ Public Class HostTests
     ''' <summary>Three square parcels with a NAME field, written with the shapefile writer.</summary>
     Private Shared Function WriteParcels(folder As String) As String
         Dim gf As New GeometryFactory()
-        Dim features As New List(Of IFeature)
+        Dim features As New List(Of NetTopologySuite.Features.IFeature)
         For Each p In {("Mill", 0.0, 2.0), ("Church", 3.0, 1.0), ("Farm", 5.0, 3.0)}
             Dim x = p.Item2, s = p.Item3
             Dim square = gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, s), New Coordinate(x + s, s), New Coordinate(x + s, 0), New Coordinate(x, 0)})
-            features.Add(New Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", p.Item1}})))
+            features.Add(New NetTopologySuite.Features.Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", p.Item1}})))
         Next
-        Dim shp = Path.Combine(folder, "parcels.shp")
+        Dim shp = System.IO.Path.Combine(folder, "parcels.shp")
         Shapefile.WriteAllFeatures(features, shp)
         Return shp
     End Function

@@ -1,16 +1,3 @@
-Imports ESRI.ArcGIS.Geometry
-Imports FENDEVEXMapSeries
-Imports FENDEVEXLocator
-Imports FENDEVEXKey
-Imports FENDEVEXGeoText
-Imports FENDEVEXSeriesText
-Imports FENDEVEXDetailFrame
-Imports FENDEVEXDynamicLegend
-Imports FENDEVEXPageIndex
-Imports ElveVex
-Imports EvnoLor
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>The Insert menu's commands (part 007) on a book template, the layout kind every one of them accepts, and the removers of the group kinds.</summary>
 Public Class InsertCommandTests
 

@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports PageMove = SelteVia.FENDEVEXPageLayoutManager.FENDEVEX_Move
-Imports SeriesMove = BriteZa.FENDEVEXSeriesLayoutManager.FENDEVEX_Move
-
 ''' <summary>
 ''' Page layouts (SelteVia) and series layouts (BriteZa) through their managers in the running host. Adding layouts
 ''' sits behind the licence check, so each test opens a document that already holds layouts: its extension streams
@@ -23,7 +18,7 @@ Public Class LayoutTests
             Dim series As New BriteZa.FENDEVEXSeriesLayoutManager()
             pages.MoveLayout("PageLayout3", PageMove.MoveTop)
             series.Rename("SeriesLayout2", "Rail Series")
-            Dim saved = Path.Combine(folder, "saved.mxd")
+            Dim saved = System.IO.Path.Combine(folder, "saved.mxd")
             app.SaveDocument(saved)
 
             app.NewDocument()
@@ -137,7 +132,7 @@ Public Class LayoutTests
             series.MoveTemplate("SeriesLayout2", SeriesMove.MoveDown)
             Assert.Equal({"PageLayout1", "PageLayout2", "PageLayout3"}, pages.Keys.Cast(Of String)())
             Assert.Equal({"SeriesLayout1", "SeriesLayout2"}, series.Keys.Cast(Of String)())
-            Dim saved = Path.Combine(folder, "saved.mxd")
+            Dim saved = System.IO.Path.Combine(folder, "saved.mxd")
             app.SaveDocument(saved)
             app.OpenDocument(saved)
             Assert.Equal(3, CInt(pages.Count))
@@ -155,7 +150,7 @@ Public Class LayoutTests
         file.Maps.Add(file.FocusMap)
         file.Streams("FENDEVEXLayouts") = LayoutStream("PageLayout", PageNames, pageLayouts)
         file.Streams("FENDEVEXSeries") = LayoutStream("SeriesLayout", SeriesNames, SeriesNames.Select(Function(n) MakeLayout(n)).ToArray())
-        Dim docPath = Path.Combine(folder, "layouts.mxd")
+        Dim docPath = System.IO.Path.Combine(folder, "layouts.mxd")
         file.Save(docPath)
         Return docPath
     End Function
@@ -195,7 +190,7 @@ Public Class LayoutTests
     End Function
 
     Friend Shared Function NewFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Dim folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Return folder
     End Function

@@ -1,14 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXMapSeries
-Imports FENDEVEXDynamicLegend
-Imports FENDEVEXLegendLabeler
-Imports IGeometry = ESRI.ArcGIS.Geometry.IGeometry
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-
 ''' <summary>
 ''' The dynamic legend and the legend symbol labeler over a map series of four square sheets (x = 0, 10, 20, 30):
 ''' lakes on sheets 1 and 3, a well on sheet 2, a road on sheet 4.
@@ -41,8 +30,8 @@ Public Class LegendTests
         End Function
 
         Private Sub Write(name As String, shapes As IEnumerable(Of Geometry), names As String())
-            Dim features = shapes.Select(Function(g, i) CType(New Feature(g, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", names(i)}})), IFeature)).ToList()
-            Dim shp = Path.Combine(Folder, name & ".shp")
+            Dim features = shapes.Select(Function(g, i) CType(New NetTopologySuite.Features.Feature(g, New AttributesTable(New Dictionary(Of String, Object) From {{"NAME", names(i)}})), NetTopologySuite.Features.IFeature)).ToList()
+            Dim shp = System.IO.Path.Combine(Folder, name & ".shp")
             Shapefile.WriteAllFeatures(features, shp)
             App.AddShapefile(shp)
         End Sub

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Microsoft.Win32
-
 ''' <summary>The licence check (Common_Functions.LicenseLevel, in SelteVia and again in BriteZa) in force.</summary>
 Public Class LicenseTests
 

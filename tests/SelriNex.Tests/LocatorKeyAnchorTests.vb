@@ -1,15 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXMapSeries
-Imports FENDEVEXLocator
-Imports FENDEVEXKey
-Imports FENDEVEXAnchor
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-Imports Envelope = ESRI.ArcGIS.Geometry.Envelope
-
 ''' <summary>
 ''' The series locator, series key and anchor engines on a layout with a map series frame over four square sheets,
 ''' driven through their managers as the page renderer and the Convert commands drive them.
@@ -45,14 +33,14 @@ Public Class LocatorKeyAnchorTests
 
         Private Function WriteSheets() As String
             Dim gf As New GeometryFactory()
-            Dim features As New List(Of IFeature)
+            Dim features As New List(Of NetTopologySuite.Features.IFeature)
             Dim sheets = {3, 1, 4, 2}
             For i = 0 To 3
                 Dim x = i * 10.0
                 Dim square = gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, 10), New Coordinate(x + 10, 10), New Coordinate(x + 10, 0), New Coordinate(x, 0)})
-                features.Add(New Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"SHEET", sheets(i)}})))
+                features.Add(New NetTopologySuite.Features.Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"SHEET", sheets(i)}})))
             Next
-            Dim shp = Path.Combine(Folder, "sheets.shp")
+            Dim shp = System.IO.Path.Combine(Folder, "sheets.shp")
             Shapefile.WriteAllFeatures(features, shp)
             Return shp
         End Function

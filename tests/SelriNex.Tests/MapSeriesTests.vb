@@ -1,13 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
-Imports FENDEVEXMapSeries
-Imports IGeoFeature = ESRI.ArcGIS.Geodatabase.IFeature
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-
 ''' <summary>The map series engine: a data frame over an index layer of square sheets, driven through the manager.</summary>
 Public Class MapSeriesTests
 
@@ -85,13 +75,13 @@ Public Class MapSeriesTests
 
         Private Function WriteSquares(name As String, xs As Double(), size As Double, sheets As Integer()) As String
             Dim gf As New GeometryFactory()
-            Dim features As New List(Of IFeature)
+            Dim features As New List(Of NetTopologySuite.Features.IFeature)
             For i = 0 To xs.Length - 1
                 Dim x = xs(i)
                 Dim square = gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, size), New Coordinate(x + size, size), New Coordinate(x + size, 0), New Coordinate(x, 0)})
-                features.Add(New Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"SHEET", sheets(i)}, {"NAME", name & i}})))
+                features.Add(New NetTopologySuite.Features.Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {{"SHEET", sheets(i)}, {"NAME", name & i}})))
             Next
-            Dim shp = Path.Combine(Folder, name & ".shp")
+            Dim shp = System.IO.Path.Combine(Folder, name & ".shp")
             Shapefile.WriteAllFeatures(features, shp)
             Return shp
         End Function
@@ -264,7 +254,7 @@ Public Class MapSeriesTests
             Dim file As New DocumentFile() With {.PageLayout = CType(f.App.MxDocument.PageLayout, PageLayout), .FocusMap = f.Frame.Map}
             file.Maps.Add(file.FocusMap)
             file.Streams("FENDEVEXSeries") = LayoutTests.LayoutStream("SeriesLayout", {"Sheets"}, {file.PageLayout})
-            Dim doc = Path.Combine(f.Folder, "template.mxd")
+            Dim doc = System.IO.Path.Combine(f.Folder, "template.mxd")
             file.Save(doc)
             f.App.OpenDocument(doc)
             Dim series As New BriteZa.FENDEVEXSeriesLayoutManager()

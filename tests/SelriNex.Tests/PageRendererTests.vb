@@ -1,13 +1,3 @@
-Imports System.IO
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXExceptionHandler
-Imports FENDEVEXMapSeries
-Imports FENDEVEXSeriesText
-Imports FENDEVEXPageIndex
-Imports FENDEVEXDynamicLegend
-Imports FENDEVEXAnchor
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>The page renderer (part 007) moving layouts to their pages, as Preview Pages and Refresh Layout drive it.</summary>
 Public Class PageRendererTests
 
@@ -31,8 +21,8 @@ Public Class PageRendererTests
             App = MxApplication.Start()
             Dim frame = App.InsertDataFrame()
             CType(frame, IElementProperties).Name = "Sheets Frame"
-            App.AddShapefile(TocTests.WriteSquares(Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "NAME", Names))
-            App.AddShapefile(TocTests.WriteSquares(Path.Combine(Folder, "lakes.shp"), {2, 22}, 2, "NAME", {"Mere", "Loch"}))
+            App.AddShapefile(TocTests.WriteSquares(System.IO.Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "NAME", Names))
+            App.AddShapefile(TocTests.WriteSquares(System.IO.Path.Combine(Folder, "lakes.shp"), {2, 22}, 2, "NAME", {"Mere", "Loch"}))
             Dim series As New FENDEVEXMapSeriesManager()
             Dim props = series.MakeSeriesProperties()
             props.SetProperty("IndexLayerName", "sheets")
@@ -65,7 +55,7 @@ Public Class PageRendererTests
             Dim file As New DocumentFile() With {.PageLayout = CType(App.MxDocument.PageLayout, PageLayout), .FocusMap = frame.Map}
             file.Maps.Add(file.FocusMap)
             file.Streams("FENDEVEXSeries") = LayoutTests.LayoutStream("SeriesLayout", {"Sheets"}, {file.PageLayout})
-            Dim doc = Path.Combine(Folder, "series.mxd")
+            Dim doc = System.IO.Path.Combine(Folder, "series.mxd")
             file.Save(doc)
             App.OpenDocument(doc)
         End Sub

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports IArea = ESRI.ArcGIS.Geometry.IArea
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>
 ''' Print (part 007's frmPrint) as the Print command opens it, on the TOC tests' document: "Road Series", a map series
 ''' over four sheets (SHEET 1 to 4, each 10 wide along x), and the book "Atlas" (section "Sheets": the 4 sheets, a
@@ -14,7 +10,7 @@ Public Class PrintTests
 
     ''' <summary>Runs Print with the dialog set up as given (then OK; a save dialog answered Save); the spooled files' names.</summary>
     Friend Shared Function Print(f As TocTests.Fixture, d As Answers, setUp As Action(Of VelteTro.frmPrint)) As String()
-        Dim spool = Path.Combine(f.Folder, "spool")
+        Dim spool = System.IO.Path.Combine(f.Folder, "spool")
         If Directory.Exists(spool) Then Directory.Delete(spool, True)
         f.App.Printer.Resolution = Dpi
         Environment.SetEnvironmentVariable("ARCMAP_SPOOL", spool)
@@ -33,7 +29,7 @@ Public Class PrintTests
         Finally
             Environment.SetEnvironmentVariable("ARCMAP_SPOOL", Nothing)
         End Try
-        Return If(Directory.Exists(spool), Directory.GetFiles(spool).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray(), {})
+        Return If(System.IO.Directory.Exists(spool), System.IO.Directory.GetFiles(spool).Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray(), {})
     End Function
 
     Private Shared Function Names(prefix As String, ParamArray pages As String()) As String()
@@ -42,7 +38,7 @@ Public Class PrintTests
 
     ''' <summary>The colour the spooled sheet has at the page position (inches from the page's lower left).</summary>
     Private Shared Function ColourAt(f As TocTests.Fixture, file As String, x As Double, y As Double) As Color
-        Using sheet As New Bitmap(Path.Combine(f.Folder, "spool", file))
+        Using sheet As New Bitmap(System.IO.Path.Combine(f.Folder, "spool", file))
             Return sheet.GetPixel(CInt(x * Dpi), sheet.Height - CInt(y * Dpi))
         End Using
     End Function
@@ -115,7 +111,7 @@ Public Class PrintTests
                         End Sub
             Dim files = Print(f, d, tiled)
             Assert.Equal(Names("Road Series", "2 Tile 1", "2 Tile 2"), files)
-            Using sheet As New Bitmap(Path.Combine(f.Folder, "spool", files(0)))
+            Using sheet As New Bitmap(System.IO.Path.Combine(f.Folder, "spool", files(0)))
                 Assert.Equal(New Size(CInt(8.5 * Dpi), CInt(5.5 * Dpi)), sheet.Size)
             End Using
             ' 5 inches up the sheet: above the frame on the top tile (page 10.5), the map left of sheet 2 on the bottom one.
@@ -126,7 +122,7 @@ Public Class PrintTests
                                                                     p.txtTo.Text = "1"
                                                                 End Sub))
 
-            Dim base = Path.Combine(f.Folder, "road")
+            Dim base = System.IO.Path.Combine(f.Folder, "road")
             Assert.Empty(Print(f, d, Sub(p)
                                          tiled(p)
                                          p.txtPrintPages.Text = "1,3"
@@ -140,7 +136,7 @@ Public Class PrintTests
                             p.CommonDialog1Save.FileName = base & ".prn"
                         End Sub)
             Assert.Equal({"road_1.prn", "road_1_1.prn", "road_1_2.prn", "road_2.prn", "road_3.prn", "road_3_1.prn", "road_3_2.prn", "road_4.prn"},
-                         Directory.GetFiles(f.Folder, "road*").Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
+                         System.IO.Directory.GetFiles(f.Folder, "road*").Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Empty(d.Errors)
         End Using
     End Sub

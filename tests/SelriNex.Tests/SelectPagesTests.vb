@@ -1,10 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports ESRI.ArcGIS.Controls
-Imports ESRI.ArcGIS.Geodatabase
-Imports NetTopologySuite.Geometries
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>
 ''' Select Pages (part 007's frmSelectPages) as the Print dialog opens it ("..."), on the TOC tests' document: pages
 ''' picked in the tree, on the map of the series frame's index layer (four sheets, SHEET 1 to 4, each 10 wide along
@@ -60,8 +53,8 @@ Public Class SelectPagesTests
     ''' <summary>Adds a road across sheets 2 and 3 (x 15 to 25) to the focus map, on top.</summary>
     Private Shared Sub AddRoad(f As TocTests.Fixture)
         Dim road = New GeometryFactory().CreateLineString({New Coordinate(15, 5), New Coordinate(25, 5)})
-        NetTopologySuite.IO.Esri.Shapefile.WriteAllFeatures({New NetTopologySuite.Features.Feature(road, New NetTopologySuite.Features.AttributesTable())}, Path.Combine(f.Folder, "roads.shp"))
-        f.App.AddShapefile(Path.Combine(f.Folder, "roads.shp"))
+        NetTopologySuite.IO.Esri.Shapefile.WriteAllFeatures({New NetTopologySuite.Features.Feature(road, New NetTopologySuite.Features.AttributesTable())}, System.IO.Path.Combine(f.Folder, "roads.shp"))
+        f.App.AddShapefile(System.IO.Path.Combine(f.Folder, "roads.shp"))
     End Sub
 
     ''' <summary>The series layout's page nodes checked and unchecked, the layout's node checking all.</summary>

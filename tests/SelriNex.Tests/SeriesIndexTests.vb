@@ -1,12 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports NetTopologySuite.IO.Esri.Dbf
-Imports NetTopologySuite.IO.Esri.Dbf.Fields
-Imports ESRI.ArcGIS.Display
-Imports ESRI.ArcGIS.Framework
-Imports EvnoLor
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-
 ''' <summary>
 ''' The series index engine: a group element on the layout listing the rows of a dBASE table (Listing, Page, Row,
 ''' Column) page by page, driven through its manager the way the page renderer drives it, and its property page.
@@ -38,7 +29,7 @@ Public Class SeriesIndexTests
         ''' <summary>The index over "index.dbf" with the columns Listing (a break column) and Page
         ''' ("$$PAGE_NUMBER $$ROW-$$COLUMN") in text of the size given.</summary>
         Public Function SetUpIndex(Optional fontSize As Double = 10, Optional configure As Action(Of IPropertySet) = Nothing) As IPropertySet
-            Return SeriesIndexTests.SetUpIndex(Element, HostPath(Path.Combine(Folder, "index.dbf")), {Column("Listing", "[Listing]", True, fontSize), Column("Page", "$$PAGE_NUMBER $$ROW-$$COLUMN", False, fontSize)}, configure)
+            Return SeriesIndexTests.SetUpIndex(Element, HostPath(System.IO.Path.Combine(Folder, "index.dbf")), {Column("Listing", "[Listing]", True, fontSize), Column("Page", "$$PAGE_NUMBER $$ROW-$$COLUMN", False, fontSize)}, configure)
         End Function
 
         ''' <summary>The manager set to the element, as the page renderer sets it before asking for pages.</summary>
@@ -51,7 +42,7 @@ Public Class SeriesIndexTests
 
     ''' <summary>Writes NAME.dbf with the fields Listing, Page, Row and Column into the folder.</summary>
     Friend Shared Function WriteTable(folder As String, name As String, listings As IEnumerable(Of Listing)) As String
-        Dim file = Path.Combine(folder, name & ".dbf")
+        Dim file = System.IO.Path.Combine(folder, name & ".dbf")
         Dim fields As New List(Of DbfField) From {New DbfCharacterField("Listing", 40), New DbfNumericInt32Field("Page"), New DbfNumericInt32Field("Row"), New DbfNumericInt32Field("Column")}
         Using writer As New DbfWriter(file, fields, Text.Encoding.UTF8)
             For Each l In listings
@@ -365,7 +356,7 @@ Public Class SeriesIndexTests
     <Fact>
     Public Sub AnIndexOverAMissingTableOrWithAnInvalidExpressionSaysSoAndDrawsNothing()
         Using f As New Fixture(Streets(3))
-            For Each broken In {Sub(p As IPropertySet) p.SetProperty("IndexDatabaseFile", HostPath(Path.Combine(f.Folder, "gone.dbf"))),
+            For Each broken In {Sub(p As IPropertySet) p.SetProperty("IndexDatabaseFile", HostPath(System.IO.Path.Combine(f.Folder, "gone.dbf"))),
                                 Sub(p As IPropertySet) CType(CType(p.GetProperty("ColumnsProperties"), IPropertySet).GetProperty("Listing"), IPropertySet).SetProperty("Expression", "[Street]")}
                 f.Messages.Clear()
                 f.NewIndexElement(5, 4)
@@ -390,7 +381,7 @@ Public Class SeriesIndexTests
             Assert.Equal(1S, manager.DefaultPage)
             Assert.ThrowsAny(Of Exception)(Sub() manager.SetDefaultPageNumber(2, "wrong"))
             manager.SetDefaultPageNumber(2, MapSeriesTests.DayKey())
-            Dim document = Path.Combine(f.Folder, "index.mxd")
+            Dim document = System.IO.Path.Combine(f.Folder, "index.mxd")
             f.App.SaveAsDocument(document)
             f.App.NewDocument()
             f.App.OpenDocument(document)
@@ -448,7 +439,7 @@ Public Class SeriesIndexTests
                                       End Function
             Assert.False(f.App.EditSelectedElementProperties())
             Assert.Equal("Series Index", shown.Title)
-            Assert.Equal(HostPath(Path.Combine(f.Folder, "index.dbf")), shown.txtDatabaseFile.Text)
+            Assert.Equal(HostPath(System.IO.Path.Combine(f.Folder, "index.dbf")), shown.txtDatabaseFile.Text)
             Assert.Equal({"Listing", "Page"}, shown.lstListingColumns.Items.Cast(Of String)())
             Assert.False(shown.SSTabSeriesIndexProperties.Enabled)
             Assert.False(shown.cmdAdd.Enabled)
@@ -473,7 +464,7 @@ Public Class SeriesIndexTests
             Try
                 ComPropertySheet.Answer = Function(sheet)
                                               Dim page = CType(sheet.Pages(0), SeriesIndexPropertyPage)
-                                              ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(title) Path.Combine(f.Folder, "index.dbf")
+                                              ESRI.ArcGIS.CatalogUI.GxDialog.Answer = Function(title) System.IO.Path.Combine(f.Folder, "index.dbf")
                                               PastTheGate(page, "cmdSetNewFileName_Click")
                                               Assert.Equal({"Listing", "Page"}, page.lstListingColumns.Items.Cast(Of String)())
                                               PastTheGate(page, "cmdAdd_Click")
@@ -519,7 +510,7 @@ Public Class SeriesIndexTests
             Dim props = f.Props(element, "SeriesIndexProperties")
             Dim columns = CType(props.GetProperty("ColumnsProperties"), IPropertySet)
             Dim column = Function(name As String) CType(columns.GetProperty(name), IPropertySet)
-            Assert.Equal(HostPath(Path.Combine(f.Folder, "index.dbf")), props.GetProperty("IndexDatabaseFile"))
+            Assert.Equal(HostPath(System.IO.Path.Combine(f.Folder, "index.dbf")), props.GetProperty("IndexDatabaseFile"))
             Assert.Equal(14.0, CType(column("Listing").GetProperty("ColumnFontSymbol"), ITextSymbol).Size)
             Assert.Equal(10.0, CType(column("Page").GetProperty("ColumnFontSymbol"), ITextSymbol).Size)
             For Each name In {"Page", "Listing", "Town_Nam"}

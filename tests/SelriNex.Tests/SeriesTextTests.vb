@@ -1,14 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Display
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXMapSeries
-Imports FENDEVEXSeriesText
-Imports ElveVex
-Imports EvnoLor
-
 ''' <summary>
 ''' The series text engine on a layout with a map series frame (three sheets numbered from page 4), a thematic series
 ''' frame and a series index, driven through its manager as the page renderer drives it.
@@ -71,16 +60,16 @@ Public Class SeriesTextTests
             Return f
         End Function
 
-        Private Shared Function Row(shape As Geometry, ParamArray fields As Object()) As IFeature
+        Private Shared Function Row(shape As Geometry, ParamArray fields As Object()) As NetTopologySuite.Features.IFeature
             Dim attributes As New AttributesTable()
             For i = 0 To fields.Length - 1 Step 2
                 attributes.Add(CStr(fields(i)), fields(i + 1))
             Next
-            Return New Feature(shape, attributes)
+            Return New NetTopologySuite.Features.Feature(shape, attributes)
         End Function
 
-        Private Function Write(name As String, features As IEnumerable(Of IFeature)) As String
-            Dim shp = Path.Combine(Folder, name & ".shp")
+        Private Function Write(name As String, features As IEnumerable(Of NetTopologySuite.Features.IFeature)) As String
+            Dim shp = System.IO.Path.Combine(Folder, name & ".shp")
             Shapefile.WriteAllFeatures(features, shp)
             Return shp
         End Function

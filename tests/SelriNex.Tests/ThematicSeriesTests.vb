@@ -1,12 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports NetTopologySuite.Features
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Framework
-Imports ElveVex
-Imports IEnvelope = ESRI.ArcGIS.Geometry.IEnvelope
-
 ''' <summary>Thematic series (002_ElveVex): frames made thematic, themes edited on the page and in the theme editor, themes drawn.</summary>
 Public Class ThematicSeriesTests
 
@@ -16,14 +7,14 @@ Public Class ThematicSeriesTests
     ''' <summary>A shapefile of three squares with NAME, POP and AREA, written at run time.</summary>
     Friend Shared Function WriteTowns(folder As String, name As String) As String
         Dim gf As New GeometryFactory()
-        Dim features As New List(Of IFeature)
+        Dim features As New List(Of NetTopologySuite.Features.IFeature)
         For Each t In {("Mill", 0.0, 120), ("Church", 3.0, 4500), ("Farm", 6.0, 35)}
             Dim x = t.Item2
             Dim square = gf.CreatePolygon({New Coordinate(x, 0), New Coordinate(x, 2), New Coordinate(x + 2, 2), New Coordinate(x + 2, 0), New Coordinate(x, 0)})
-            features.Add(New Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {
+            features.Add(New NetTopologySuite.Features.Feature(square, New AttributesTable(New Dictionary(Of String, Object) From {
                 {"NAME", t.Item1}, {"POP", t.Item3}, {"AREA", t.Item3 / 8.0}})))
         Next
-        Dim shp = Path.Combine(folder, name & ".shp")
+        Dim shp = System.IO.Path.Combine(folder, name & ".shp")
         Shapefile.WriteAllFeatures(features, shp)
         Return shp
     End Function
@@ -188,7 +179,7 @@ Public Class ThematicSeriesTests
             Assert.False(mgr.CanDrawThemes(frame))
             StoreThemes(frame, ("THEME1", "Towns only", True, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(0), True}, {ids(1), False}, {ids(2), False}})))
 
-            Dim doc = Path.Combine(f.Folder, "thematic.mxd")
+            Dim doc = System.IO.Path.Combine(f.Folder, "thematic.mxd")
             app.SaveDocument(doc)
             app.NewDocument()
             app.OpenDocument(doc)

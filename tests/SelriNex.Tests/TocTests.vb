@@ -1,12 +1,3 @@
-Imports System.IO
-Imports NetTopologySuite.Geometries
-Imports NetTopologySuite.IO.Esri
-Imports ESRI.ArcGIS.Framework
-Imports DormeNia
-Imports FENDEVEXBookLayouts
-Imports FENDEVEXMapSeries
-Imports NtsFeature = NetTopologySuite.Features.Feature
-
 ''' <summary>
 ''' The Layouts table of contents (DormeNia) docked in the running host, worked through its window's tree and menus
 ''' and through DormeNiaManager. Adding layouts sits behind the licence check, so the document opened already holds
@@ -24,7 +15,7 @@ Public Class TocTests
     ''' </summary>
     Friend Class Fixture
         Implements IDisposable
-        Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly Folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
         Public ReadOnly App As MxApplication
         Public ReadOnly Toc As New DormeNiaManager()
         Public ReadOnly Books As New FENDEVEXBookLayoutManager()
@@ -86,7 +77,7 @@ Public Class TocTests
             WriteBook(books, "BookLayout2", "Guide", {("Main", {("Plan", MakeLayout("Plan"))})})
             file.Streams("FENDEVEXBooks") = books
 
-            Dim docPath = Path.Combine(Folder, "layouts.mxd")
+            Dim docPath = System.IO.Path.Combine(Folder, "layouts.mxd")
             file.Save(docPath)
             Return docPath
         End Function
@@ -120,7 +111,7 @@ Public Class TocTests
 
         ''' <summary>Four square sheets numbered by SHEET.</summary>
         Private Function WriteSheets() As String
-            Return WriteSquares(Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "SHEET", {1, 2, 3, 4})
+            Return WriteSquares(System.IO.Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "SHEET", {1, 2, 3, 4})
         End Function
 
         ''' <summary>A page with a data frame and the layout's name as a text; with a shapefile, the frame shows it and
@@ -138,7 +129,7 @@ Public Class TocTests
             CType(layout, IGraphicsContainer).AddElement(frame, 0)
             CType(layout, IGraphicsContainer).AddElement(title, 0)
             If shp IsNot Nothing Then
-                Dim ws = CType(New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(Path.GetDirectoryName(shp), 0), ESRI.ArcGIS.Geodatabase.IFeatureWorkspace)
+                Dim ws = CType(New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory().OpenFromFile(System.IO.Path.GetDirectoryName(shp), 0), ESRI.ArcGIS.Geodatabase.IFeatureWorkspace)
                 Dim layer As New FeatureLayer() With {.FeatureClass = ws.OpenFeatureClass("sheets")}
                 layer.DefinitionExpression = query
                 frame.Map.AddLayer(layer)

@@ -1,13 +1,3 @@
-Imports System.IO
-Imports PdfSharp.Pdf
-Imports PdfSharp.Pdf.IO
-Imports SelriNex.Tests.CommandTests
-Imports ESRI.ArcGIS.Framework
-Imports FENDEVEXMapSeries
-Imports FENDEVEXSeriesText
-Imports FENDEVEXAnchor
-Imports Microsoft.Win32
-
 ''' <summary>
 ''' The Tools dialogs Merge PDFs and Export Layouts to MXDs and the SelriNex element browser, opened by their commands
 ''' in the running host and worked through their own controls; the toolkit's file and folder dialogs are answered as a
@@ -74,7 +64,7 @@ Public Class ToolsBrowserTests
         Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
         Try
-            Dim files = {("a", 1, 200), ("b", 2, 300), ("c", 3, 400), ("d", 1, 500)}.Select(Function(x) MakePdf(Path.Combine(folder, x.Item1 & ".pdf"), x.Item2, x.Item3)).ToArray()
+            Dim files = {("a", 1, 200), ("b", 2, 300), ("c", 3, 400), ("d", 1, 500)}.Select(Function(x) MakePdf(System.IO.Path.Combine(folder, x.Item1 & ".pdf"), x.Item2, x.Item3)).ToArray()
             Using d As New Answers()
                 Click(app, "VelteTro.MergePDFs")
                 Dim merge = Application.OpenForms.OfType(Of VelteTro.frmMergePDFs)().Single()
@@ -101,7 +91,7 @@ Public Class ToolsBrowserTests
                 merge.ButtonDeletePDFs.PerformClick()
                 Assert.Equal("c.pdf,d.pdf,a.pdf", names())
 
-                d.OnForm = Sub(dialog) ChooseFiles(dialog, Path.Combine(folder, "merged.pdf"))
+                d.OnForm = Sub(dialog) ChooseFiles(dialog, System.IO.Path.Combine(folder, "merged.pdf"))
                 merge.cmdBrowse.PerformClick()
                 Assert.True(merge.OK_Button.Enabled)
                 merge.OK_Button.PerformClick()
@@ -109,8 +99,8 @@ Public Class ToolsBrowserTests
                 Assert.Empty(d.Captions)
                 Assert.Empty(d.Errors)
             End Using
-            Assert.Equal({400.0, 400, 400, 500, 200}, MergedWidths(Path.Combine(folder, "merged.pdf")))
-            Assert.StartsWith("# SelriNex Layout Manager", System.IO.File.ReadAllText(Path.Combine(folder, "merged.py")))
+            Assert.Equal({400.0, 400, 400, 500, 200}, MergedWidths(System.IO.Path.Combine(folder, "merged.pdf")))
+            Assert.StartsWith("# SelriNex Layout Manager", System.IO.File.ReadAllText(System.IO.Path.Combine(folder, "merged.py")))
         Finally
             CloseAll(Of VelteTro.frmMergePDFs)()
             app.Shutdown()
@@ -138,7 +128,7 @@ Public Class ToolsBrowserTests
     <Fact>
     Public Sub ExportLayoutsToMxdsSavesEachCheckedLayoutAsADocument()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim output = Path.Combine(f.Folder, "mxds")
+            Dim output = System.IO.Path.Combine(f.Folder, "mxds")
             Directory.CreateDirectory(output)
             Dim enabledBefore As Boolean
             d.OnForm = Sub(form)
@@ -159,11 +149,11 @@ Public Class ToolsBrowserTests
             Assert.False(enabledBefore)
             Assert.Equal({"Export", "Export to MXD"}, d.Captions)
             Assert.Equal({"Atlas_Appendix_Notes", "Atlas_Sheets_Cover", "Atlas_Sheets_Key", "Atlas_Sheets_Sheet", "Map Series Layouts_Town Series", "Page Layouts_Detail"},
-                         Directory.GetFiles(output).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
+                         System.IO.Directory.GetFiles(output).Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Equal("PageLayout1", f.Toc.ActiveKey)
             Assert.Equal({"Overview"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
 
-            f.App.OpenDocument(Path.Combine(output, "Atlas_Sheets_Key"))
+            f.App.OpenDocument(System.IO.Path.Combine(output, "Atlas_Sheets_Key"))
             Assert.Equal({"Key"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
             Assert.Equal("BookLayout1Section1Template3", f.Toc.ActiveKey)
             Assert.Empty(d.Errors)
@@ -264,10 +254,10 @@ Public Class ToolsBrowserTests
             Using d As New Answers()
                 Click(app, "VelteTro.MergePDFs")
                 Dim merge = Application.OpenForms.OfType(Of VelteTro.frmMergePDFs)().Single()
-                d.OnForm = Sub(dialog) ChooseFiles(dialog, Path.Combine(folder, "merged.pdf"))
+                d.OnForm = Sub(dialog) ChooseFiles(dialog, System.IO.Path.Combine(folder, "merged.pdf"))
                 merge.cmdBrowse.PerformClick()
                 Assert.False(merge.OK_Button.Enabled)
-                d.OnForm = Sub(dialog) ChooseFiles(dialog, MakePdf(Path.Combine(folder, "a.pdf"), 1, 200))
+                d.OnForm = Sub(dialog) ChooseFiles(dialog, MakePdf(System.IO.Path.Combine(folder, "a.pdf"), 1, 200))
                 merge.ButtonLoadPDFs.PerformClick()
                 merge.chkGeneratePythonScript.Checked = False
                 Assert.False(merge.OK_Button.Enabled)
@@ -281,8 +271,8 @@ Public Class ToolsBrowserTests
                 End Try
                 Assert.Equal({"Python Not Found!"}, d.Captions)
                 Assert.False(merge.IsDisposed)
-                Assert.True(System.IO.File.Exists(Path.Combine(folder, "merged.py")))
-                Assert.False(System.IO.File.Exists(Path.Combine(folder, "merged.pdf")))
+                Assert.True(System.IO.File.Exists(System.IO.Path.Combine(folder, "merged.py")))
+                Assert.False(System.IO.File.Exists(System.IO.Path.Combine(folder, "merged.pdf")))
                 Assert.Empty(d.Errors)
             End Using
         Finally

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>
 ''' The Tools menu's dialogs of part 007 (Copy Layers, Search and Replace Text, Replace Dataset Paths) as the
 ''' commands open them, on the TOC tests' document (page, series and book layouts); the dialogs are worked from the
@@ -11,11 +8,11 @@ Public Class ToolsDialogTests
     ''' <summary>Writes a shapefile of one square at x into the folder (made if missing).</summary>
     Private Shared Function WriteShapefile(folder As String, name As String, Optional x As Double = 0) As String
         Directory.CreateDirectory(folder)
-        Return TocTests.WriteSquares(Path.Combine(folder, name & ".shp"), {x}, 5, "ID", {1})
+        Return TocTests.WriteSquares(System.IO.Path.Combine(folder, name & ".shp"), {x}, 5, "ID", {1})
     End Function
 
     Private Shared Function FeatureLayerOf(shp As String) As FeatureLayer
-        Return New FeatureLayer() With {.FeatureClass = New ESRI.ArcGIS.Geodatabase.FeatureClass(shp, New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspace(Path.GetDirectoryName(shp)))}
+        Return New FeatureLayer() With {.FeatureClass = New ESRI.ArcGIS.Geodatabase.FeatureClass(shp, New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspace(System.IO.Path.GetDirectoryName(shp)))}
     End Function
 
     Private Shared Function Layers(map As IMap) As String()
@@ -34,8 +31,8 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub CopyLayersCopiesTheCheckedLayersIntoTheCheckedLayouts()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim roads = f.App.AddShapefile(WriteShapefile(Path.Combine(f.Folder, "data"), "roads"))
-            f.App.AddShapefile(WriteShapefile(Path.Combine(f.Folder, "data"), "rivers"))
+            Dim roads = f.App.AddShapefile(WriteShapefile(System.IO.Path.Combine(f.Folder, "data"), "roads"))
+            f.App.AddShapefile(WriteShapefile(System.IO.Path.Combine(f.Folder, "data"), "rivers"))
             d.OnForm = Sub(form)
                            Dim dialog = CType(form, VelteTro.frmCopyPasteLayers)
                            Check(dialog.tvwLayers, "$$1")
@@ -63,7 +60,7 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ShowMapsListsEachLayoutsMapsAndCopyKeepsToSameNamedMaps()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim data = Path.Combine(f.Folder, "data")
+            Dim data = System.IO.Path.Combine(f.Folder, "data")
             f.App.AddShapefile(WriteShapefile(data, "roads"))
             f.App.AddShapefile(WriteShapefile(data, "rivers"))
             Dim third = FrameMap(f.Pages.Layout("PageLayout3"))
@@ -101,17 +98,17 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ReplaceLayersMatchesInsideGroupsAndKeepsWhatIsAsked()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim roads = WriteShapefile(Path.Combine(f.Folder, "data"), "roads")
+            Dim roads = WriteShapefile(System.IO.Path.Combine(f.Folder, "data"), "roads")
             CType(f.App.AddShapefile(roads), IFeatureLayerDefinition).DefinitionExpression = "ID = 1"
             Dim old = FeatureLayerOf(roads)
             old.Visible = False
             old.DefinitionExpression = "ID > 0"
             old.Renderer = New SimpleRenderer() With {.Label = "old roads"}
             Dim group As New GroupLayer() With {.Name = "Transport"}
-            group.Add(FeatureLayerOf(WriteShapefile(Path.Combine(f.Folder, "data"), "rails")))
+            group.Add(FeatureLayerOf(WriteShapefile(System.IO.Path.Combine(f.Folder, "data"), "rails")))
             group.Add(old)
             FrameMap(f.Pages.Layout("PageLayout2")).AddLayer(group)
-            Dim other = FeatureLayerOf(WriteShapefile(Path.Combine(f.Folder, "other"), "roads"))
+            Dim other = FeatureLayerOf(WriteShapefile(System.IO.Path.Combine(f.Folder, "other"), "roads"))
             FrameMap(f.Series.Template("SeriesLayout1")).AddLayer(other)
             d.OnForm = Sub(form)
                            Dim dialog = CType(form, VelteTro.frmCopyPasteLayers)
@@ -216,11 +213,11 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ReplacePathsReconnectsLayersWhoseDataMoved()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            Dim before = System.IO.Path.Combine(f.Folder, "Survey2019"), after = System.IO.Path.Combine(f.Folder, "Survey2024")
             f.App.AddShapefile(WriteShapefile(before, "roads"))
             f.App.AddShapefile(WriteShapefile(before, "parks"))
             FrameMap(f.Pages.Layout("PageLayout2")).AddLayer(FeatureLayerOf(WriteShapefile(before, "rivers", 10)))
-            Dim doc = Path.Combine(f.Folder, "moved.mxd")
+            Dim doc = System.IO.Path.Combine(f.Folder, "moved.mxd")
             f.App.SaveDocument(doc)
             Directory.Move(before, after)
             For Each file In Directory.GetFiles(after, "parks.*")
@@ -243,7 +240,7 @@ Public Class ToolsDialogTests
             Dim shown = f.App.MxDocument.FocusMap, other = FrameMap(f.Pages.Layout("PageLayout2"))
             Assert.Equal({"parks", "roads", "rivers"}, {shown.Layer(0), shown.Layer(1), other.Layer(0)}.Select(Function(l) l.Name))
             Assert.Equal({False, True, True}, {shown.Layer(0), shown.Layer(1), other.Layer(0)}.Select(Function(l) l.Valid))
-            Assert.Equal(Path.Combine(after.ToUpper(), "parks.shp"), CType(shown.Layer(0), IDataLayer).DataSourceName.NameString)
+            Assert.Equal(System.IO.Path.Combine(after.ToUpper(), "parks.shp"), CType(shown.Layer(0), IDataLayer).DataSourceName.NameString)
             Assert.Equal(1, CType(other.Layer(0), IFeatureLayer).FeatureClass.FeatureCount(Nothing))
             Assert.Same(f.Pages.Layout("PageLayout1"), f.App.MxDocument.PageLayout)
         End Using
@@ -256,10 +253,10 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ReplacePathsReconnectsARasterLayerByItsFilePath()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            Dim before = System.IO.Path.Combine(f.Folder, "Survey2019"), after = System.IO.Path.Combine(f.Folder, "Survey2024")
             Directory.CreateDirectory(before)
-            IO.File.WriteAllBytes(Path.Combine(before, "dem.tif"), {0})
-            Dim raster As New RasterLayer(SeriesIndexTests.HostPath(Path.Combine(before, "dem.tif")))
+            IO.File.WriteAllBytes(System.IO.Path.Combine(before, "dem.tif"), {0})
+            Dim raster As New RasterLayer(SeriesIndexTests.HostPath(System.IO.Path.Combine(before, "dem.tif")))
             f.App.MxDocument.FocusMap.AddLayer(raster)
             Directory.Move(before, after)
             Dim listed As String() = Nothing
@@ -275,7 +272,7 @@ Public Class ToolsDialogTests
             Assert.Empty(d.Errors)
             Assert.Equal({SeriesIndexTests.HostPath(before).ToUpper()}, listed)
             Assert.True(raster.Valid)
-            Assert.Equal(SeriesIndexTests.HostPath(Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
+            Assert.Equal(SeriesIndexTests.HostPath(System.IO.Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
         End Using
     End Sub
 
@@ -286,7 +283,7 @@ Public Class ToolsDialogTests
     <Fact>
     Public Sub ReplacePathsInAllLayersOfTheShownLayoutOnly()
         Using f As New TocTests.Fixture(), d As New Answers()
-            Dim before = Path.Combine(f.Folder, "Survey2019"), after = Path.Combine(f.Folder, "Survey2024")
+            Dim before = System.IO.Path.Combine(f.Folder, "Survey2019"), after = System.IO.Path.Combine(f.Folder, "Survey2024")
             Dim roads = f.App.AddShapefile(WriteShapefile(before, "roads"))
             WriteShapefile(after, "roads", 10)
             Dim rivers = FeatureLayerOf(WriteShapefile(before, "rivers"))
@@ -303,9 +300,9 @@ Public Class ToolsDialogTests
             Click(f.App, "VelteTro.ReplacePathsInLayouts")
             Assert.Empty(d.Errors)
             Assert.False(enabled)
-            Assert.Equal(Path.Combine(after.ToUpper(), "roads.shp"), CType(roads, IDataLayer).DataSourceName.NameString)
+            Assert.Equal(System.IO.Path.Combine(after.ToUpper(), "roads.shp"), CType(roads, IDataLayer).DataSourceName.NameString)
             Assert.Equal(10, roads.AreaOfInterest.XMin)
-            Assert.Equal(Path.Combine(before, "rivers.shp"), CType(FrameMap(f.Pages.Layout("PageLayout2")).Layer(0), IDataLayer).DataSourceName.NameString)
+            Assert.Equal(System.IO.Path.Combine(before, "rivers.shp"), CType(FrameMap(f.Pages.Layout("PageLayout2")).Layer(0), IDataLayer).DataSourceName.NameString)
         End Using
     End Sub
 

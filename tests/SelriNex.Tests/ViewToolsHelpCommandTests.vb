@@ -1,11 +1,3 @@
-Imports ESRI.ArcGIS.Framework
-Imports ESRI.ArcGIS.Geometry
-Imports FENDEVEXMapSeries
-Imports Microsoft.Win32
-Imports FENDEVEXSeriesText
-Imports FENDEVEXPageIndex
-Imports SelriNex.Tests.CommandTests
-
 ''' <summary>The View, Tools and Help menus' commands of part 007, on the TOC tests' document.</summary>
 Public Class ViewToolsHelpCommandTests
 

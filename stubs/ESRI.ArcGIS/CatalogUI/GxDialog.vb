@@ -2,7 +2,6 @@
 ' filtered by the object filter. The path chosen is given in the host's form, with backslashes; a rooted path
 ' (/dir/file) as a network path (\\dir\file), which Mono opens as /dir/file under MONO_IOMAP=all, so that code
 ' splitting paths on "\" keeps the root.
-Imports ESRI.ArcGIS.Catalog
 
 Namespace ESRI.ArcGIS.CatalogUI
 

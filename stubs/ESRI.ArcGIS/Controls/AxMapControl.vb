@@ -2,7 +2,6 @@
 ' it draws the map's layers, raises the mouse and extent events and keeps the layers and extent set on it;
 ' TrackRectangle and Pan follow the mouse while its button stays down (a rubber band to zoom to, the map dragged
 ' along), FlashShape shows a shape for a moment.
-Imports System.ComponentModel
 
 Namespace ESRI.ArcGIS.Controls
 

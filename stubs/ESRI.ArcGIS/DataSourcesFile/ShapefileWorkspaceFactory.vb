@@ -1,7 +1,4 @@
 ' Stands in for the host's ShapefileWorkspaceFactory coclass and its workspace (DataSourcesFile): a folder of shapefiles.
-Imports ESRI.ArcGIS.Geodatabase
-Imports NetTopologySuite.IO.Esri
-Imports NetTopologySuite.IO.Esri.Shapefiles.Writers
 
 Namespace ESRI.ArcGIS.DataSourcesFile
 

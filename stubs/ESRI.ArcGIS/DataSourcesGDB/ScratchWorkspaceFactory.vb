@@ -1,6 +1,5 @@
 ' Stands in for the host's ScratchWorkspaceFactory coclass (DataSourcesGDB): one scratch workspace per process whose
 ' tables are held in memory.
-Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.DataSourcesGDB
 

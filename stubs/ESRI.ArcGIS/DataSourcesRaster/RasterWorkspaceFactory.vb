@@ -1,6 +1,5 @@
 ' Stands in for the host's RasterWorkspaceFactory coclass (DataSourcesRaster): a folder of raster files. There are no
 ' raster data here, so only whether a folder is a workspace can be asked.
-Imports ESRI.ArcGIS.Geodatabase
 
 Namespace ESRI.ArcGIS.DataSourcesRaster
 

@@ -1,6 +1,5 @@
 ' Stands in for the drawing the host's symbols do (ISymbol): a symbol draws a geometry with System.Drawing
 ' through a display transformation.
-Imports System.Drawing.Drawing2D
 
 Namespace ESRI.ArcGIS.Display
 

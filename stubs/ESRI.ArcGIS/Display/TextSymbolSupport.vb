@@ -1,6 +1,5 @@
 ' Stands in for what the host's text symbols measure and parse (Display ITextSymbol.GetTextSize, ISimpleTextSymbol,
 ' ITextDrawSupport): sizes from the font's real metrics (System.Drawing), the text without its formatting tags.
-Imports System.Text.RegularExpressions
 
 Namespace ESRI.ArcGIS.Display
 

@@ -1,8 +1,6 @@
 ' Stands in for the host's shapefile feature class and dBASE table (Geodatabase IFeatureClass / ITable):
 ' the records are read with NetTopologySuite.IO.Esri.Shapefile; where clauses go through DataTable.Select.
 ' Only the data-source path is serialized; the data are read again after deserialization (when the file is still there).
-Imports NetTopologySuite.IO.Esri
-Imports NetTopologySuite.IO.Esri.Dbf
 
 Namespace ESRI.ArcGIS.Geodatabase
 

@@ -1,5 +1,4 @@
 ' Stands in for the host's Envelope coclass (Geometry): an axis-aligned rectangle.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

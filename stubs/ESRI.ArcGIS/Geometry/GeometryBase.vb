@@ -1,6 +1,5 @@
 ' Stands in for the behaviour shared by the host's geometry coclasses (IGeometry, IClone, IRelationalOperator,
 ' ITopologicalOperator); predicates and set operations are handed on to NetTopologySuite.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

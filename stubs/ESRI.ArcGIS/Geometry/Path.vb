@@ -1,5 +1,4 @@
 ' Stands in for the host's Path coclass (Geometry): one part of a polyline.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

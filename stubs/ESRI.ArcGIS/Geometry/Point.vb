@@ -1,5 +1,4 @@
 ' Stands in for the host's Point coclass (Geometry).
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

@@ -1,6 +1,5 @@
 ' Stands in for the vertex-holding part of the host's Polygon, Polyline, Ring and Path coclasses:
 ' parts of points (IPointCollection, ICurve); length and area come from NetTopologySuite.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

@@ -1,5 +1,4 @@
 ' Stands in for the host's Polygon coclass (Geometry): rings, clockwise exterior rings each followed by their holes.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

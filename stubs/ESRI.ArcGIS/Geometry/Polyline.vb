@@ -1,5 +1,4 @@
 ' Stands in for the host's Polyline coclass (Geometry): paths of points.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

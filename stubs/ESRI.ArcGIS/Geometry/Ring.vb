@@ -1,5 +1,4 @@
 ' Stands in for the host's Ring coclass (Geometry): one closed part of a polygon.
-Imports NG = NetTopologySuite.Geometries
 
 Namespace ESRI.ArcGIS.Geometry
 

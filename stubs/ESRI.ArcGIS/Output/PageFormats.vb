@@ -3,11 +3,6 @@
 ' page's size), and, where neither writes the format, the page image inside the nearest container: SVG (the image
 ' embedded as PNG), Encapsulated PostScript for EPS and AI (the image through FlateDecode), EMF (the image as one
 ' StretchDIBits record).
-Imports System.Drawing.Imaging
-Imports System.Globalization
-Imports System.IO
-Imports System.IO.Compression
-Imports System.Text
 
 Namespace ESRI.ArcGIS.Output
 

@@ -4,7 +4,6 @@
 ' file PrintToFile names when it names one, else as a spool file named after SpoolFileName in the spool folder
 ' (Printer.SpoolFolder: the environment variable ARCMAP_SPOOL, else "ArcMap Spool" in the temp folder; a second job of
 ' the same name gets " (2)", and so on). The Windows printer (EmfPrinter) writes each sheet as a PNG picture.
-Imports System.IO
 
 Namespace ESRI.ArcGIS.Output
 
@@ -60,7 +59,7 @@ Namespace ESRI.ArcGIS.Output
         Public Shared ReadOnly Property SpoolFolder As String
             Get
                 Dim folder = Environment.GetEnvironmentVariable("ARCMAP_SPOOL")
-                Return If(String.IsNullOrEmpty(folder), Path.Combine(Path.GetTempPath(), "ArcMap Spool"), folder)
+                Return If(String.IsNullOrEmpty(folder), IO.Path.Combine(IO.Path.GetTempPath(), "ArcMap Spool"), folder)
             End Get
         End Property
 
@@ -136,11 +135,11 @@ Namespace ESRI.ArcGIS.Output
         Private Function NextSpoolFile() As String
             Dim folder = SpoolFolder
             Directory.CreateDirectory(folder)
-            Dim name = String.Concat(If(m_spoolFileName = "", "Untitled", m_spoolFileName).Select(Function(c) If(Path.GetInvalidFileNameChars().Contains(c), "_"c, c)))
-            Dim file = Path.Combine(folder, name & ".png")
+            Dim name = String.Concat(If(m_spoolFileName = "", "Untitled", m_spoolFileName).Select(Function(c) If(IO.Path.GetInvalidFileNameChars().Contains(c), "_"c, c)))
+            Dim file = IO.Path.Combine(folder, name & ".png")
             Dim n = 2
             While IO.File.Exists(file)
-                file = Path.Combine(folder, name & " (" & n & ").png")
+                file = IO.Path.Combine(folder, name & " (" & n & ").png")
                 n += 1
             End While
             Return file

@@ -1,6 +1,4 @@
 ' Stands in for the host's ObjectCopy coclass (esriSystem): a deep copy of any persistable object.
-Imports System.IO
-Imports System.Runtime.Serialization.Formatters.Binary
 
 Namespace ESRI.ArcGIS.esriSystem
 
