@@ -26,7 +26,7 @@ Imports FENDEVEXExceptionHandler
 Imports System.Diagnostics
 
 ''' <summary>
-''' The Guid here must equal ClassId below. Unlike the other two commands, this one overrides no
+''' Unlike the other two commands, this one overrides no
 ''' Enabled property and checks no license level in OnCreate.
 ''' </summary>
 <ComClass(RemoveAllObjects.ClassId, RemoveAllObjects.InterfaceId, RemoveAllObjects.EventsId), _

@@ -19,9 +19,6 @@ Imports ESRI.ArcGIS.Output
 Imports FENDEVEXExceptionHandler
 Imports System.Diagnostics
 
-''' <summary>
-''' The Guid here must equal ClassId below, because both identify this COM class.
-''' </summary>
 <ComClass(ReplacePathsInLayouts.ClassId, ReplacePathsInLayouts.InterfaceId, ReplacePathsInLayouts.EventsId), _
  ProgId("VelteTro.ReplacePathsInLayouts")> _
 Public NotInheritable Class ReplacePathsInLayouts

@@ -19,7 +19,7 @@ Imports ESRI.ArcGIS.Output
 Imports FENDEVEXExceptionHandler
 
 ''' <summary>
-''' The Guid here must equal ClassId below, because both name the same COM class. ProgId is the name
+''' ProgId is the name
 ''' COM clients use to create this command.
 ''' </summary>
 <ComClass(ReplaceTextInLayouts.ClassId, ReplaceTextInLayouts.InterfaceId, ReplaceTextInLayouts.EventsId), _

@@ -36,8 +36,7 @@ Public Class HostTests
 
     <Fact>
     Public Sub DocumentWithDataFrameLayerAndTextSavesAndReopensWhole()
-        Dim folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
+        Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
         Try
             Dim shp = WriteParcels(folder)

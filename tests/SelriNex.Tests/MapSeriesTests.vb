@@ -138,7 +138,7 @@ Public Class MapSeriesTests
             Dim copied = copy.FeatureClass.GetFeature(0)
             Assert.Equal(3, manager.GetPageNumber(copied))
 
-            Dim props = CType(CType(CType(f.Frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("MapSeriesProperties")
+            Dim props = f.Props(f.Frame, "MapSeriesProperties")
             CType(props, IPropertySet).SetProperty("PageOrderFieldName", "<None>")
             CType(f.Layer("sheets"), IFeatureLayerDefinition).DefinitionExpression = "SHEET <> 4"
             manager.Reset()
@@ -167,7 +167,7 @@ Public Class MapSeriesTests
             Assert.Equal(5.0, (e.YMin + e.YMax) / 2, 6)
             Assert.Equal(12.0, Math.Min(e.Width, e.Height), 6)
 
-            Dim props = CType(CType(CType(f.Frame, IElementProperties).CustomProperty, IPropertySet).GetProperty("SelriNexProperties"), IPropertySet).GetProperty("MapSeriesProperties")
+            Dim props = f.Props(f.Frame, "MapSeriesProperties")
             CType(props, IPropertySet).SetProperty("ExtentType", 1)
             CType(props, IPropertySet).SetProperty("FixedScale", 50000.0)
             manager.SetMapFrame(f.Frame)

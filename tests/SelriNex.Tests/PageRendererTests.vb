@@ -7,18 +7,10 @@ Public Class PageRendererTests
     ''' name, a page index and a dynamic legend of that frame, made as the insert commands make them.
     ''' </summary>
     Friend Class SeriesDocument
-        Implements IDisposable
+        Inherits MapSeriesTests.HostFixture
         Public Shared ReadOnly Names As String() = {"North Ridge", "East Vale", "South Bay", "West End"}
-        Public ReadOnly Folder As String = LayoutTests.NewFolder()
-        Public ReadOnly App As MxApplication
-        Public ReadOnly Messages As New List(Of String)
 
         Public Sub New(Optional startingPage As Integer = 1)
-            HandledExceptionManager.Answer = Function(message)
-                                                 Messages.Add(message)
-                                                 Return DialogResult.OK
-                                             End Function
-            App = MxApplication.Start()
             Dim frame = App.InsertDataFrame()
             CType(frame, IElementProperties).Name = "Sheets Frame"
             App.AddShapefile(TocTests.WriteSquares(System.IO.Path.Combine(Folder, "sheets.shp"), {0, 10, 20, 30}, 10, "NAME", Names))
@@ -86,12 +78,6 @@ Public Class PageRendererTests
                                      String.Join(",", lines(index).Where(Function(l) l.Symbol.Font.Bold).Select(Function(l) l.Text)),
                                      String.Join(",", lines(legend).Select(Function(l) l.Text))})
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            HandledExceptionManager.Answer = Nothing
-            App.Shutdown()
-            Directory.Delete(Folder, True)
-        End Sub
     End Class
 
     ''' <summary>Clicks the control's keys as typed into it (the box acts on Enter).</summary>

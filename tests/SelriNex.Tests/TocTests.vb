@@ -15,7 +15,7 @@ Public Class TocTests
     ''' </summary>
     Friend Class Fixture
         Implements IDisposable
-        Public ReadOnly Folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "selrinex-" & Guid.NewGuid().ToString("N"))
+        Public ReadOnly Folder As String = LayoutTests.NewFolder()
         Public ReadOnly App As MxApplication
         Public ReadOnly Toc As New DormeNiaManager()
         Public ReadOnly Books As New FENDEVEXBookLayoutManager()
@@ -23,7 +23,6 @@ Public Class TocTests
         Public ReadOnly Series As New BriteZa.FENDEVEXSeriesLayoutManager()
 
         Public Sub New()
-            Directory.CreateDirectory(Folder)
             App = MxApplication.Start(WriteDocument(), showWindow:=True)
         End Sub
 
