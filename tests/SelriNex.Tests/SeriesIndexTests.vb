@@ -130,11 +130,11 @@ Public Class SeriesIndexTests
 
     ''' <summary>Heights in inches of a title row (12 pt bold text), a row (10 pt) and a break row (10 pt bold and its
     ''' spacing of 0.1), each with its margins (0.05 above and below).</summary>
-    Private Shared Function TitleHeight() As Double
+    Friend Shared Function TitleHeight() As Double
         Return LineHeight(12, True) + 0.1
     End Function
 
-    Private Shared Function RowHeight() As Double
+    Friend Shared Function RowHeight() As Double
         Return LineHeight(10, False) + 0.1
     End Function
 

@@ -50,7 +50,7 @@ Public Class SeriesTextTests
 
             Dim streets = {"Adams St", "Baker Rd", "Carter Ln", "Dixon Ave", "Evans Way", "Foster Ct"}.Select(Function(n, i) New SeriesIndexTests.Listing(n, i \ 2 + 1, 1, 1))
             Dim table = SeriesIndexTests.WriteTable(Folder, "streets", streets)
-            Index = SeriesIndexTests.NewIndexElement(App, 4, 0.8)
+            Index = SeriesIndexTests.NewIndexElement(App, 4, SeriesIndexTests.TitleHeight() + 2.5 * SeriesIndexTests.RowHeight())
             SeriesIndexTests.SetUpIndex(Index, SeriesIndexTests.HostPath(table), {SeriesIndexTests.Column("Listing", "[Listing]", False), SeriesIndexTests.Column("Page", "$$PAGE_NUMBER", False)})
         End Sub
 
