@@ -6,7 +6,7 @@ Public Class MainForm
     Private ReadOnly m_app As MxApplication
     Private ReadOnly m_menu As New MenuStrip()
     Private ReadOnly m_status As New ToolStripStatusLabel()
-    Private ReadOnly m_toc As New TreeView() With {.Dock = DockStyle.Fill, .CheckBoxes = True, .HideSelection = False}
+    Private ReadOnly m_toc As New TreeView() With {.Dock = DockStyle.Fill, .CheckBoxes = True, .HideSelection = False, .LabelEdit = True}
     Private ReadOnly m_view As New ViewPanel() With {.Dock = DockStyle.Fill}
     Private ReadOnly m_productMenus As New List(Of ToolStripMenuItem)
     Private m_commandsMenu As ToolStripMenuItem
@@ -39,6 +39,8 @@ Public Class MainForm
         BuildHostMenus()
         AddHandler m_toc.AfterCheck, AddressOf TocAfterCheck
         AddHandler m_toc.AfterSelect, AddressOf TocAfterSelect
+        AddHandler m_toc.BeforeLabelEdit, Sub(sender, e) e.CancelEdit = Not TypeOf e.Node.Tag Is IMap
+        AddHandler m_toc.AfterLabelEdit, AddressOf TocAfterLabelEdit
         ' A page layout put into the document (IMxDocument.PageLayout) is shown with its maps.
         AddHandler app.MxDocument.ActiveViewChanged, AddressOf RefreshView
         AddHandler app.MxDocument.MapsChanged, AddressOf RefreshContents
@@ -256,6 +258,15 @@ Public Class MainForm
             m_app.MxDocument.FocusMap = map
             BeginInvokeIfCreated(AddressOf DocumentChanged)
         End If
+    End Sub
+
+    ''' <summary>A data frame renamed in the table of contents (click its selected name, or F2): its map, and so its
+    ''' frame's element name, takes the new name.</summary>
+    Private Sub TocAfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs)
+        Dim map = TryCast(e.Node.Tag, IMap)
+        If map Is Nothing OrElse String.IsNullOrEmpty(e.Label) Then e.CancelEdit = True : Return
+        map.Name = e.Label
+        BeginInvokeIfCreated(AddressOf DocumentChanged)
     End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)

@@ -120,6 +120,38 @@ Public Class PageRendererTests
     End Sub
 
     ''' <summary>
+    ''' Frames inserted by the Insert menu go by their maps' names, as the host's TOC shows them: a second map series
+    ''' frame, a locator of it and a series text pointed at it by that name follow each page beside the first series.
+    ''' </summary>
+    <Fact>
+    Public Sub FramesInsertedByTheMenuGoByTheirMapsNames()
+        Using f As New SeriesDocument(), d As New Answers()
+            Dim sheets = System.IO.Path.Combine(f.Folder, "sheets.shp")
+            Click(f.App, "VelteTro.NewSeriesMap")
+            f.App.AddShapefile(sheets)
+            Dim series = f.Element(Of IMapFrame)("New Map Series Frame 1")
+            f.Props(series, "MapSeriesProperties").SetProperty("IndexLayerName", "sheets")
+            Click(f.App, "VelteTro.NewLocatorMap")
+            f.App.AddShapefile(sheets)
+            Dim locator = f.Element(Of IMapFrame)("New Series Locator Frame 1")
+            f.Props(locator, "SeriesLocatorProperties").SetProperty("ParentMapSeriesFrameName", "New Map Series Frame 1")
+            Click(f.App, "VelteTro.NewSeriesText")
+            Dim text = f.Element(Of ITextElement)("Series Text 1")
+            f.Props(text, "SeriesTextProperties").SetProperty("TextSourceType", "MapSeriesFrame")
+            f.Props(text, "SeriesTextProperties").SetProperty("ParentMapSeriesFrameName", "New Map Series Frame 1")
+
+            Dim renderer As New VelteTro.FENDEVEXPageRenderer()
+            renderer.SetPageLayout(f.App.MxDocument.PageLayout)
+            For k = 1 To 4
+                renderer.SetLayoutToPage(k)
+                Dim x = k * 10 - 5
+                Assert.Equal($"{x} {x} {x} Page {k}", $"{CentreX(f.Element(Of IMapFrame)("Sheets Frame"))} {CentreX(series)} {CentreX(locator)} {text.Text}")
+            Next
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Preview Pages on a book's section template (the "Sheet" template, a map series of four sheets, its section made
     ''' to start at book page 6): each page shows its sheet, and an anchored title mirrored on even pages takes the book
     ''' page's side (pages 1 and 3 are book pages 6 and 8).

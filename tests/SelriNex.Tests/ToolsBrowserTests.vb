@@ -207,7 +207,7 @@ Public Class ToolsBrowserTests
                 Click(f.App, "VelteTro.SelriNexObjectBrowser")
                 Dim browser = Application.OpenForms.OfType(Of VelteTro.frmElementBrowser)().Single()
                 Dim grid = browser.DataGridElementList
-                Assert.Equal({"Unnamed Element=Map Series Frame", "Unnamed Element=Series Text", "Grouped=Series Text", "Logo=Anchor"}, Listed(grid))
+                Assert.Equal({"Sheet map=Map Series Frame", "Unnamed Element=Series Text", "Grouped=Series Text", "Logo=Anchor"}, Listed(grid))
 
                 Dim pages As String() = Nothing
                 ComPropertySheet.Answer = Function(sheet)
@@ -225,7 +225,7 @@ Public Class ToolsBrowserTests
                 browser.ButtonFlash.PerformClick()
                 SelectRows(grid, 2, 3)
                 browser.ButtonDeletePropertiess.PerformClick()
-                Assert.Equal({"Unnamed Element=Map Series Frame", "Unnamed Element=Series Text"}, Listed(grid))
+                Assert.Equal({"Sheet map=Map Series Frame", "Unnamed Element=Series Text"}, Listed(grid))
                 Assert.False(New FENDEVEXSeriesTextManager().IsSeriesTextElement(added.Grouped))
                 Assert.False(New FENDEVEXAnchorManager().IsAnchorElement(added.Logo))
 

@@ -107,8 +107,10 @@ Namespace ESRI.ArcGIS.ArcMapUI
             End Set
         End Property
 
+        ''' <summary>In layout view, the page layout's focus map (which the product may set on the layout).</summary>
         Public Property FocusMap As IMap Implements IMxDocument.FocusMap
             Get
+                If m_pageLayout IsNot Nothing AndAlso m_activeView Is m_pageLayout Then m_focusMap = CType(m_pageLayout, IActiveView).FocusMap
                 Return m_focusMap
             End Get
             Set(value As IMap)

@@ -58,7 +58,7 @@ Namespace ESRI.ArcGIS.Carto
             Return Not b.IsEmpty AndAlso x >= b.XMin - Tolerance AndAlso x <= b.XMax + Tolerance AndAlso y >= b.YMin - Tolerance AndAlso y <= b.YMax + Tolerance
         End Function
 
-        Public Property Name As String Implements IElementProperties.Name
+        Public Overridable Property Name As String Implements IElementProperties.Name
             Get
                 Return m_name
             End Get

@@ -24,6 +24,17 @@ Namespace ESRI.ArcGIS.Carto
             End Set
         End Property
 
+        ''' <summary>A data frame's element name is its map's name: setting either sets both.</summary>
+        Public Overrides Property Name As String
+            Get
+                Return If(m_map Is Nothing, MyBase.Name, m_map.Name)
+            End Get
+            Set(value As String)
+                MyBase.Name = value
+                If m_map IsNot Nothing Then m_map.Name = value
+            End Set
+        End Property
+
         ''' <summary>The frame's envelope on the page (page units, taken as inches).</summary>
         Public Overrides Property Geometry As IGeometry
             Get

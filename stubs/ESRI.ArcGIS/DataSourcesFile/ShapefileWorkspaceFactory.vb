@@ -43,11 +43,11 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             Return New FeatureClass(file, Me)
         End Function
 
-        ''' <summary>Opens a shapefile's or a dBASE file's table by name.</summary>
+        ''' <summary>Opens a shapefile's or a dBASE file's table by name (matched without case).</summary>
         Public Function OpenTable(Name As String) As ITable Implements IFeatureWorkspace.OpenTable
             Dim bare = IO.Path.Combine(m_folder, IO.Path.GetFileNameWithoutExtension(Name))
-            If IO.File.Exists(bare & ".shp") Then Return New FeatureClass(bare & ".shp", Me)
-            If IO.File.Exists(bare & ".dbf") Then Return New FeatureClass(bare & ".dbf", Me)
+            If IO.File.Exists(HostFiles.Resolve(bare & ".shp")) Then Return New FeatureClass(bare & ".shp", Me)
+            If IO.File.Exists(HostFiles.Resolve(bare & ".dbf")) Then Return New FeatureClass(bare & ".dbf", Me)
             Throw New COMException("Table not found: " & Name, &H80040351)
         End Function
 
