@@ -163,6 +163,8 @@ Friend Class frmPrint
                     End If
                     Exit Sub
                 End If
+            Else
+                pPrinter.PrintToFile = ""
             End If
 
             pMxDocument = m_pApp.Document

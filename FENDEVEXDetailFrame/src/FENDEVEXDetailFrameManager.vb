@@ -95,20 +95,23 @@ Public Class FENDEVEXDetailFrameManager
     End Function
 
     ''' <summary>
-    ''' Replaces the group's detail map with one for the page of the series (none for 0, a page
-    ''' outside the series or a page without detail features): the detail features meeting the
-    ''' page's feature, their envelope with MarginPercent added on each side.
+    ''' Replaces the group's detail map with one for the page of the series (0: the series' default
+    ''' page; none for a page outside the series or a page without detail features): the detail
+    ''' features meeting the page's feature, their envelope with MarginPercent added on each side.
     ''' </summary>
     Public Sub RefreshDetailFrame(ByRef PageNumber As Integer)
         Dim pExtent As IEnvelope
+        Dim lPage As Integer
 
         Try
             If m_bDetailFrameSet = False Then
                 Err.Raise(vbObjectError + 513, "FENDEVEXDetailFrameManager.RefreshDetailFrame", "DetailFrame has not been set.")
             End If
             DeleteNamedElements(m_pDetailFrame, DETAIL_MAP)
-            If PageNumber < 1 Or PageNumber > m_pMapSeriesManager.PageCount Then Exit Sub
-            pExtent = DetailExtent(m_pMapSeriesManager.GetPageFeature(PageNumber))
+            lPage = PageNumber
+            If lPage = 0 Then lPage = System.Math.Min(m_pMapSeriesManager.DefaultPage, m_pMapSeriesManager.PageCount)
+            If lPage < 1 Or lPage > m_pMapSeriesManager.PageCount Then Exit Sub
+            pExtent = DetailExtent(m_pMapSeriesManager.GetPageFeature(lPage))
             If pExtent Is Nothing Then Exit Sub
             m_pDetailFrame.AddElement(MakeDetailMap(pExtent))
         Catch ex As Exception

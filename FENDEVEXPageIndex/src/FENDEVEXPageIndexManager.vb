@@ -92,7 +92,7 @@ Public Class FENDEVEXPageIndexManager
     ''' <summary>
     ''' Replaces the group's lines with one per page of the series, top down from the upper left of
     ''' the group's frame rectangle and in further columns where the rectangle is too short; the
-    ''' line of PageNumber (a page of the series) is bold, none for 0.
+    ''' line of PageNumber (a page of the series; 0: the series' default page) is bold.
     ''' </summary>
     Public Sub RefreshIndex(ByRef PageNumber As Integer)
         Dim pFrame As IEnvelope
@@ -107,6 +107,7 @@ Public Class FENDEVEXPageIndexManager
         Dim pElement As IElement
         Dim pPoint As IPoint
         Dim k As Integer
+        Dim lPage As Integer
 
         Try
             If m_bIndexElementSet = False Then
@@ -115,6 +116,8 @@ Public Class FENDEVEXPageIndexManager
             DeleteNamedElements(m_pIndexElement, INDEX_LINE)
             pFrame = FrameEnvelope(m_pIndexElement)
             lPageCount = m_pMapSeriesManager.PageCount
+            lPage = PageNumber
+            If lPage = 0 Then lPage = System.Math.Min(m_pMapSeriesManager.DefaultPage, lPageCount)
             dLineHeight = PointsToPageUnits(m_dFontSize * 1.2)
             lRows = Math.Max(1, Int(pFrame.Height / dLineHeight))
             lColumns = Math.Max(1, -Int(-lPageCount / lRows))
@@ -124,7 +127,7 @@ Public Class FENDEVEXPageIndexManager
                 pFont = New stdole.StdFont
                 pFont.Name = m_sFontName
                 pFont.Size = m_dFontSize
-                pFont.Bold = (k = PageNumber)
+                pFont.Bold = (k = lPage)
                 pTextSymbol = New TextSymbol
                 pTextSymbol.Font = pFont
                 pTextSymbol.HorizontalAlignment = esriTextHorizontalAlignment.esriTHALeft

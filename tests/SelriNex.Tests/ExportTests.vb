@@ -103,7 +103,7 @@ Public Class ExportTests
             Assert.Equal(4, ToolsBrowserTests.MergedWidths(System.IO.Path.Combine(f.Folder, "atlas.pdf"))?.Length)
             Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(f.Folder, ".pdf", ".py"))
             Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(System.IO.Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
-            Assert.Equal("15|Sheet: East Vale||sheets", f.Shown())
+            Assert.Equal("15|Sheet: East Vale|East Vale  2|sheets", f.Shown())
             Assert.Empty(d.Errors)
         End Using
     End Sub

@@ -71,7 +71,7 @@ Public Class GeoTextPageIndexDetailTests
         End Function
 
         ''' <summary>A group holding an invisible square named MLCFRAMEENVELOPE, as NewPageIndex and NewDetailFrame make it.</summary>
-        Private Function Placeholder(name As String, x As Double, y As Double, size As Double) As IGroupElement
+        Public Function Placeholder(name As String, x As Double, y As Double, size As Double) As IGroupElement
             Dim noColor As New RgbColor() With {.NullColor = True}
             Dim rectangle As New RectangleElement() With {.Name = "MLCFRAMEENVELOPE"}
             rectangle.Symbol = New SimpleFillSymbol() With {.Color = noColor, .Outline = New SimpleLineSymbol() With {.Color = noColor}}
@@ -133,7 +133,7 @@ Public Class GeoTextPageIndexDetailTests
             Assert.True(manager.CanDrawIndex(f.PageIndex))
             manager.Reset()
             manager.SetIndexElement(f.PageIndex)
-            For Each page In {2, 3, 0}
+            For Each page In {2, 3}
                 manager.RefreshIndex(page)
                 Dim index = Lines(f.PageIndex)
                 Assert.Equal({"A1  5", "A2  6", "A3  7"}, index.Select(Function(l) l.Text))
@@ -237,13 +237,50 @@ Public Class GeoTextPageIndexDetailTests
             Assert.All(Lines(f.PageIndex), Sub(l) Assert.Equal(14.0, l.Symbol.Size))
 
             ' Only page index groups have the page.
-            selection.UnselectAllElements()
-            selection.SelectElement(CType(f.DetailFrame, IElement))
-            Assert.False(f.App.EditSelectedElementProperties())
             manager.RemovePageIndexProperties(f.PageIndex)
             selection.UnselectAllElements()
             selection.SelectElement(CType(f.PageIndex, IElement))
             Assert.False(f.App.EditSelectedElementProperties())
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The host's element Properties edits a geo-text, a detail frame and a dynamic legend on their own pages; each Apply
+    ''' refreshes the layout, which draws them as edited on the series' default page (2).
+    ''' </summary>
+    <Fact>
+    Public Sub GeoTextDetailFrameAndDynamicLegendAreEditedOnTheirPages()
+        Using f As New Fixture()
+            f.Props(f.Frame, "MapSeriesProperties").SetProperty("DefaultPage", 2)
+            Dim legend = f.Placeholder("Dynamic Legend 1", 0.5, 5, 2)
+            Dim legendManager As New FENDEVEXDynamicLegendManager()
+            Dim props = legendManager.MakeDynamicLegendProperties()
+            props.SetProperty("MapSeriesFrameName", "Overview")
+            legendManager.AddDynamicLegendProperties(legend, props)
+            For Each edit In {(CType(f.GeoText, IElement), "Geo-Text", "Prefix", "Places: "), (f.DetailFrame, "Detail Frame", "MarginPercent", "50"), (legend, "Dynamic Legend", "MapSeriesFrameName", SeriesName)}
+                Assert.True(f.EditProperties(edit.Item1, Function(sheet)
+                                                             Dim page = Assert.Single(sheet.Pages)
+                                                             Assert.Equal(edit.Item2, page.Title)
+                                                             CType(page, Control).Controls.OfType(Of PropertySetGrid)().Single().Value(edit.Item3) = edit.Item4
+                                                             Return DialogResult.OK
+                                                         End Function))
+            Next
+            Assert.Equal("Places: Cedar", f.GeoText.Text)
+            Assert.Equal({11.0, 1.0, 15.0, 5.0}, Coords(CType(Assert.Single(DetailMaps(f.DetailFrame)).Map, IActiveView).Extent))
+            Assert.Equal({"details", "towns", "sheets"}, Lines(legend).Select(Function(l) l.Text))
+            Assert.Empty(f.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>View, Refresh Layout draws the page index and the detail frame on the series' default page (2).</summary>
+    <Fact>
+    Public Sub RefreshLayoutDrawsPageIndexAndDetailFrameOnTheDefaultPage()
+        Using f As New Fixture()
+            f.Props(f.Frame, "MapSeriesProperties").SetProperty("DefaultPage", 2)
+            Click(f.App, "VelteTro.RefreshLayout")
+            Assert.Equal({False, True, False}, Lines(f.PageIndex).Select(Function(l) l.Symbol.Font.Bold))
+            Assert.Equal({11.8, 1.8, 14.2, 4.2}, Coords(CType(Assert.Single(DetailMaps(f.DetailFrame)).Map, IActiveView).Extent))
             Assert.Empty(f.Messages)
         End Using
     End Sub

@@ -114,7 +114,7 @@ Public Class PageRendererTests
                           "3 25|Sheet: South Bay|South Bay  3|lakes,sheets",
                           "1 5|Sheet: North Ridge|North Ridge  1|lakes,sheets",
                           "3 25|Sheet: South Bay|South Bay  3|lakes,sheets"}, seen)
-            Assert.Equal("15|Sheet: East Vale||sheets", f.Shown())
+            Assert.Equal("15|Sheet: East Vale|East Vale  2|sheets", f.Shown())
             Assert.Empty(d.Errors)
         End Using
     End Sub

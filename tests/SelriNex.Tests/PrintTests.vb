@@ -98,7 +98,7 @@ Public Class PrintTests
     ''' <summary>
     ''' Tiles: a page larger than the paper goes out as one sheet per tile of the paper's size (top half, then bottom
     ''' half); the "to" box caps the tiles; printed to file, each page and tile gets the file name the dialog builds from
-    ''' the name chosen, nothing is spooled.
+    ''' the name chosen, nothing is spooled; a later job without Print to file is spooled.
     ''' </summary>
     <Fact>
     Public Sub TilesAndPrintToFile()
@@ -135,6 +135,8 @@ Public Class PrintTests
                             p.chkPrintToFile.Checked = True
                             p.CommonDialog1Save.FileName = base & ".prn"
                         End Sub)
+            ' Unticked again, the next job reaches the printer.
+            Assert.Equal(Names("Road Series", "2"), Print(f, d, Sub(p) p.txtPrintPages.Text = "2"))
             Assert.Equal({"road_1.prn", "road_1_1.prn", "road_1_2.prn", "road_2.prn", "road_3.prn", "road_3_1.prn", "road_3_2.prn", "road_4.prn"},
                          System.IO.Directory.GetFiles(f.Folder, "road*").Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Empty(d.Errors)
