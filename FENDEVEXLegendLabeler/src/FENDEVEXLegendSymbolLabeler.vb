@@ -151,38 +151,17 @@ Public Class FENDEVEXLegendSymbolLabeler
         End Try
     End Sub
 
-    ''' <summary>
-    ''' A value of the layer's labeler settings: the first property-set extension of the layer that
-    ''' holds "SelriNexProperties" with "LegendLabelerProperties"; the default where there is none or
-    ''' it lacks the key.
-    ''' </summary>
+    ''' <summary>A value of the layer's labeler settings; the default where it has none or they lack the key.</summary>
     Private Function LabelerProperty(ByRef Layer As ILayer, ByVal sKey As String, ByVal vDefault As Object) As Object
-        Dim pLayerExtensions As ILayerExtensions
-        Dim pProperties As IPropertySet
-        Dim i As Integer
+        Dim pProperties As IPropertySet = GetLabelerProperties(Layer)
 
         LabelerProperty = vDefault
-        If Not TypeOf Layer Is ILayerExtensions Then Exit Function
-        pLayerExtensions = Layer
-        For i = 0 To pLayerExtensions.ExtensionCount - 1
-            If TypeOf pLayerExtensions.Extension(i) Is IPropertySet Then
-                ' A missing key raises inside GetProperty: that extension is none of the labeler's.
-                Try
-                    pProperties = CType(pLayerExtensions.Extension(i), IPropertySet).GetProperty("SelriNexProperties")
-                    pProperties = pProperties.GetProperty("LegendLabelerProperties")
-                Catch ex As Exception
-                    pProperties = Nothing
-                End Try
-                If Not pProperties Is Nothing Then
-                    Try
-                        LabelerProperty = pProperties.GetProperty(sKey)
-                    Catch ex As Exception
-                        LabelerProperty = vDefault
-                    End Try
-                    Exit Function
-                End If
-            End If
-        Next i
+        If pProperties Is Nothing Then Exit Function
+        Try
+            LabelerProperty = pProperties.GetProperty(sKey)
+        Catch ex As Exception
+            LabelerProperty = vDefault
+        End Try
     End Function
 
 End Class

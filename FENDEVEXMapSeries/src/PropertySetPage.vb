@@ -29,10 +29,15 @@ Public MustInherit Class PropertySetPage
     End Sub
 
     ''' <summary>The page's property set on the object; Nothing where it has none.</summary>
-    Private Function PropertiesOf(ByVal obj As Object) As IPropertySet
+    Protected Overridable Function PropertiesOf(ByVal obj As Object) As IPropertySet
         If Not m_tElement.IsInstanceOfType(obj) Then Return Nothing
         Return GetElementProperties(obj, m_sPropertiesName)
     End Function
+
+    ''' <summary>Keeps the edited property set on the object.</summary>
+    Protected Overridable Sub StoreProperties(ByVal obj As Object, ByVal pProperties As IPropertySet)
+        SetElementProperties(obj, m_sPropertiesName, pProperties)
+    End Sub
 
     Private Sub SetPageDirty(ByVal dirty As Boolean)
         If m_dirtyFlag <> dirty Then
@@ -98,7 +103,7 @@ Public MustInherit Class PropertySetPage
             HandledExceptionManager.ShowDialog("The " & LCase(m_pageTitle) & " properties could not be applied." & vbCrLf, "", "", ex, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, HandledExceptionManager.UserErrorDefaultButton.Default)
             Exit Sub
         End Try
-        SetElementProperties(m_pObject, m_sPropertiesName, New ObjectCopy().Copy(m_pProperties))
+        StoreProperties(m_pObject, New ObjectCopy().Copy(m_pProperties))
 
         pApp = CreateObject("esriFramework.AppRef")
         pUID = New UID

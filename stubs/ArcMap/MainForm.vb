@@ -233,10 +233,11 @@ Public Class MainForm
         m_fillingToc = False
     End Sub
 
-    Private Shared Sub AddLayerNodes(nodes As TreeNodeCollection, layers As IEnumerable(Of ILayer))
+    Private Sub AddLayerNodes(nodes As TreeNodeCollection, layers As IEnumerable(Of ILayer))
         For Each l In layers
             Dim n = nodes.Add(l.Name)
             n.Tag = l
+            If l Is m_app.MxDocument.SelectedLayer Then m_toc.SelectedNode = n
             n.Checked = l.Visible
             ' A layer whose data source is missing is marked, as the host marks a broken layer.
             If TypeOf l Is IDataLayer AndAlso Not l.Valid Then n.Text = "! " & l.Name : n.ForeColor = Color.Red
@@ -253,6 +254,7 @@ Public Class MainForm
 
     Private Sub TocAfterSelect(sender As Object, e As TreeViewEventArgs)
         If m_fillingToc Then Return
+        m_app.MxDocument.SelectedLayer = TryCast(e.Node.Tag, ILayer)
         Dim map = TryCast(e.Node.Tag, IMap)
         If map IsNot Nothing AndAlso map IsNot m_app.MxDocument.FocusMap Then
             m_app.MxDocument.FocusMap = map

@@ -241,6 +241,43 @@ Public Class LegendTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Tools' Legend Labeler puts labeler settings, edited on its page, on the feature layer selected in the TOC, and the
+    ''' pages relabel its legend; Edit's item removes them after asking. With no layer selected both say so.
+    ''' </summary>
+    <Fact>
+    Public Sub LegendLabelerCommandsPutSettingsOnTheSelectedLayerAndRemoveThem()
+        Using f As New Fixture(), d As New Answers()
+            Dim lakes = f.Layer("lakes")
+            Dim labeler As New FENDEVEXLegendSymbolLabeler()
+            Click(f.App, "FENDEVEXLegendLabeler.LegendLabeler")
+            Click(f.App, "FENDEVEXLegendLabeler.DeleteLegendLabelerProperties")
+            f.App.MxDocument.SelectedLayer = lakes
+            ComPropertySheet.Answer = Function(sheet)
+                                          CType(Assert.Single(sheet.Pages), Control).Controls.OfType(Of PropertySetGrid)().Single().Value("LabelExpression") = "Lake [NAME]"
+                                          Return DialogResult.OK
+                                      End Function
+            Try
+                Click(f.App, "FENDEVEXLegendLabeler.LegendLabeler")
+            Finally
+                ComPropertySheet.Answer = Nothing
+            End Try
+            Assert.True(labeler.IsAutoRefreshedLegend(lakes))
+            Dim renderer As New VelteTro.FENDEVEXPageRenderer()
+            renderer.SetPageLayout(f.App.MxDocument.PageLayout)
+            For Each page In {(1, "Lake Mere, Lake Tarn"), (3, "Lake Loch")}
+                renderer.SetLayoutToPage(page.Item1)
+                Assert.Equal(page.Item2, Label(lakes))
+            Next
+
+            Click(f.App, "FENDEVEXLegendLabeler.DeleteLegendLabelerProperties")
+            Assert.False(labeler.IsAutoRefreshedLegend(lakes))
+            Assert.Equal("", labeler.LabelExpression(lakes))
+            Assert.Equal({"Select a Layer", "Select a Layer", "Remove Legend Labeler Properties?"}, d.Captions)
+            Assert.Empty(d.Errors)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub LabelerErrorsLeaveTheLabelsAndAreShownOnlyWhenAsked()
         Using f As New Fixture()

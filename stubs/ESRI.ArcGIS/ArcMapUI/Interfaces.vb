@@ -13,6 +13,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Property ActiveView As IActiveView
         ReadOnly Property ActivatedView As IActiveView
         Property CurrentContentsView As IContentsView
+        ReadOnly Property SelectedLayer As ILayer
         Sub UpdateContents()
     End Interface
 

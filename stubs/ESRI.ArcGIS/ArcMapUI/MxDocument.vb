@@ -13,6 +13,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Private m_focusMap As IMap
         Private m_activeView As IActiveView
         Private m_contentsView As IContentsView = New ContentsView()
+        Private m_selectedLayer As ILayer
         Private m_dirty As Boolean
 
         Public Event NewDocument() Implements IDocumentEvents_Event.NewDocument
@@ -37,6 +38,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
             CType(pageLayout, IActiveView).FocusMap = m_focusMap
             m_activeView = If(layoutView OrElse m_focusMap Is Nothing, CType(pageLayout, IActiveView), CType(m_focusMap, IActiveView))
             m_title = title
+            m_selectedLayer = Nothing
             m_dirty = False
             RaiseEvent MapsChanged()
             RaiseEvent ActiveViewChanged()
@@ -159,6 +161,16 @@ Namespace ESRI.ArcGIS.ArcMapUI
             End Get
             Set(value As IContentsView)
                 m_contentsView = value
+            End Set
+        End Property
+
+        ''' <summary>The layer selected in the table of contents (the host sets it); Nothing when none is.</summary>
+        Public Property SelectedLayer As ILayer Implements IMxDocument.SelectedLayer
+            Get
+                Return m_selectedLayer
+            End Get
+            Set(value As ILayer)
+                m_selectedLayer = value
             End Set
         End Property
 
