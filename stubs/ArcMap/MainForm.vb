@@ -262,7 +262,7 @@ Public Class MainForm
         End If
     End Sub
 
-    ''' <summary>A data frame renamed in the table of contents (click its selected name, or F2): its map, and so its
+    ''' <summary>A data frame renamed in the table of contents (click its selected name): its map, and so its
     ''' frame's element name, takes the new name.</summary>
     Private Sub TocAfterLabelEdit(sender As Object, e As NodeLabelEditEventArgs)
         Dim map = TryCast(e.Node.Tag, IMap)
