@@ -109,10 +109,11 @@ Namespace ESRI.ArcGIS.ArcMapUI
             End Set
         End Property
 
-        ''' <summary>In layout view, the page layout's focus map (which the product may set on the layout).</summary>
+        ''' <summary>In layout view, the page layout's focus map (which the product may set on the layout) when it has
+        ''' one; a layout without data frames leaves the document's.</summary>
         Public Property FocusMap As IMap Implements IMxDocument.FocusMap
             Get
-                If m_pageLayout IsNot Nothing AndAlso m_activeView Is m_pageLayout Then m_focusMap = CType(m_pageLayout, IActiveView).FocusMap
+                If m_pageLayout IsNot Nothing AndAlso m_activeView Is m_pageLayout Then m_focusMap = If(CType(m_pageLayout, IActiveView).FocusMap, m_focusMap)
                 Return m_focusMap
             End Get
             Set(value As IMap)

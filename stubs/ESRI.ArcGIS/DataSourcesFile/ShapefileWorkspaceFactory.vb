@@ -36,9 +36,9 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             End Get
         End Property
 
-        ''' <summary>Opens NAME or NAME.shp in the folder.</summary>
+        ''' <summary>Opens NAME or NAME.shp in the folder (matched without case).</summary>
         Public Function OpenFeatureClass(Name As String) As IFeatureClass Implements IFeatureWorkspace.OpenFeatureClass
-            Dim file = IO.Path.Combine(m_folder, If(Name.EndsWith(".shp", StringComparison.OrdinalIgnoreCase), Name, Name & ".shp"))
+            Dim file = HostFiles.Resolve(IO.Path.Combine(m_folder, If(Name.EndsWith(".shp", StringComparison.OrdinalIgnoreCase), Name, Name & ".shp")))
             If Not IO.File.Exists(file) Then Throw New COMException("Feature class not found: " & Name, &H80040351)
             Return New FeatureClass(file, Me)
         End Function

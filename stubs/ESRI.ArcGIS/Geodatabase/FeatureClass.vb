@@ -50,7 +50,8 @@ Namespace ESRI.ArcGIS.Geodatabase
             If isShape Then
                 m_fields.Add(New Field("Shape", esriFieldType.esriFieldTypeGeometry))
                 m_table.Columns.Add("Shape", GetType(Object))
-                Using reader = Shapefile.OpenRead(HostFiles.Resolve(m_path))
+                Using shp = IO.File.OpenRead(HostFiles.Resolve(m_path)), dbf = IO.File.OpenRead(Companion(".dbf")),
+                      reader = Shapefile.OpenRead(shp, dbf, New ShapefileReaderOptions With {.Encoding = CodePage()})
                     m_shapeType = ShapeTypeOf(reader.ShapeType)
                     AddColumns(reader.Fields)
                     Dim oid = 0
@@ -62,7 +63,7 @@ Namespace ESRI.ArcGIS.Geodatabase
                 End Using
             Else
                 m_shapeType = esriGeometryType.esriGeometryNull
-                Using reader As New DbfReader(HostFiles.Resolve(m_path))
+                Using dbf = IO.File.OpenRead(HostFiles.Resolve(m_path)), reader As New DbfReader(dbf, CodePage())
                     AddColumns(reader.Fields)
                     Dim oid = 0
                     While reader.Read()
@@ -72,6 +73,18 @@ Namespace ESRI.ArcGIS.Geodatabase
                 End Using
             End If
         End Sub
+
+        ''' <summary>A companion file of the data source (.dbf, .cpg), whatever the case of its name and extension.</summary>
+        Private Function Companion(extension As String) As String
+            Return HostFiles.Resolve(IO.Path.ChangeExtension(HostFiles.Resolve(m_path), extension))
+        End Function
+
+        ''' <summary>The encoding a .cpg file names (a name or a code page), else Nothing: the dBASE header's.</summary>
+        Private Function CodePage() As Text.Encoding
+            If Not IO.File.Exists(Companion(".cpg")) Then Return Nothing
+            Dim name = IO.File.ReadAllText(Companion(".cpg")).Trim()
+            Return If(IsNumeric(name), Text.Encoding.GetEncoding(CInt(name)), Text.Encoding.GetEncoding(name))
+        End Function
 
         Private Shared Function ShapeTypeOf(t As ShapeType) As esriGeometryType
             If t.IsPoint() Then Return esriGeometryType.esriGeometryPoint
