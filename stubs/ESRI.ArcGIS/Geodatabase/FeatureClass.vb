@@ -76,13 +76,14 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         ''' <summary>A companion file of the data source (.dbf, .cpg), whatever the case of its name and extension.</summary>
         Private Function Companion(extension As String) As String
-            Return HostFiles.Resolve(IO.Path.ChangeExtension(HostFiles.Resolve(m_path), extension))
+            Return HostFiles.Resolve(IO.Path.ChangeExtension(m_path, extension))
         End Function
 
         ''' <summary>The encoding a .cpg file names (a name or a code page), else Nothing: the dBASE header's.</summary>
         Private Function CodePage() As Text.Encoding
-            If Not IO.File.Exists(Companion(".cpg")) Then Return Nothing
-            Dim name = IO.File.ReadAllText(Companion(".cpg")).Trim()
+            Dim cpg = Companion(".cpg")
+            If Not IO.File.Exists(cpg) Then Return Nothing
+            Dim name = IO.File.ReadAllText(cpg).Trim()
             Return If(IsNumeric(name), Text.Encoding.GetEncoding(CInt(name)), Text.Encoding.GetEncoding(name))
         End Function
 
