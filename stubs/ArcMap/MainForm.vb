@@ -106,7 +106,7 @@ Public Class MainForm
                                      End Sub)
         file.DropDownItems.Add(New ToolStripSeparator())
         AddItem(file, "Add &Data...", Sub()
-                                          Using dlg As New OpenFileDialog() With {.Filter = "Shapefiles (*.shp)|*.shp"}
+                                          Using dlg As New OpenFileDialog() With {.Filter = "Shapefiles (*.shp)|" & AnyCase("*.shp")}
                                               If dlg.ShowDialog(Me) = DialogResult.OK Then m_app.AddShapefile(dlg.FileName)
                                           End Using
                                       End Sub)

@@ -1,7 +1,7 @@
 ' Stands in for the host's GxDialog coclass (CatalogUI IGxDialog): the catalog's open dialog as a plain file dialog
-' filtered by the object filter. The path chosen is given in the host's form, with backslashes; a rooted path
-' (/dir/file) as a network path (\\dir\file), which Mono opens as /dir/file under MONO_IOMAP=all, so that code
-' splitting paths on "\" keeps the root.
+' filtered by the object filter (in any case of its letters). The path chosen is given in the host's form, with
+' backslashes; a rooted path (/dir/file) as a network path (\\dir\file), which Mono opens as /dir/file under
+' MONO_IOMAP=all, so that code splitting paths on "\" keeps the root.
 
 Namespace ESRI.ArcGIS.CatalogUI
 
@@ -69,7 +69,7 @@ Namespace ESRI.ArcGIS.CatalogUI
                 paths = If(String.IsNullOrEmpty(chosen), {}, {chosen})
             Else
                 Using dlg As New OpenFileDialog() With {.Title = m_title, .Multiselect = m_multi}
-                    If m_filter IsNot Nothing Then dlg.Filter = m_filter.Description & " (" & m_filter.Pattern & ")|" & m_filter.Pattern
+                    If m_filter IsNot Nothing Then dlg.Filter = m_filter.Description & " (" & m_filter.Pattern & ")|" & AnyCase(m_filter.Pattern)
                     paths = If(dlg.ShowDialog(Control.FromHandle(New IntPtr(parentWindow))) = DialogResult.OK, dlg.FileNames, {})
                 End Using
             End If

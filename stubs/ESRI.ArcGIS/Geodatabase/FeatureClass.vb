@@ -84,7 +84,11 @@ Namespace ESRI.ArcGIS.Geodatabase
             Dim cpg = Companion(".cpg")
             If Not IO.File.Exists(cpg) Then Return Nothing
             Dim name = IO.File.ReadAllText(cpg).Trim()
-            Return If(IsNumeric(name), Text.Encoding.GetEncoding(CInt(name)), Text.Encoding.GetEncoding(name))
+            Try
+                Return If(IsNumeric(name), Text.Encoding.GetEncoding(CInt(name)), Text.Encoding.GetEncoding(name))
+            Catch ex As Exception
+                Return Nothing
+            End Try
         End Function
 
         Private Shared Function ShapeTypeOf(t As ShapeType) As esriGeometryType

@@ -2,7 +2,7 @@
 ' a path the product upper-cases or writes with backslashes still names the file here.
 Namespace ESRI.ArcGIS.Geodatabase
 
-    Friend Module HostFiles
+    Public Module HostFiles
 
         ''' <summary>The existing file or folder the path names, each part matched without case; else the path itself.</summary>
         Friend Function Resolve(path As String) As String
@@ -14,6 +14,15 @@ Namespace ESRI.ArcGIS.Geodatabase
                 If found Is Nothing Then Return path
             Next
             Return found
+        End Function
+
+        ''' <summary>A file dialog's pattern in every case of its letters ("*.dbf;*.dbF;...;*.DBF"): Mono's dialog matches with case.</summary>
+        Public Function AnyCase(pattern As String) As String
+            Dim variants = {""}
+            For Each c In pattern
+                variants = variants.SelectMany(Function(v) {v & Char.ToLower(c), v & Char.ToUpper(c)}.Distinct()).ToArray()
+            Next
+            Return String.Join(";", variants)
         End Function
 
     End Module
