@@ -376,10 +376,10 @@ Friend Class frmExpressionBuilder
         ' empty.
         TxtExpression.Text = m_sExpression
 
-        ' This runs after that TextChanged, so both buttons start disabled even when an expression
-        ' was passed in. The next edit enables them again.
-        CmdVerifyExpression.Enabled = False
-        CmdOK.Enabled = False
+        ' This runs after that TextChanged, so both buttons start enabled only when an expression
+        ' was passed in. The next edit updates them again.
+        CmdVerifyExpression.Enabled = (TxtExpression.Text <> "")
+        CmdOK.Enabled = (TxtExpression.Text <> "")
 
     End Sub
 
