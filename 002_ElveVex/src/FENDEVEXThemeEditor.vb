@@ -75,6 +75,7 @@ Public Class FENDEVEXThemeEditor
         Else
             EditTheme = False
         End If
+        tmpTheme.Dispose()
 
 
 
