@@ -82,6 +82,9 @@ Partial Module General_Functions
                 symbol.ResetDC()
             Else
                 ' The error goes to the caller with this code, and no bitmap is returned.
+                g.ReleaseHdc(hdc)
+                g.Dispose()
+                theBitmap.Dispose()
                 Err.Raise(-2147214496, "basDrawSymbol.DrawToDC", _
                       "Could not create required Transformation or Geometry for this draw operation.")
             End If
