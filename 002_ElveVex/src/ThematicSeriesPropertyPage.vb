@@ -607,6 +607,15 @@ Partial Public Class ThematicSeriesPropertyPage
         m_ThematicSeriesProperties.SetProperty("ThemeStatus", pNewThemeStatus)
         m_ThematicSeriesProperties.SetProperty("ThemeProperties", pNewThemeProperties)
         m_ThematicSeriesProperties.SetProperty("ActiveTheme", sActiveTheme)
+        m_sActiveTheme = sActiveTheme
+        For i = 1 To pNodeCol.Count
+            pNode = CType(pNodeCol.Item(i), TreeNode)
+            If pNode.Name = m_sActiveTheme Then
+                pNode.NodeFont = New Font(tvwThemes.Font, FontStyle.Bold)
+            Else
+                pNode.NodeFont = New Font(tvwThemes.Font, FontStyle.Regular)
+            End If
+        Next
         m_ThematicSeriesProperties.SetProperty("CanDrawThemes", bCanDrawTheme)
 
         If chkRunMacroBefore.CheckState = System.Windows.Forms.CheckState.Checked Then
