@@ -163,7 +163,7 @@ Public NotInheritable Class CnvToGeoText
 
             'check for current Geo-Text Properties 
             If m_pGeoTextManager.IsGeoTextElement(pTextElement) Then
-                strMessage = "Text element already has geo-text properties!" & vbNewLine & _
+                strMessage = strMessage & "Text element already has geo-text properties!" & vbNewLine & _
                       "Converting to Geo-Text Element will clear all existing Geo-Text Properties!" & vbNewLine & vbNewLine
             End If
 
