@@ -182,13 +182,13 @@ Public NotInheritable Class CnvToKeyMap
 
             'check for Series Locator Properties
             If m_pSeriesLocatorManager.IsSeriesLocatorFrame(pMapFrame) Then
-                strMessage = "Data frame has map series locator properties!" & vbNewLine & _
+                strMessage = strMessage & "Data frame has map series locator properties!" & vbNewLine & _
                      "Converting to Map Series Frame will clear all existing Series Locator Properties!" & vbNewLine & vbNewLine
             End If
 
             'check for Map Series Properties
             If m_pMapSeriesManager.IsMapSeriesFrame(pMapFrame) Then
-                strMessage = "Data frame has map series properties!" & vbNewLine & _
+                strMessage = strMessage & "Data frame has map series properties!" & vbNewLine & _
                      "Converting to Map Series Locator Frame will clear all existing Map Series Properties!" & vbNewLine & vbNewLine
             End If
             'the user should be made aware that this will clear series properties
