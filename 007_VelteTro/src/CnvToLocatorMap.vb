@@ -184,13 +184,13 @@ Public NotInheritable Class CnvToLocatorMap
 
             'check for Map Series Properties
             If m_pMapSeriesManager.IsMapSeriesFrame(pMapFrame) Then
-                strMessage = "Data frame has map series properties!" & vbNewLine & _
+                strMessage = strMessage & "Data frame has map series properties!" & vbNewLine & _
                      "Converting to Map Series Locator Frame will clear all existing Map Series Properties!" & vbNewLine & vbNewLine
             End If
 
             'check for Series Key Map Properties
             If m_pSeriesKeyManager.IsSeriesKeyFrame(pMapFrame) Then
-                strMessage = "Data frame has series key map properties!" & vbNewLine & _
+                strMessage = strMessage & "Data frame has series key map properties!" & vbNewLine & _
                      "Converting to Series Locator Frame will clear all existing Series Key Properties!" & vbNewLine & vbNewLine
             End If
 
