@@ -149,12 +149,12 @@ Public NotInheritable Class CnvToSeriesMap
             End If
 
             If m_pSeriesLocatorManager.IsSeriesLocatorFrame(pDF) Then
-                sMsg = "Data frame has map series locator properties!" & vbNewLine & _
+                sMsg = sMsg & "Data frame has map series locator properties!" & vbNewLine & _
                     "Converting to Map Series Frame will clear all existing Series Locator Properties!" & vbNewLine & vbNewLine
             End If
 
             If m_pSeriesKeyManager.IsSeriesKeyFrame(pDF) Then
-                sMsg = "Data frame has series key map properties!" & vbNewLine & _
+                sMsg = sMsg & "Data frame has series key map properties!" & vbNewLine & _
                     "Converting to Map Series Frame will clear all existing Series Key Properties!" & vbNewLine & vbNewLine
             End If
 
