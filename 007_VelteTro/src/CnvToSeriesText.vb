@@ -166,10 +166,10 @@ Public NotInheritable Class CnvToSeriesText
                     "Converting to Geo-Text Element will clear all existing Geo-Text Properties!" & vbNewLine & vbNewLine
             End If
 
-            ' When both checks hold, this replaces the geo-text warning, so only the series text
-            ' warning is shown.
+            ' When both checks hold, this is appended after the geo-text warning, so both warnings
+            ' are shown.
             If m_pSeriesTextManager.IsSeriesTextElement(pTextElement) Then
-                sMsg = "Text element already has series text properties!" & vbNewLine & _
+                sMsg = sMsg & "Text element already has series text properties!" & vbNewLine & _
                     "Converting to Series Text Element will clear all existing Series Text Properties!" & vbNewLine & vbNewLine
             End If
 
