@@ -152,6 +152,7 @@ Public NotInheritable Class CopyLayers
             Dim dlg As New frmCopyPasteLayers
             System.Windows.Forms.Application.EnableVisualStyles()
             dlg.ShowDialog()
+            dlg.Dispose()
 
             Dim pUID As IUID = New UIDClass
             ' The command with this UID becomes the current tool once the dialog has closed.
