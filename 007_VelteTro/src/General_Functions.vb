@@ -139,6 +139,8 @@ Partial Module General_Functions
                 symbol.SetupDC(hdc, transform) : symbol.Draw(geometry) : symbol.ResetDC()
             Else
                 ' This is a programming error
+                g.ReleaseHdc(hdc)
+                g.Dispose()
                 Err.Raise(-2147214496, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
             End If
 
@@ -471,6 +473,7 @@ Partial Module General_Functions
         pWs = pName.Open()
 
         '// Create each field for the Shapefile
+        If pMoreFields Is Nothing Then pMoreFields = New Fields
         pFieldsEdit = pMoreFields
 
         pField = New Field
@@ -569,6 +572,7 @@ Partial Module General_Functions
         iCurrentStep = 2
         ''// Create each field for the NewFile
 
+        If pMoreFields Is Nothing Then pMoreFields = New Fields
         pFieldsEdit = pMoreFields
         pField = New ESRI.ArcGIS.Geodatabase.Field
         pFieldEdit = pField
@@ -820,15 +824,14 @@ Partial Module General_Functions
             ' PythonDir is used as a prefix with no separator added. It must already end in a
             ' backslash for the concatenation to form a valid path.
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.0\python.exe"
             End If
-
-            path = path & "ArcGIS10.0\python.exe"
 
             ' Dir returns "" when the file is missing, so a registry entry without the interpreter
             ' on disk is ignored.
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -837,13 +840,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_9_3, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.0\python.exe"
             End If
 
-            path = path & "ArcGIS10.0\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -852,13 +854,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.1\python.exe"
             End If
 
-            path = path & "ArcGIS10.1\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -867,13 +868,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.1\python.exe"
             End If
 
-            path = path & "ArcGIS10.1\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -882,13 +882,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_2, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.2\python.exe"
             End If
 
-            path = path & "ArcGIS10.2\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -897,13 +896,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_2, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.2\python.exe"
             End If
 
-            path = path & "ArcGIS10.2\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -912,13 +910,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_3, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.3\python.exe"
             End If
 
-            path = path & "ArcGIS10.3\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -927,13 +924,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_3, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.3\python.exe"
             End If
 
-            path = path & "ArcGIS10.3\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -942,13 +938,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_4, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.4\python.exe"
             End If
 
-            path = path & "ArcGIS10.4\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -957,13 +952,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_4, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.4\python.exe"
             End If
 
-            path = path & "ArcGIS10.4\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -972,13 +966,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_5, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.5\python.exe"
             End If
 
-            path = path & "ArcGIS10.5\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -987,13 +980,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_5, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.5\python.exe"
             End If
 
-            path = path & "ArcGIS10.5\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1002,13 +994,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_6, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.6\python.exe"
             End If
 
-            path = path & "ArcGIS10.6\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1017,13 +1008,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_6, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.6\python.exe"
             End If
 
-            path = path & "ArcGIS10.6\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1032,13 +1022,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_7, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.7\python.exe"
             End If
 
-            path = path & "ArcGIS10.7\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1047,13 +1036,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_7, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.7\python.exe"
             End If
 
-            path = path & "ArcGIS10.7\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1062,13 +1050,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_8, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.8\python.exe"
             End If
 
-            path = path & "ArcGIS10.8\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1077,13 +1064,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_8, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.8\python.exe"
             End If
 
-            path = path & "ArcGIS10.8\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1092,12 +1078,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_9, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.9\python.exe"
             End If
-            path = path & "ArcGIS10.9\python.exe"
 
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
@@ -1106,13 +1092,12 @@ Partial Module General_Functions
         regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_9, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
-            If path = "" Then
-                Exit Function
+            regKey.Close()
+            If path <> "" Then
+                path = path & "ArcGIS10.9\python.exe"
             End If
 
-            path = path & "ArcGIS10.9\python.exe"
-
-            If Dir(path) <> "" Then
+            If path <> "" AndAlso Dir(path) <> "" Then
                 GetPythonPath = path
             End If
         End If
