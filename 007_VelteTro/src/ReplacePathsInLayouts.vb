@@ -130,6 +130,7 @@ Public NotInheritable Class ReplacePathsInLayouts
             System.Windows.Forms.Application.EnableVisualStyles()
             ' ShowDialog is modal, so the tool is restored only after the dialog closes.
             searchForm.ShowDialog()
+            searchForm.Dispose()
             ' The command item with this UID becomes the current tool if it is found. Otherwise
             ' the current tool is left as it is.
             Dim toolID As IUID = New UIDClass
