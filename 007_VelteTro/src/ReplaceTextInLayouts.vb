@@ -127,6 +127,7 @@ Public NotInheritable Class ReplaceTextInLayouts
             System.Windows.Forms.Application.EnableVisualStyles()
             ' ShowDialog is modal, so the lines below run only after the dialog closes.
             searchForm.ShowDialog()
+            searchForm.Dispose()
 
             ' After the dialog closes, the command item with this UID becomes the current tool if
             ' the document's command bars contain it. If it is not found, the current tool stays
