@@ -157,6 +157,7 @@ Public NotInheritable Class EditSectionProperties
             Application.EnableVisualStyles()
             ' Modal, so the tool switch below runs only after the dialog is closed.
             dlgEditSectionProperties.ShowDialog()
+            dlgEditSectionProperties.Dispose()
 
             ' Switch back to the selection tool. If Find returns Nothing, the current tool stays
             ' as it is.
@@ -273,6 +274,7 @@ Public NotInheritable Class Export
             Application.EnableVisualStyles()
             ' Modal, so the tool switch below waits until the export dialog is closed.
             dlgExport.ShowDialog()
+            dlgExport.Dispose()
             Dim ToolID As IUID = New UID
             ToolID.Value = "{C22579D1-BC17-11D0-8667-0000F8751720}"
             ' Switches back to the selection tool once the dialog closes. Nothing happens if the
@@ -380,6 +382,7 @@ Public NotInheritable Class ExportLayoutsToMXDs
             Application.EnableVisualStyles()
             ' Modal, so the tool switch below waits until this dialog is closed.
             dlgExportLayouts.ShowDialog()
+            dlgExportLayouts.Dispose()
 
             Dim ToolID As IUID = New UID
             ToolID.Value = "{C22579D1-BC17-11D0-8667-0000F8751720}"
