@@ -122,6 +122,7 @@ Public NotInheritable Class About
         ' closes.
         System.Windows.Forms.Application.EnableVisualStyles()
         frmAbout.ShowDialog()
+        frmAbout.Dispose()
     End Sub
 
     Public Overrides ReadOnly Property Checked() As Boolean
