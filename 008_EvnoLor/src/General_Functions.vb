@@ -116,6 +116,7 @@ Module General_Functions
         Dim margin As Integer = 0
         ' When no device context is obtained, drawing is skipped and a blank bitmap is still
         ' returned.
+        Try
         If DeviceContext <> IntPtr.Zero Then
 
             'create the raw geometry for the symbol
@@ -157,12 +158,13 @@ Module General_Functions
                 Err.Raise(vbObjectError + 7008, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
             End If
         End If
-
+        Finally
         'release the hdc and dispose the graphics
         iGraphic.ReleaseHdc(DeviceContext)
         ' The device context is released before the Graphics is disposed, and both happen before
         ' the bitmap is handed out.
         iGraphic.Dispose()
+        End Try
 
         ' The caller owns the returned Bitmap and is responsible for disposing it.
         Return iImg
