@@ -211,7 +211,7 @@ Partial Public Class SeriesIndexPropertyPage
             ' into the dialog. The ".dbf" extension is appended unless the name already contains
             ' it.
             If UCase(pGxFile.Category) = "FOLDER" Then
-                If InStr(1, pGxDialog.Name, ".dbf") > 0 Then
+                If InStr(1, pGxDialog.Name, ".dbf", CompareMethod.Text) > 0 Then
                     sFullFilePath = pGxFile.FullName & "\" & pGxDialog.Name
                 Else
                     sFullFilePath = pGxFile.FullName & "\" & pGxDialog.Name & ".dbf"
@@ -221,13 +221,13 @@ Partial Public Class SeriesIndexPropertyPage
                 ' A UNC path is kept as built, because collapsing "\\" here would also strip the
                 ' leading double backslash of the server name.
                 If Strings.Left(pGxFile.FullName, 2) = "\\" Then
-                    If InStr(1, pGxDialog.Name, ".dbf") > 0 Then
+                    If InStr(1, pGxDialog.Name, ".dbf", CompareMethod.Text) > 0 Then
                         sFullFilePath = pGxFile.FullName & "\" & pGxDialog.Name
                     Else
                         sFullFilePath = pGxFile.FullName & "\" & pGxDialog.Name & ".dbf"
                     End If
                 Else
-                    If InStr(1, pGxDialog.Name, ".dbf") > 0 Then
+                    If InStr(1, pGxDialog.Name, ".dbf", CompareMethod.Text) > 0 Then
                         ' A doubled separator appears when the connection root already ends in a
                         ' backslash, e.g. "C:\" & "\" & "streets.dbf" gives "C:\\streets.dbf",
                         ' which becomes "C:\streets.dbf".
