@@ -268,6 +268,11 @@ Partial Public Class SeriesIndexPropertyPage
             m_sMapSeriesFrameName = cmbMapSeriesFrame.Text
             m_bValidMapSeriesFrame = True
 
+        Else
+
+            m_sMapSeriesFrameName = "<None>"
+            m_bValidMapSeriesFrame = False
+
         End If
 
         ' This is the same enable rule as in chkLinkToMapSeriesFrame_CheckedChanged. Both places
