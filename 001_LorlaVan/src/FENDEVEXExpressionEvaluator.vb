@@ -85,6 +85,7 @@ Public Class FENDEVEXExpressionEvaluator
 		Dim m_pExpression As String
 		' OK stores the edited text in m_sExpression; Cancel leaves the expression passed in.
 		pExpress = m_pExpressionBuilder.m_sExpression
+		m_pExpressionBuilder.Dispose()
 
 		m_pExpression = pExpress
 		If pExpress <> "" Then

@@ -138,6 +138,7 @@ Public NotInheritable Class PreviewPages
             System.Windows.Forms.Application.EnableVisualStyles()
             ' Blocks until the dialog closes, so the tool switch below runs only afterwards.
             pPreviewDlg.ShowDialog()
+            pPreviewDlg.Dispose()
 
             'Switch back to selection tool
             Dim pUID As IUID = New UIDClass()

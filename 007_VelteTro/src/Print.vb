@@ -152,6 +152,7 @@ Public NotInheritable Class Print
             System.Windows.Forms.Application.EnableVisualStyles()
             ' Blocks until the dialog closes, so the tool switch below runs only afterwards.
             pPrintDlg.ShowDialog()
+            pPrintDlg.Dispose()
 
             'Switch back to selection tool
             Dim pUID As IUID = New UIDClass()

@@ -1043,6 +1043,7 @@ Friend Class frmExport
         ' result keeps the current text.
         g_sPageListString = txtPrintPages.Text
         frm.ShowDialog()
+        frm.Dispose()
 
         If Len(g_sPageListString) > 0 Then
             txtPrintPages.Text = g_sPageListString

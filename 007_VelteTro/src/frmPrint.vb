@@ -867,6 +867,7 @@ Friend Class frmPrint
         ' Call the function that will select pages from the book
         g_sPageListString = txtPrintPages.Text
         frmSelectPages.ShowDialog()
+        frmSelectPages.Dispose()
         If Len(g_sPageListString) > 0 Then
             txtPrintPages.Text = g_sPageListString
         End If
