@@ -71,14 +71,17 @@ Public Class ExpressionTests
         End Using
     End Sub
 
-    ''' <summary>EditExpression shows its builder modally and keeps it to itself; the test answers it from the message loop's idle time.</summary>
+    ''' <summary>EditExpression shows its builder modally and keeps it to itself; the test answers it from the message loop's idle time.
+    ''' The builder opens with Verify and OK offered on the expression passed in.</summary>
     <Fact>
     Public Sub EditExpressionReturnsTheExpressionPassedInWhenTheBuilderIsCancelled()
         Dim folder = LayoutTests.NewFolder()
         Dim app = MxApplication.Start()
+        Dim offered As Boolean() = Nothing
         Dim answer As EventHandler = Sub(sender, e)
                                          Dim builder As Object = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmExpressionBuilder")
                                          If builder Is Nothing Then Return
+                                         offered = {builder.CmdVerifyExpression.Enabled, builder.CmdOK.Enabled}
                                          builder.TxtExpression.Text = "[POP] people"
                                          builder.CmdCancel.PerformClick()
                                      End Sub
@@ -89,6 +92,7 @@ Public Class ExpressionTests
             ReservedWords(words, descriptions)
             Dim evaluator As New FENDEVEXExpressionEvaluator()
             Assert.Equal("[NAME]", evaluator.EditExpression(table, "[NAME]", words, descriptions))
+            Assert.Equal({True, True}, offered)
         Finally
             RemoveHandler Application.Idle, answer
             app.Shutdown()

@@ -357,6 +357,15 @@ Public Class ThematicSeriesTests
             EditInPropertySheet(app, frame, Sub(page) page.tvwThemes.Nodes("THEME2").Checked = False)
             Assert.Equal("", Series(frame).GetProperty("ActiveTheme"))
             Assert.False(New FENDEVEXThematicSeriesManager().CanDrawThemes(frame))
+
+            ' The theme the rule picked stays active when the list is reordered.
+            EditInPropertySheet(app, frame, Sub(page)
+                                                page.tvwThemes.Nodes("THEME1").Checked = True
+                                                page.tvwThemes.Nodes("THEME2").Checked = True
+                                                ClickNode(page.tvwThemes, page.tvwThemes.Nodes("THEME2"))
+                                                page.cmdUp.PerformClick()
+                                            End Sub)
+            Assert.Equal("THEME1", Series(frame).GetProperty("ActiveTheme"))
         End Using
     End Sub
 

@@ -56,8 +56,8 @@ Public Class ToolsBrowserTests
 
     ''' <summary>
     ''' Tools: Merge PDFs lists the files chosen, moves and removes them (a block already at the top or bottom stays
-    ''' where it is), writes the merge script beside the output chosen and runs it with the host's Python: the merged
-    ''' file holds the files' pages in the list's order.
+    ''' where it is), writes the merge script beside the output chosen and runs it with the host's Python (found past an
+    ''' older version's key that names no Python): the merged file holds the files' pages in the list's order.
     ''' </summary>
     <Fact>
     Public Sub MergePdfsMergesTheListedFilesInTheirOrder()
@@ -94,6 +94,7 @@ Public Class ToolsBrowserTests
                 d.OnForm = Sub(dialog) ChooseFiles(dialog, System.IO.Path.Combine(folder, "merged.pdf"))
                 merge.cmdBrowse.PerformClick()
                 Assert.True(merge.OK_Button.Enabled)
+                Registry.LocalMachine.CreateSubKey("Software\ESRI\Python10.0").Close()
                 merge.OK_Button.PerformClick()
                 Assert.True(merge.IsDisposed)
                 Assert.Empty(d.Captions)
@@ -102,6 +103,7 @@ Public Class ToolsBrowserTests
             Assert.Equal({400.0, 400, 400, 500, 200}, MergedWidths(System.IO.Path.Combine(folder, "merged.pdf")))
             Assert.StartsWith("# SelriNex Layout Manager", System.IO.File.ReadAllText(System.IO.Path.Combine(folder, "merged.py")))
         Finally
+            Registry.LocalMachine.DeleteSubKeyTree("Software\ESRI\Python10.0", False)
             CloseAll(Of VelteTro.frmMergePDFs)()
             app.Shutdown()
             Directory.Delete(folder, True)
