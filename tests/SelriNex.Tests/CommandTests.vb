@@ -1,5 +1,5 @@
 ''' <summary>
-''' The commands of part 007 (VelteTro) as the host's menus run them, in a host started on the TOC tests' document
+''' The commands of VelteTro as the host's menus run them, in a host started on the TOC tests' document
 ''' (page, series and book layouts). The message boxes and dialogs they open are answered from the box's own message
 ''' loop; errors go to HandledExceptionManager.Answer.
 ''' </summary>

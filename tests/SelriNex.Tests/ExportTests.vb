@@ -1,5 +1,5 @@
 ''' <summary>
-''' Layout, Export (part 007) on a series layout: one file per page, named as the dialog builds the names, and the PDF
+''' Layout, Export (VelteTro) on a series layout: one file per page, named as the dialog builds the names, and the PDF
 ''' merge script run through the host's Python. Paths are given in the host's backslash form.
 ''' </summary>
 Public Class ExportTests
@@ -59,7 +59,7 @@ Public Class ExportTests
                                AllControls(form).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
                        End Select
                    End Sub
-        ' 007's path helpers drop the root of \dir\file, leaving dir\file: the files go where the user means from "/".
+        ' VelteTro's path helpers drop the root of \dir\file, leaving dir\file: the files go where the user means from "/".
         Dim current = Environment.CurrentDirectory
         Environment.CurrentDirectory = "/"
         Try

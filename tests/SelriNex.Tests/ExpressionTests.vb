@@ -1,4 +1,4 @@
-''' <summary>Label expressions (001_LorlaVan): built in the expression builder against a layer's table, verified, made into labels.</summary>
+''' <summary>Label expressions (LorlaVan): built in the expression builder against a layer's table, verified, made into labels.</summary>
 Public Class ExpressionTests
 
     ''' <summary>The reserved words and descriptions a caller hands the builder (as the series index page does).</summary>

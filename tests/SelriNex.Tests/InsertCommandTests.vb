@@ -1,4 +1,4 @@
-''' <summary>The Insert menu's commands (part 007) on a book template, the layout kind every one of them accepts, and the removers of the group kinds.</summary>
+''' <summary>The Insert menu's commands (VelteTro) on a book template, the layout kind every one of them accepts, and the removers of the group kinds.</summary>
 Public Class InsertCommandTests
 
     ''' <summary>The name of the element (for a data frame, of its map) and whether its kind's manager knows it.</summary>

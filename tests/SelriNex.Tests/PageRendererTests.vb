@@ -1,4 +1,4 @@
-''' <summary>The page renderer (part 007) moving layouts to their pages, as Preview Pages and Refresh Layout drive it.</summary>
+''' <summary>The page renderer (VelteTro) moving layouts to their pages, as Preview Pages and Refresh Layout drive it.</summary>
 Public Class PageRendererTests
 
     ''' <summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Print (part 007's frmPrint) as the Print command opens it, on the TOC tests' document: "Road Series", a map series
+''' Print (VelteTro's frmPrint) as the Print command opens it, on the TOC tests' document: "Road Series", a map series
 ''' over four sheets (SHEET 1 to 4, each 10 wide along x), and the book "Atlas" (section "Sheets": the 4 sheets, a
 ''' cover, a key of 2 sheets; section "Appendix": notes). The host's printer spools each sheet as a PNG file named after
 ''' the job into ARCMAP_SPOOL.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Select Pages (part 007's frmSelectPages) as the Print dialog opens it ("..."), on the TOC tests' document: pages
+''' Select Pages (VelteTro's frmSelectPages) as the Print dialog opens it ("..."), on the TOC tests' document: pages
 ''' picked in the tree, on the map of the series frame's index layer (four sheets, SHEET 1 to 4, each 10 wide along
 ''' x) and by the index layer's selection, a where clause or intersection with another layer; the page list the dialog
 ''' hands back to Print.

@@ -450,7 +450,7 @@ Public Class SeriesIndexTests
 
     ''' <summary>On the page (past the licence check): the table chosen gives the columns, a column is added with an
     ''' expression and a title, another added and removed, the display order, fonts, backgrounds, margins, sort and
-    ''' combine options and the default page set; OK applies them to the element (the layout's refresh, part 007's
+    ''' combine options and the default page set; OK applies them to the element (the layout's refresh,
     ''' VelteTro.RefreshLayout, is not there to run) and the manager draws with them.</summary>
     <Fact>
     Public Sub ThePagesSettingsAreAppliedToTheElementAndDrawnWithThem()

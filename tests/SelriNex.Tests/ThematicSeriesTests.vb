@@ -1,4 +1,4 @@
-''' <summary>Thematic series (002_ElveVex): frames made thematic, themes edited on the page and in the theme editor, themes drawn.</summary>
+''' <summary>Thematic series (ElveVex): frames made thematic, themes edited on the page and in the theme editor, themes drawn.</summary>
 Public Class ThematicSeriesTests
 
     Private Shared ReadOnly ElveVexAssembly As Assembly = GetType(FENDEVEXThematicSeriesManager).Assembly

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The Tools menu's dialogs of part 007 (Copy Layers, Search and Replace Text, Replace Dataset Paths) as the
+''' The Tools menu's dialogs of VelteTro (Copy Layers, Search and Replace Text, Replace Dataset Paths) as the
 ''' commands open them, on the TOC tests' document (page, series and book layouts); the dialogs are worked from the
 ''' message loop while they wait, their message boxes answered.
 ''' </summary>

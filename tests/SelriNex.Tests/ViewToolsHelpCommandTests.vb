@@ -1,4 +1,4 @@
-''' <summary>The View, Tools and Help menus' commands of part 007, on the TOC tests' document.</summary>
+''' <summary>The View, Tools and Help menus' commands of VelteTro, on the TOC tests' document.</summary>
 Public Class ViewToolsHelpCommandTests
 
     ''' <summary>
