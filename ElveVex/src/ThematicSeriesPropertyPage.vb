@@ -320,7 +320,6 @@ Partial Public Class ThematicSeriesPropertyPage
         ' set.
         m_bInitializing = True
 
-        m_bInitializing = True
 
         'read current settings to local variables
         m_pThemes = CType(m_ThematicSeriesProperties.GetProperty("Themes"), IPropertySet)
@@ -508,7 +507,6 @@ Partial Public Class ThematicSeriesPropertyPage
         pNewThemeStatus = m_pThemeStatus
         pNewThemes = m_pThemes
 
-        pNewThemeProperties = New PropertySet
         pObjectCopy = New ObjectCopy
         pNewThemeProperties = CType(pObjectCopy.Copy(m_pThemeProperties), IPropertySet)
 

@@ -180,7 +180,6 @@ Public Sub ChangeLayoutPosition(ByRef Key As String, ByRef Move As Object)
 End Sub
 Public Function CountLayouts() As Object
 
-  CountLayouts = 0
   CountLayouts = Keys.Count
 
 End Function

@@ -162,7 +162,7 @@ Public NotInheritable Class CnvToAnchoredElement
 
             ' Check if Element is an Anchored Element.
             If m_pAnchorManager.IsAnchorElement(element) = False Then
-                Err.Raise(-2147220991, "CnvToAnchoredElement.Click", "Error attempting to set Anchor properties.")
+                Err.Raise(vbObjectError + 513, "CnvToAnchoredElement.Click", "Error attempting to set Anchor properties.")
             End If
 
             ' Set the application's current tool

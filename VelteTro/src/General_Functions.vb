@@ -342,7 +342,7 @@ Partial Module General_Functions
         pMap = FindMap(pMxDoc, sDataFrameName)
         pFrameElement = pGraphicsContainer.FindFrame(pMap)
         If pFrameElement Is Nothing Then
-            Err.Raise(-2147220991, "GeneralFunctions.FindDataFrame", "DataFrame Not found.")
+            Err.Raise(vbObjectError + 513, "GeneralFunctions.FindDataFrame", "DataFrame Not found.")
         End If
         pMapFrame = pFrameElement
         FindDataFrame = pMapFrame
