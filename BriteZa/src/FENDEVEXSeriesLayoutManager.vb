@@ -252,7 +252,7 @@ Public Class FENDEVEXSeriesLayoutManager
         Dim allKeys As Collection
         allKeys = LayoutCollection.GetLayoutCollectionKeys()
         If Not ExistsInCollection(allKeys, Key) Then
-            Err.Raise(-2147220991, "FENDEVEXSeriesLayoutManager.Copy", "Key does not exist in Layout Collection")
+            Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLayoutManager.Copy", "Key does not exist in Layout Collection")
         End If
 
         Dim objAppRef As Object
@@ -332,17 +332,17 @@ Public Class FENDEVEXSeriesLayoutManager
     ''' SeriesLayout3 present the result is SeriesLayout2.
     ''' </summary>
     Private Function MakeKey() As String
-        Dim lngIndex As Object
+        Dim sCandidate As Object
         Dim newNum As Object
         Dim allKeys As Collection
         allKeys = LayoutCollection.GetLayoutCollectionKeys()
         newNum = 1
-        lngIndex = "SeriesLayout" & CStr(newNum)
-        Do While ExistsInCollection(allKeys, lngIndex)
+        sCandidate = "SeriesLayout" & CStr(newNum)
+        Do While ExistsInCollection(allKeys, sCandidate)
             newNum = newNum + 1
-            lngIndex = "SeriesLayout" & CStr(newNum)
+            sCandidate = "SeriesLayout" & CStr(newNum)
         Loop
-        MakeKey = CStr(lngIndex)
+        MakeKey = CStr(sCandidate)
     End Function
 
     ''' <summary>
@@ -350,34 +350,34 @@ Public Class FENDEVEXSeriesLayoutManager
     ''' unused.
     ''' </summary>
     Private Function MakeName(ByRef Name As String) As String
-        Dim lngIndex As Object
+        Dim sCandidate As Object
         Dim newNum As Object
         Dim allNames As Collection
         allNames = LayoutCollection.GetLayoutCollectionNames()
         newNum = 1
-        lngIndex = "Copy of " & Name
-        Do While ExistsInCollection(allNames, lngIndex)
+        sCandidate = "Copy of " & Name
+        Do While ExistsInCollection(allNames, sCandidate)
             newNum = newNum + 1
-            lngIndex = "Copy (" & newNum & ") of " & Name
+            sCandidate = "Copy (" & newNum & ") of " & Name
         Loop
-        MakeName = CStr(lngIndex)
+        MakeName = CStr(sCandidate)
     End Function
 
     ''' <summary>
     ''' Name, a space and the first free number counting from 1.
     ''' </summary>
     Private Function MakeNewName(ByRef Name As String) As String
-        Dim lngIndex As Object
+        Dim sCandidate As Object
         Dim newNum As Object
         Dim allNames As Collection
         allNames = LayoutCollection.GetLayoutCollectionNames()
         newNum = 1
-        lngIndex = Name + " " & newNum
-        Do While ExistsInCollection(allNames, lngIndex)
+        sCandidate = Name + " " & newNum
+        Do While ExistsInCollection(allNames, sCandidate)
             newNum = newNum + 1
-            lngIndex = Name + " " & newNum
+            sCandidate = Name + " " & newNum
         Loop
-        MakeNewName = CStr(lngIndex)
+        MakeNewName = CStr(sCandidate)
     End Function
 
 

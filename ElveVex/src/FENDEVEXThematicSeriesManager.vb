@@ -311,7 +311,7 @@ Public Class FENDEVEXThematicSeriesManager
         Dim vKey, vVal, vLoopKey, vLoopVal As Object
         Dim LoopVar As Object
         Dim lVersion As Integer
-        Dim pThematicSeriesProperties, pPropertiesProps As IPropertySet
+        Dim pCustomProperty, pSelriNexProperties As IPropertySet
         Dim pElement As IElement
         Dim pElementProperties As IElementProperties
 
@@ -330,11 +330,11 @@ Public Class FENDEVEXThematicSeriesManager
             'get thematic series properties with thematic frame properties
             pElement = MapFrame
             pElementProperties = pElement
-            pThematicSeriesProperties = pElementProperties.CustomProperty
+            pCustomProperty = pElementProperties.CustomProperty
 
             'get thematic properties
-            pPropertiesProps = pThematicSeriesProperties.GetProperty("SelriNexProperties")
-            ThematicSeriesProperties = pPropertiesProps.GetProperty("ThematicSeriesProperties")
+            pSelriNexProperties = pCustomProperty.GetProperty("SelriNexProperties")
+            ThematicSeriesProperties = pSelriNexProperties.GetProperty("ThematicSeriesProperties")
 
             'get thematic series properties
             m_pThemes = ThematicSeriesProperties.GetProperty("Themes")
@@ -430,7 +430,7 @@ Public Class FENDEVEXThematicSeriesManager
     ''' </summary>
     Public Function CanDrawThemes(ByRef MapFrame As IMapFrame) As Boolean
         Dim bReturn, bCanDrawThemes As Boolean
-        Dim pThematicSeriesProperties, pPropertiesProps As IPropertySet
+        Dim pCustomProperty, pSelriNexProperties As IPropertySet
         Dim pSeriesProperties As IPropertySet
         Dim pElement As IElement
         Dim pElementProperties As IElementProperties
@@ -443,11 +443,11 @@ Public Class FENDEVEXThematicSeriesManager
             'get thematic series properties with thematic frame properties
             pElement = MapFrame
             pElementProperties = pElement
-            pThematicSeriesProperties = pElementProperties.CustomProperty
+            pCustomProperty = pElementProperties.CustomProperty
 
             'get thematic properties
-            pPropertiesProps = pThematicSeriesProperties.GetProperty("SelriNexProperties")
-            pSeriesProperties = pPropertiesProps.GetProperty("ThematicSeriesProperties")
+            pSelriNexProperties = pCustomProperty.GetProperty("SelriNexProperties")
+            pSeriesProperties = pSelriNexProperties.GetProperty("ThematicSeriesProperties")
 
             'check to see if MapFrame can draw themes
             bCanDrawThemes = pSeriesProperties.GetProperty("CanDrawThemes")
@@ -624,8 +624,8 @@ Public Class FENDEVEXThematicSeriesManager
         Dim pElement As IElement
         Dim pGraphicsContainer As IGraphicsContainer
         Dim pMap As IMap
-        Dim pMSFrame As IMapSurround
-        Dim pMSBorder As IMapSurroundFrame
+        Dim pMapSurround As IMapSurround
+        Dim pSurroundFrame As IMapSurroundFrame
         Dim pNewEnvelope As IEnvelope
         Dim lVersion As Integer
 
@@ -669,8 +669,8 @@ Public Class FENDEVEXThematicSeriesManager
 
         'refresh all map surrounds
         For i = 0 To pMap.MapSurroundCount - 1
-            pMSFrame = pMap.MapSurround(i)
-            pMSFrame.Refresh()
+            pMapSurround = pMap.MapSurround(i)
+            pMapSurround.Refresh()
         Next i
 
 
@@ -695,11 +695,11 @@ Public Class FENDEVEXThematicSeriesManager
         Do Until pElement Is Nothing
             If TypeOf pElement Is IMapSurroundFrame Then
                 'Get the MapSurround frame from the Graphics container
-                pMSBorder = pElement
+                pSurroundFrame = pElement
                 'Get the MapSurround from the MapSurround frame
-                pMSFrame = pMSBorder.MapSurround
+                pMapSurround = pSurroundFrame.MapSurround
                 pNewEnvelope = New Envelope
-                pMSFrame.QueryBounds(pMxDocument.ActiveView.ScreenDisplay, pElement.Geometry.Envelope, pNewEnvelope)
+                pMapSurround.QueryBounds(pMxDocument.ActiveView.ScreenDisplay, pElement.Geometry.Envelope, pNewEnvelope)
                 pElement.Geometry = pNewEnvelope
             End If
             pElement = pGraphicsContainer.Next()
@@ -716,7 +716,7 @@ Public Class FENDEVEXThematicSeriesManager
     ''' </summary>
     Private Sub SetMapExtent(ByRef ThemeID As String)
         Dim pLayerProp, pCurrentThemeProperties As IPropertySet
-        Dim lNewLayerOpt As Short
+        Dim iThemeExtentOpt As Short
         Dim sBookmarkName As String
         Dim pThemeEnvelope As IEnvelope
         Dim pActiveView As IActiveView
@@ -728,16 +728,16 @@ Public Class FENDEVEXThematicSeriesManager
         pCurrentThemeProperties = m_pThemeProperties.GetProperty(ThemeID)
 
         pLayerProp = pCurrentThemeProperties.GetProperty("LayersVisibility")
-        lNewLayerOpt = pCurrentThemeProperties.GetProperty("ThemeExtentOpt")
+        iThemeExtentOpt = pCurrentThemeProperties.GetProperty("ThemeExtentOpt")
         sBookmarkName = pCurrentThemeProperties.GetProperty("BookMarkName")
         pThemeEnvelope = pCurrentThemeProperties.GetProperty("Extent")
 
         pMap = m_pMapFrame.Map
 
-        If lNewLayerOpt = 0 Then
+        If iThemeExtentOpt = 0 Then
             'default
 
-        ElseIf lNewLayerOpt = 1 Then
+        ElseIf iThemeExtentOpt = 1 Then
             'extent
             If pThemeEnvelope.IsEmpty = False Then
                 ' An empty stored extent leaves the map where it is.
@@ -745,7 +745,7 @@ Public Class FENDEVEXThematicSeriesManager
                 pActiveView.Extent = pThemeEnvelope.Envelope
             End If
 
-        ElseIf lNewLayerOpt = 2 Then
+        ElseIf iThemeExtentOpt = 2 Then
             'bookmark
 
             If Not sBookmarkName = "<None>" Then
@@ -766,7 +766,7 @@ Public Class FENDEVEXThematicSeriesManager
             Else
                 'default
             End If
-        ElseIf lNewLayerOpt = 3 Then
+        ElseIf iThemeExtentOpt = 3 Then
             'select
         End If
     End Sub

@@ -152,7 +152,7 @@ Partial Module General_Functions
             Dim selrinex_properties As ESRI.ArcGIS.esriSystem.IPropertySet = map_frame_properties.GetProperty("SelriNexProperties")
             GetSeriesProperties = selrinex_properties.GetProperty("ThematicSeriesProperties")
         Else
-            Err.Raise(-2147220991, "ThematicSeriesProperties.GetSeriesProperties", "MapFrame has no thematic series properties.")
+            Err.Raise(vbObjectError + 513, "ThematicSeriesProperties.GetSeriesProperties", "MapFrame has no thematic series properties.")
         End If
 
     End Function
@@ -211,7 +211,7 @@ Partial Module General_Functions
         'Check if the pElement has properties defined for this tool (SelriNex).
         HasSelriNexProperties = False
 
-        Dim selrinex_properties As ESRI.ArcGIS.esriSystem.IPropertySet
+        Dim custom_properties As ESRI.ArcGIS.esriSystem.IPropertySet
         Dim element_properties As ESRI.ArcGIS.Carto.IElementProperties = pElement
         ' An empty custom property means no tool data. Returning here avoids the type test and the
         ' GetProperty calls below.
@@ -219,14 +219,14 @@ Partial Module General_Functions
 
         If TypeOf element_properties.CustomProperty Is ESRI.ArcGIS.esriSystem.IPropertySet Then
 
-            selrinex_properties = element_properties.CustomProperty
+            custom_properties = element_properties.CustomProperty
 
             'Checking for SelriNex properties.
             On Error Resume Next
-            Dim thematic_series_properties As ESRI.ArcGIS.esriSystem.IPropertySet = selrinex_properties.GetProperty("SelriNexProperties")
+            Dim selrinex_properties As ESRI.ArcGIS.esriSystem.IPropertySet = custom_properties.GetProperty("SelriNexProperties")
 
-            If TypeName(thematic_series_properties) <> "Nothing" Then
-                If TypeOf selrinex_properties.GetProperty("SelriNexProperties") _
+            If TypeName(selrinex_properties) <> "Nothing" Then
+                If TypeOf custom_properties.GetProperty("SelriNexProperties") _
                 Is ESRI.ArcGIS.esriSystem.IPropertySet Then
                     HasSelriNexProperties = True
                 End If

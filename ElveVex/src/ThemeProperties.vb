@@ -469,7 +469,7 @@ Friend Class ThemeProperties
         Dim pNode As TreeNode
         Dim pMapBookmarks As IMapBookmarks
         Dim pEnumSpatialBookmark As IEnumSpatialBookmark
-        Dim pMapBook As ISpatialBookmark
+        Dim pBookmark As ISpatialBookmark
         Dim bCurBookMarkFound As Boolean
         Dim pEnv As IEnvelope
         Dim pGeom As IGeometry
@@ -555,17 +555,17 @@ Friend Class ThemeProperties
         pEnumSpatialBookmark = pMapBookmarks.Bookmarks
         ' Reset positions the enumerator before the first bookmark.
         pEnumSpatialBookmark.Reset()
-        pMapBook = pEnumSpatialBookmark.Next
+        pBookmark = pEnumSpatialBookmark.Next
 
 
         bCurBookMarkFound = False
 
-        Do While Not pMapBook Is Nothing
-            Call Me.cmbBookMarks.Items.Add(pMapBook.Name)
-            If pMapBook.Name = m_sBookMarkName Then
+        Do While Not pBookmark Is Nothing
+            Call Me.cmbBookMarks.Items.Add(pBookmark.Name)
+            If pBookmark.Name = m_sBookMarkName Then
                 bCurBookMarkFound = True
             End If
-            pMapBook = pEnumSpatialBookmark.Next
+            pBookmark = pEnumSpatialBookmark.Next
         Loop
 
         ' On a DropDownList combo, setting Text selects the matching item.

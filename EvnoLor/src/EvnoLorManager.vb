@@ -855,19 +855,19 @@ End Sub
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.FirstListing", "IndexElement properties have not been set.")
             End If
 
-            Dim vVersion As Int32
-            vVersion = PageNumber
+            Dim vPage As Int32
+            vPage = PageNumber
 
             'Make sure that the specified page number is within the valid range.
-            If vVersion < 0 Or vVersion > m_lPageCount Then
+            If vPage < 0 Or vPage > m_lPageCount Then
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.FirstListing", "Page number out of range.")
             End If
 
             'populate the index.
-            If vVersion <= m_pTempPageFirstListings.Count Then
+            If vPage <= m_pTempPageFirstListings.Count Then
                 ' Pages beyond the stored first-listing count return a single space rather than
                 ' raising an error.
-                FirstListing = m_pTempPageFirstListings.GetProperty(CStr(vVersion))
+                FirstListing = m_pTempPageFirstListings.GetProperty(CStr(vPage))
             Else
                 FirstListing = " "
             End If
@@ -888,17 +888,17 @@ End Sub
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.LastListing", "IndexElement properties have not been set.")
             End If
 
-            Dim vVersion As Int32
-            vVersion = PageNumber
+            Dim vPage As Int32
+            vPage = PageNumber
 
             'Make sure that the specified page number is within the valid range.
-            If vVersion < 0 Or vVersion > m_lPageCount Then
+            If vPage < 0 Or vPage > m_lPageCount Then
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.LastListing", "Page number out of range.")
             End If
 
             'populate the index.
-            If vVersion <= m_pTempPageLastListings.Count Then
-                LastListing = m_pTempPageLastListings.GetProperty(CStr(vVersion))
+            If vPage <= m_pTempPageLastListings.Count Then
+                LastListing = m_pTempPageLastListings.GetProperty(CStr(vPage))
             Else
                 LastListing = " "
             End If
@@ -920,11 +920,11 @@ End Sub
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.FirstListing", "IndexElement properties have not been set.")
             End If
 
-            Dim vVersion As Int32
-            vVersion = PageNumber
+            Dim vPage As Int32
+            vPage = PageNumber
 
             'Make sure that the specified page number is within the valid range.
-            If vVersion < 0 Or vVersion > m_lPageCount Then
+            If vPage < 0 Or vPage > m_lPageCount Then
                 Err.Raise(vbObjectError + 513, "EvnoLorManager.FirstListing", "Page number out of range.")
             End If
 
@@ -933,18 +933,18 @@ End Sub
             Dim vPageName As Object = ""
 
             'populate the index.
-            If vVersion <= m_pTempPageFirstListings.Count Then
+            If vPage <= m_pTempPageFirstListings.Count Then
                 ' Each stored listing starts with a space (see PopulateFirstLastListings). Trim
                 ' removes it before the first three characters are taken. For example, " Adams St"
                 ' and " Baker Rd" give "Ada - Bak". With no first listing the result is just
                 ' "Bak". With no last listing it is "Ada - ".
-                vFirstListing = Left(Trim(m_pTempPageFirstListings.GetProperty(CStr(vVersion))), 3)
+                vFirstListing = Left(Trim(m_pTempPageFirstListings.GetProperty(CStr(vPage))), 3)
             Else
                 vFirstListing = ""
             End If
 
-            If vVersion <= m_pTempPageLastListings.Count Then
-                vLastListing = Left(Trim(m_pTempPageLastListings.GetProperty(CStr(vVersion))), 3)
+            If vPage <= m_pTempPageLastListings.Count Then
+                vLastListing = Left(Trim(m_pTempPageLastListings.GetProperty(CStr(vPage))), 3)
             Else
                 vLastListing = ""
             End If
@@ -2491,7 +2491,7 @@ End Sub
     ''' stays in place and it extends downward.
     ''' </summary>
     Private Sub MakeBackgroundsSameHeight(ByRef Height As Object, ByRef pGroupElement As IGroupElement)
-        Dim vTmp1, vTmp2, vNewHeight
+        Dim vTmp1, vTmp2, vOldHeight
         Dim pColumnProperties As IElementProperties
         Dim pEnvelope As IEnvelope
         Dim pElement As IElement
@@ -2509,10 +2509,10 @@ End Sub
                             pElement.Geometry.Envelope.Height = Height
                             'Have to move the bottom of the element to the bottom of the group.
                             pEnvelope = pElement.Geometry.Envelope
-                            vNewHeight = pEnvelope.Height
+                            vOldHeight = pEnvelope.Height
                             pEnvelope.Height = Height
                             pTransform2D = pEnvelope
-                            pTransform2D.Move(0, vNewHeight - Height)
+                            pTransform2D.Move(0, vOldHeight - Height)
                             pElement.Geometry = pEnvelope
                         End If
                     Next vTmp2

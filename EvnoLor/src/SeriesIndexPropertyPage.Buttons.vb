@@ -170,7 +170,7 @@ Partial Public Class SeriesIndexPropertyPage
 
     Private Sub cmdSetNewFileName_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetNewFileName.Click
         Dim bResult As Boolean
-        Dim lFieldCount As Integer
+        Dim lFieldIndex As Integer
         Dim bListingFound As Boolean
         Dim bPageFound As Boolean
         Dim oType As Type
@@ -248,15 +248,15 @@ Partial Public Class SeriesIndexPropertyPage
             pWorkspace = pWorkspaceFactory.OpenFromFile(RemoveFileName(sFullFilePath), 0)
             pFeatWorkspace = pWorkspace
             pTable = pFeatWorkspace.OpenTable(GetFileName(sFullFilePath))
-            lFieldCount = pTable.FindField("Listing")
-            If lFieldCount >= 0 Then
+            lFieldIndex = pTable.FindField("Listing")
+            If lFieldIndex >= 0 Then
                 bListingFound = True
             Else
                 bListingFound = False
             End If
 
-            lFieldCount = pTable.FindField("Page")
-            If lFieldCount >= 0 Then
+            lFieldIndex = pTable.FindField("Page")
+            If lFieldIndex >= 0 Then
                 bPageFound = True
             Else
                 bPageFound = False

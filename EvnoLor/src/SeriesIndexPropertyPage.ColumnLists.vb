@@ -26,7 +26,7 @@ Partial Public Class SeriesIndexPropertyPage
     Implements IComPropertyPage
 
     Private Sub UpdateColumnProperties()
-        Dim pPropSet As IFrameElement
+        Dim pFrameElement As IFrameElement
         Dim pSymbolClone As IClone
         Dim pTmpBackgroundSymbol As ISymbol
         Dim pTmpTitleBackgroundSymbol As ISymbol
@@ -185,8 +185,8 @@ Partial Public Class SeriesIndexPropertyPage
         m_SeriesIndexProperties.SetProperty("ColumnsProperties", pObjCopy.Copy(m_pColumnsProperties))
         'Update the map and the old data frame
 
-        pPropSet = m_SeriesIndexElement
-        pPropSet.DraftMode = False
+        pFrameElement = m_SeriesIndexElement
+        pFrameElement.DraftMode = False
         UpdateProperties()
         m_dirtyFlag = True
         'Ensure that the page becomes dirty.

@@ -172,7 +172,7 @@ Partial Public Class SeriesIndexPropertyPage
     Public Sub Apply() Implements ESRI.ArcGIS.Framework.IComPropertyPage.Apply
         Try
             If m_dirtyFlag = True Then
-                Dim pSeriesIndexCommand As ICommandItem
+                Dim pRefreshCommand As ICommandItem
                 Dim o_pApp As Object
                 Dim g_pApp As IApplication
                 Dim pFrameElement As IFrameElement
@@ -221,12 +221,12 @@ Partial Public Class SeriesIndexPropertyPage
                 pUID.Value = "VelteTro.RefreshLayout" 'This is the UID for Refresh Layout
                 ' If the layouts extension is not loaded the command is not found, and the
                 ' refresh is skipped without an error.
-                pSeriesIndexCommand = g_pApp.Document.CommandBars.Find(pUID, False, False)
-                If (pSeriesIndexCommand Is Nothing) = False Then pSeriesIndexCommand.Execute()
+                pRefreshCommand = g_pApp.Document.CommandBars.Find(pUID, False, False)
+                If (pRefreshCommand Is Nothing) = False Then pRefreshCommand.Execute()
 
                 pUID.Value = "VelteTro.RefreshTOC" 'This is the UID for Refresh TOC
-                pSeriesIndexCommand = g_pApp.Document.CommandBars.Find(pUID, False, False)
-                If (pSeriesIndexCommand Is Nothing) = False Then pSeriesIndexCommand.Execute()
+                pRefreshCommand = g_pApp.Document.CommandBars.Find(pUID, False, False)
+                If (pRefreshCommand Is Nothing) = False Then pRefreshCommand.Execute()
 
                 ' The page is marked clean only after everything above has succeeded; after an
                 ' exception it stays dirty, so Apply can be tried again.

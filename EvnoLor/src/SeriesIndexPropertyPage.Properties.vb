@@ -169,16 +169,16 @@ Partial Public Class SeriesIndexPropertyPage
         Dim lMapSeriesTemplateIndex As Integer
 
         Dim sTOCLayoutsActiveKey As String
-        Dim sMapSeriesSectionKey As String
-        Dim sMapSeriesTemplateKey As String
+        Dim sActiveBookKey As String
+        Dim sActiveSectionKey As String
 
         ' These locals come from the parents of the active layout and only choose which sections
         ' are listed. Matching below uses the stored m_sMapSeries keys, not these.
         sTOCLayoutsActiveKey = m_pTOCLayoutsManager.ActiveKey
-        sMapSeriesTemplateKey = m_pBookLayoutManager.ParentSectionKey(sTOCLayoutsActiveKey)
-        sMapSeriesSectionKey = m_pBookLayoutManager.ParentBookKey(sMapSeriesTemplateKey)
+        sActiveSectionKey = m_pBookLayoutManager.ParentSectionKey(sTOCLayoutsActiveKey)
+        sActiveBookKey = m_pBookLayoutManager.ParentBookKey(sActiveSectionKey)
 
-        m_pSectionKeys = m_pBookLayoutManager.SectionKeys(sMapSeriesSectionKey)
+        m_pSectionKeys = m_pBookLayoutManager.SectionKeys(sActiveBookKey)
         cmbSection.Items.Clear()
 
         ' "<None>" sits at combo index 0, so the 1-based collection position lines up with the

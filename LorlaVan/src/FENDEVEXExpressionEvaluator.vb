@@ -69,12 +69,12 @@ Public Class FENDEVEXExpressionEvaluator
 		m_pExpressionBuilder.m_sExpression = pExpression
 		m_pExpressionBuilder.TxtExpression.Text = pExpression
 		Dim i
-		Dim ReservedWord
+		Dim sFieldName
 		If Not pTable Is Nothing Then
 			For i = 0 To pTable.Fields.FieldCount - 1
-				ReservedWord = pTable.Fields.Field(i).Name
-				If ReservedWord <> "Shape" Then
-					m_pExpressionBuilder.cmbLabelFields.Items.Add(ReservedWord)
+				sFieldName = pTable.Fields.Field(i).Name
+				If sFieldName <> "Shape" Then
+					m_pExpressionBuilder.cmbLabelFields.Items.Add(sFieldName)
 				End If
 			Next i
 			m_pExpressionBuilder.cmbLabelFields.Text = VB6.GetItemString(m_pExpressionBuilder.cmbLabelFields, 0)
@@ -140,7 +140,6 @@ UserErrHandler:
 		Dim pFeature As Collection
 		Dim pType_Renamed As String
 		Dim pEvaluate As String
-		pExpression = pExpression
 		If Not pTable Is Nothing Then pFields = pTable.Fields
 		If EvaluateExpression(pExpression) = False Then Exit Function
 		For Each pFeature In pPartsList
@@ -156,7 +155,7 @@ UserErrHandler:
 					Else
 						pType_Renamed = CStr(pTable.Fields.Field(pIndex).Type)
 						Select Case pType_Renamed
-							Case 7, 8 ' Is Geometry or Blob
+							Case esriFieldType.esriFieldTypeGeometry, esriFieldType.esriFieldTypeBlob
 								pMsg = "Field " & Chr(34) & pField & Chr(34) & ": geometry and blob field types are not supported by this tool!"
 								GoTo BreakPoint
 						End Select

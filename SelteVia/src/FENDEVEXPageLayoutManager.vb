@@ -105,8 +105,8 @@ Public Class FENDEVEXPageLayoutManager
     Public Sub Activate(ByRef Key As String)
         Dim pAppRef As Object
         Dim pApp As IApplication
-        Dim pMap As IPageLayout
-        Dim pMaps As Collection
+        Dim pPageLayout As IPageLayout
+        Dim pLayouts As Collection
         Dim pDoc As IMxDocument
         Dim pTemplates As Collection
         Dim pTemplate As String
@@ -125,15 +125,15 @@ Public Class FENDEVEXPageLayoutManager
         End If
 
         pDoc = CType(pApp.Document, IMxDocument)
-        pMaps = LayoutCollection.GetLayoutCollectionLayouts()
-        pMap = CType(pMaps.Item(Key), IPageLayout)
+        pLayouts = LayoutCollection.GetLayoutCollectionLayouts()
+        pPageLayout = CType(pLayouts.Item(Key), IPageLayout)
 
         pTemplates = LayoutCollection.GetLayoutCollectionTemplates()
         pTemplate = CStr(pTemplates.Item(Key))
 
         ' The stored layout object itself becomes the document's page layout, so later edits in
         ' the layout view act on that stored entry.
-        pDoc.PageLayout = pMap
+        pDoc.PageLayout = pPageLayout
 
     End Sub
     Public Sub Update(ByRef Key As String)
