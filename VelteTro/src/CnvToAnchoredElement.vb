@@ -115,8 +115,8 @@ Public NotInheritable Class CnvToAnchoredElement
             Dim doc As IMxDocument
             Dim item As ICommandItem
             Dim pPropSet As IPropertySet
-            Dim msgResults As String
-            Dim mecellResults As Object
+            Dim sMsg As String
+            Dim vResponse As Object
 
             doc = CType(m_application.Document, IMxDocument)
 
@@ -143,14 +143,14 @@ Public NotInheritable Class CnvToAnchoredElement
             ' Get a selected element
             element = selectionContainer.SelectedElement(0)
 
-            msgResults = ""
+            sMsg = ""
 
             ' Check if Element is an Anchored Element.
-            If m_pAnchorManager.IsAnchorElement(element) = True Then msgResults = "Element already has anchor properties!" & vbCrLf & "Adding Anchor Properties Element will clear all existing Properties!" & vbCrLf & vbCrLf
+            If m_pAnchorManager.IsAnchorElement(element) = True Then sMsg = "Element already has anchor properties!" & vbCrLf & "Adding Anchor Properties Element will clear all existing Properties!" & vbCrLf & vbCrLf
 
-            msgResults = msgResults & "Add Anchor Properties To Element?"
-            mecellResults = MsgBox(msgResults, vbYesNo, "Anchor Element?")
-            If mecellResults = vbNo Then Exit Sub
+            sMsg = sMsg & "Add Anchor Properties To Element?"
+            vResponse = MsgBox(sMsg, vbYesNo, "Anchor Element?")
+            If vResponse = vbNo Then Exit Sub
 
             ' ********************************************** '
 

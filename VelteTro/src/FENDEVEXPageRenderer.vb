@@ -557,7 +557,7 @@ Friend Class FENDEVEXPageRenderer
     ''' </summary>
     Public Sub SetLayoutToPage(ByRef PageNumber As Integer)
         Dim i As Object, j As Object, k As Object, l As Object
-        Dim sReadReferencesFlag As System.Type
+        Dim pAppRefType As System.Type
         Dim pRefInstance As Object
         Dim pRefApplication As IApplication
         Dim pMxDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
@@ -600,7 +600,7 @@ Friend Class FENDEVEXPageRenderer
         Dim igoGraphicsContainer As IGraphicsContainer
         Dim pGroupElement As IGroupElement
         Dim pTextElementsCollection As Collection
-        Dim pMacro As DormeNia.DormeNiaManager
+        Dim pTOCLayoutsManager As DormeNia.DormeNiaManager
         Dim pBookLayoutManager As FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
         Dim lPageOffset As Integer
         Dim pVBA As ESRI.ArcGIS.Framework.IVbaApplication
@@ -618,31 +618,31 @@ Friend Class FENDEVEXPageRenderer
 
         ' esriFramework.AppRef returns the running ArcMap application, so this works only inside
         ' the ArcMap process.
-        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
-        pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
+        pRefInstance = System.Activator.CreateInstance(pAppRefType)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document
 
         m_pCurrentPage = PageNumber
 
-        pMacro = New DormeNia.DormeNiaManager
+        pTOCLayoutsManager = New DormeNia.DormeNiaManager
         pBookLayoutManager = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
         lPageOffset = 0
         ' In a section template, anchors are given pages relative to the section. Example: a
         ' section starting at layout page 11 gives an offset of 10, so layout page 13 anchors as
         ' page 3.
-        If pMacro.ActiveType = "SectionTemplate" Then
-            lPageOffset = pBookLayoutManager.SectionStartingPageNumber(pBookLayoutManager.ParentSectionKey(pMacro.ActiveKey)) - 1
+        If pTOCLayoutsManager.ActiveType = "SectionTemplate" Then
+            lPageOffset = pBookLayoutManager.SectionStartingPageNumber(pBookLayoutManager.ParentSectionKey(pTOCLayoutsManager.ActiveKey)) - 1
         End If
-        pMacro = Nothing
+        pTOCLayoutsManager = Nothing
         pBookLayoutManager = Nothing
 
         pRedraw = False
 
         Dim lMapSeriesPageStart As Integer
-        Dim lMapSeriesPageEnd As Integer
+        Dim lThemeNumber As Integer
         lMapSeriesPageStart = m_pCurrentPage
-        lMapSeriesPageEnd = m_pCurrentPage
+        lThemeNumber = m_pCurrentPage
 
 
         ' Pages are split only when the layout has both map series and thematic frames. Otherwise
@@ -660,18 +660,18 @@ Friend Class FENDEVEXPageRenderer
             ' series page.
             If PageNumber <= lIndex Then
                 lMapSeriesPageStart = m_pCurrentPage
-                lMapSeriesPageEnd = 1
+                lThemeNumber = 1
             Else
                 ' Split the layout page into a series page and a theme number, where lIndex is the
                 ' highest series end page. Example with lIndex 12: page 30 gives 30 / 12 = 2.5, so
                 ' theme 3 and series page 30 - 2 * 12 = 6. Page 24 divides evenly and gives theme
                 ' 2 and series page 12.
                 If (m_pCurrentPage / lIndex) = System.Math.Round((m_pCurrentPage / lIndex), 0) Then
-                    lMapSeriesPageEnd = Int(m_pCurrentPage / lIndex)
+                    lThemeNumber = Int(m_pCurrentPage / lIndex)
                 Else
-                    lMapSeriesPageEnd = Int(m_pCurrentPage / lIndex) + 1
+                    lThemeNumber = Int(m_pCurrentPage / lIndex) + 1
                 End If
-                lMapSeriesPageStart = m_pCurrentPage - ((lMapSeriesPageEnd - 1) * lIndex)
+                lMapSeriesPageStart = m_pCurrentPage - ((lThemeNumber - 1) * lIndex)
             End If
         End If
 
@@ -681,10 +681,10 @@ Friend Class FENDEVEXPageRenderer
             m_pThematicSeriesManager.SetMapFrame(pMapFrame)
 
             'Set Themes with series
-            If lMapSeriesPageEnd > m_pThematicSeriesManager.PageCount Then
+            If lThemeNumber > m_pThematicSeriesManager.PageCount Then
                 sKeyCode = m_pThematicSeriesManager.ThemeID(m_pThematicSeriesManager.PageCount)
             Else
-                sKeyCode = m_pThematicSeriesManager.ThemeID(lMapSeriesPageEnd)
+                sKeyCode = m_pThematicSeriesManager.ThemeID(lThemeNumber)
             End If
             'Set macro details
             If m_pThematicSeriesManager.HasBeforeMacro Then
@@ -924,7 +924,7 @@ Friend Class FENDEVEXPageRenderer
                 Case "MapSeriesFrame"
                     m_pSeriesTextManager.SetTextToPageNumber(lMapSeriesPageStart)
                 Case "ThematicSeriesFrame"
-                    m_pSeriesTextManager.SetTextToPageNumber(lMapSeriesPageEnd)
+                    m_pSeriesTextManager.SetTextToPageNumber(lThemeNumber)
                 Case Else
                     m_pSeriesTextManager.SetTextToPageNumber(m_pCurrentPage)
             End Select
@@ -935,10 +935,10 @@ Friend Class FENDEVEXPageRenderer
             m_pThematicSeriesManager.Reset()
             m_pThematicSeriesManager.SetMapFrame(pMapFrame)
             'Set Themes with series
-            If lMapSeriesPageEnd > m_pThematicSeriesManager.PageCount Then
+            If lThemeNumber > m_pThematicSeriesManager.PageCount Then
                 sKeyCode = m_pThematicSeriesManager.ThemeID(m_pThematicSeriesManager.PageCount)
             Else
-                sKeyCode = m_pThematicSeriesManager.ThemeID(lMapSeriesPageEnd)
+                sKeyCode = m_pThematicSeriesManager.ThemeID(lThemeNumber)
             End If
             'Set macro details
             If m_pThematicSeriesManager.HasAfterMacro Then
@@ -1034,7 +1034,7 @@ Friend Class FENDEVEXPageRenderer
     ''' </summary>
     Public Sub SetLayoutToDefaultPage()
         Dim i As Object, j As Object, k As Object, l As Object
-        Dim sReadReferencesFlag As System.Type
+        Dim pAppRefType As System.Type
         Dim pRefInstance As Object
         Dim pRefApplication As IApplication
         Dim pMxDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
@@ -1077,7 +1077,7 @@ Friend Class FENDEVEXPageRenderer
         Dim igoGraphicsContainer As IGraphicsContainer
         Dim pGroupElement As IGroupElement
         Dim pTextElementsCollection As Collection
-        Dim pMacro As DormeNia.DormeNiaManager
+        Dim pTOCLayoutsManager As DormeNia.DormeNiaManager
         Dim pBookLayoutManager As FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
         Dim lPageOffset As Integer
         Dim pVBA As ESRI.ArcGIS.Framework.IVbaApplication
@@ -1094,18 +1094,18 @@ Friend Class FENDEVEXPageRenderer
         Dim sTextType As String
         Dim lMapSeriesPages As Integer
 
-        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
-        pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
+        pRefInstance = System.Activator.CreateInstance(pAppRefType)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document
 
         pBookLayoutManager = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
-        pMacro = New DormeNia.DormeNiaManager
+        pTOCLayoutsManager = New DormeNia.DormeNiaManager
         lPageOffset = 0
-        If pMacro.ActiveType = "SectionTemplate" Then
-            lPageOffset = pBookLayoutManager.SectionStartingPageNumber(pBookLayoutManager.ParentSectionKey(pMacro.ActiveKey)) - 1
+        If pTOCLayoutsManager.ActiveType = "SectionTemplate" Then
+            lPageOffset = pBookLayoutManager.SectionStartingPageNumber(pBookLayoutManager.ParentSectionKey(pTOCLayoutsManager.ActiveKey)) - 1
         End If
-        pMacro = Nothing
+        pTOCLayoutsManager = Nothing
         pBookLayoutManager = Nothing
 
         pRedraw = False
@@ -1441,7 +1441,7 @@ Friend Class FENDEVEXPageRenderer
     ''' </summary>
     Public Function PageNumberFileName(ByRef bMapSeriesName As Boolean, ByRef bSeriesIndexName As Boolean, ByRef bThemeName As Boolean) As String
         Dim i As Object, j As Object
-        Dim lStartingPage As Object
+        Dim lMaxSeriesEndPage As Object
         Dim lMapPageCount As Object
         Dim lMapSeriesPage As Integer
         Dim lThemePage As Integer
@@ -1477,30 +1477,30 @@ Friend Class FENDEVEXPageRenderer
 
         ' Short limits the split page numbers to 32767.
         Dim lMapSeriesPageStart As Short
-        Dim lMapSeriesPageEnd As Short
+        Dim lThemeNumber As Short
         lMapSeriesPage = m_pCurrentPage
         lThemePage = m_pCurrentPage
 
 
-        ' This is the same page split as in SetLayoutToPage, and lStartingPage here holds the
+        ' This is the same page split as in SetLayoutToPage, and lMaxSeriesEndPage here holds the
         ' highest series end page.
         If m_pMapSeriesFrames.Count > 0 And m_pThematicSeriesFrames.Count > 0 Then
-            lStartingPage = 1
+            lMaxSeriesEndPage = 1
             For i = 1 To m_pMapSeriesFrames.Count
                 pMapSeriesManager = m_pMapSeriesManagers.Item(i)
                 lMapPageCount = pMapSeriesManager.StartingPage + pMapSeriesManager.PageCount - 1
-                If lMapPageCount > lStartingPage Then lStartingPage = lMapPageCount
+                If lMapPageCount > lMaxSeriesEndPage Then lMaxSeriesEndPage = lMapPageCount
             Next i
 
-            If m_pCurrentPage > lStartingPage Then
-                If (m_pCurrentPage / lStartingPage) = System.Math.Round((m_pCurrentPage / lStartingPage), 0) Then
-                    lMapSeriesPageEnd = Int((m_pCurrentPage / lStartingPage))
+            If m_pCurrentPage > lMaxSeriesEndPage Then
+                If (m_pCurrentPage / lMaxSeriesEndPage) = System.Math.Round((m_pCurrentPage / lMaxSeriesEndPage), 0) Then
+                    lThemeNumber = Int((m_pCurrentPage / lMaxSeriesEndPage))
                 Else
-                    lMapSeriesPageEnd = Int((m_pCurrentPage / lStartingPage)) + 1
+                    lThemeNumber = Int((m_pCurrentPage / lMaxSeriesEndPage)) + 1
                 End If
-                lMapSeriesPageStart = m_pCurrentPage - (((lMapSeriesPageEnd - 1) * lStartingPage))
+                lMapSeriesPageStart = m_pCurrentPage - (((lThemeNumber - 1) * lMaxSeriesEndPage))
                 lMapSeriesPage = lMapSeriesPageStart
-                lThemePage = lMapSeriesPageEnd
+                lThemePage = lThemeNumber
             Else
                 lThemePage = 1
                 lMapSeriesPage = m_pCurrentPage
@@ -1728,9 +1728,9 @@ Friend Class FENDEVEXPageRenderer
         'Get Environment settings
         Dim pRefInstance As Object
         'Create an AppRef instance using the known ProgID
-        Dim sReadReferencesFlag As System.Type
-        sReadReferencesFlag = CreateObject("esriFramework.AppRef").GetType()
-        pRefInstance = System.Activator.CreateInstance(sReadReferencesFlag)
+        Dim pAppRefType As System.Type
+        pAppRefType = CreateObject("esriFramework.AppRef").GetType()
+        pRefInstance = System.Activator.CreateInstance(pAppRefType)
         pRefApplication = pRefInstance
         pMxDoc = pRefApplication.Document
         pActiveView = pMxDoc.ActiveView
@@ -1803,18 +1803,18 @@ Friend Class FENDEVEXPageRenderer
                 End If
             Next
         Else
-            Dim blsMapSeriesFrame As Boolean
-            blsMapSeriesFrame = False
+            Dim bIsMapSeriesFrame As Boolean
+            bIsMapSeriesFrame = False
 
             ' Drawable map series frames are skipped in this mode because their labels are made in
             ' the map series call.
             If m_pMapSeriesManager.IsMapSeriesFrame(pMapFrame) Then
                 If m_pMapSeriesManager.CanDrawPages(pMapFrame) Then
-                    blsMapSeriesFrame = True
+                    bIsMapSeriesFrame = True
                 End If
             End If
 
-            If Not blsMapSeriesFrame Then
+            If Not bIsMapSeriesFrame Then
                 For i = 1 To m_pAutoRefreshLayers.Count
                     pLayer = m_pAutoRefreshLayers.Item(i)
                     pLegendLabeler = New FENDEVEXLegendLabeler.FENDEVEXLegendSymbolLabeler

@@ -461,7 +461,7 @@ Partial Module General_Functions
         Dim New_FeatClass As IFeatureClass
         Dim pEnumFldError As IEnumFieldError
         Dim pFldChecker As IFieldChecker
-        Dim pConfigWord As String
+        Dim sShapeFieldName As String
         Dim pFileName As String
 
         '// Instantiate a name object for the SHP file
@@ -505,15 +505,15 @@ Partial Module General_Functions
             .Validate(CType(CType(pFields, IClone).Clone, IFields), pEnumFldError, pValidatedFlds)
         End With
 
-        ' pConfigWord goes into the shape-field-name argument of CreateFeatureClass. It must match
+        ' sShapeFieldName goes into the shape-field-name argument of CreateFeatureClass. It must match
         ' the name given to the geometry field above.
-        pConfigWord = c_DefaultFld_Shape
+        sShapeFieldName = c_DefaultFld_Shape
         ' Skips the workspace path plus its separating backslash. Example: "C:\data\roads.shp" has
         ' the workspace "C:\data" (7 characters), so the name starts at position 9 and is
         ' "roads.shp".
         pFileName = Mid(pNewFile, Len(pWsName.PathName) + 2)
         pFWs = pWs
-        New_FeatClass = pFWs.CreateFeatureClass(pFileName, pValidatedFlds, Nothing, Nothing, esriFeatureType.esriFTSimple, pConfigWord, "")
+        New_FeatClass = pFWs.CreateFeatureClass(pFileName, pValidatedFlds, Nothing, Nothing, esriFeatureType.esriFTSimple, sShapeFieldName, "")
 
         NewShapeFile = New_FeatClass
 
@@ -554,7 +554,7 @@ Partial Module General_Functions
         Dim pEnumFldError As IEnumFieldError
         Dim pFldChecker As IFieldChecker
         Dim pUID As ESRI.ArcGIS.esriSystem.UID
-        Dim pConfigWord As String
+        Dim sShapeFieldName As String
 
         Dim pWsName As ESRI.ArcGIS.Geodatabase.IWorkspaceName
         pWsName = New ESRI.ArcGIS.Geodatabase.WorkspaceName
@@ -627,11 +627,11 @@ Partial Module General_Functions
         ' Passed as the class CLSID argument of CreateFeatureClass.
         pUID.Value = "{52353152-891A-11D0-BEC6-00805F7C4268}" 'Feature Class Name - '{52353152-891A-11D0-BEC6-00805F7C4268}'
 
-        ' pConfigWord goes into the shape-field-name argument of CreateFeatureClass. It must stay
+        ' sShapeFieldName goes into the shape-field-name argument of CreateFeatureClass. It must stay
         ' equal to the geometry field's name, c_DefaultFld_Shape.
-        pConfigWord = c_DefaultFld_Shape
+        sShapeFieldName = c_DefaultFld_Shape
         iCurrentStep = 4
-        New_FeatClass = pFeatDS.CreateFeatureClass(pNewFile, pFields, pUID, Nothing, esriFeatureType.esriFTSimple, pConfigWord, "")
+        New_FeatClass = pFeatDS.CreateFeatureClass(pNewFile, pFields, pUID, Nothing, esriFeatureType.esriFTSimple, sShapeFieldName, "")
         iCurrentStep = 5
         NewAccessFile = New_FeatClass
 
@@ -646,13 +646,13 @@ Partial Module General_Functions
         'wee need to check for str.shp, str.shx, & str.dbf
         ''''''''''''''''''''''''''''''''''''
 
-        Dim varPath As Object, sPath As String
+        Dim oFileSystem As Object, sPath As String
         ' Everything from the first ".shp" onward is cut off, and the match is on that exact
         ' lowercase text. "C:\a\roads.shp" checks roads.shp, roads.dbf and roads.shx.
         If InStr(1, pPath, ".shp") > 0 Then sPath = Left(pPath, InStr(1, pPath, ".shp") - 1) Else sPath = pPath
-        varPath = CreateObject("Scripting.FileSystemObject")
+        oFileSystem = CreateObject("Scripting.FileSystemObject")
         ' Any one of the three companion files is enough to report the shapefile as existing.
-        If varPath.FileExists(sPath & ".shp") Or varPath.FileExists(sPath & ".dbf") Or varPath.FileExists(sPath & ".shx") Then
+        If oFileSystem.FileExists(sPath & ".shp") Or oFileSystem.FileExists(sPath & ".dbf") Or oFileSystem.FileExists(sPath & ".shx") Then
             DoesShapeFileExist = True
         Else
             DoesShapeFileExist = False
@@ -788,10 +788,10 @@ Partial Module General_Functions
 
     Public Function GetPythonPath() As String
 
-        Const cKey_ESRI_Python_9_3 As String = "Software\ESRI\Python10.0"
-        Const cKey1_ESRI_Python_9_3 As String = "Software\Wow6432Node\ESRI\Python10.0"
-        Const cKey_ESRI_Python As String = "Software\ESRI\Python10.1"
-        Const cKey1_ESRI_Python As String = "Software\Wow6432Node\ESRI\Python10.1"
+        Const cKey_ESRI_Python_10_0 As String = "Software\ESRI\Python10.0"
+        Const cKey1_ESRI_Python_10_0 As String = "Software\Wow6432Node\ESRI\Python10.0"
+        Const cKey_ESRI_Python_10_1 As String = "Software\ESRI\Python10.1"
+        Const cKey1_ESRI_Python_10_1 As String = "Software\Wow6432Node\ESRI\Python10.1"
         Const cKey_ESRI_Python_10_2 As String = "Software\ESRI\Python10.2"
         Const cKey1_ESRI_Python_10_2 As String = "Software\Wow6432Node\ESRI\Python10.2"
         Const cKey_ESRI_Python_10_3 As String = "Software\ESRI\Python10.3"
@@ -819,7 +819,7 @@ Partial Module General_Functions
         HKLM = Microsoft.Win32.Registry.LocalMachine
 
         'Try examining 10.0 Python key...
-        regKey = HKLM.OpenSubKey(cKey_ESRI_Python_9_3, False)
+        regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_0, False)
         If Not regKey Is Nothing Then
             ' PythonDir is used as a prefix with no separator added. It must already end in a
             ' backslash for the concatenation to form a valid path.
@@ -837,7 +837,7 @@ Partial Module General_Functions
         End If
 
         'Try examining 10.0 Python WOW key...
-        regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_9_3, False)
+        regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_0, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
             regKey.Close()
@@ -851,7 +851,7 @@ Partial Module General_Functions
         End If
 
         'Try examining 10.1 Python key...
-        regKey = HKLM.OpenSubKey(cKey_ESRI_Python, False)
+        regKey = HKLM.OpenSubKey(cKey_ESRI_Python_10_1, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
             regKey.Close()
@@ -865,7 +865,7 @@ Partial Module General_Functions
         End If
 
         'Try examining 10.1 Python WOW key...
-        regKey = HKLM.OpenSubKey(cKey1_ESRI_Python, False)
+        regKey = HKLM.OpenSubKey(cKey1_ESRI_Python_10_1, False)
         If Not regKey Is Nothing Then
             Dim path As String = regKey.GetValue(cValue_PythonPath)
             regKey.Close()

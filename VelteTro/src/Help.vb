@@ -88,14 +88,14 @@ Public NotInheritable Class Help
 
 	Public Overrides Sub OnClick()
 		Try
-			'windows constant 0 = show homepage
-			Dim shwConst As Int32 = 0
+			'0: no owner window
+			Dim hwndOwner As Int32 = 0
 			Dim ChmFile As String = "SelriNexLayoutManager.chm"
 			'Home Html file name
 
 			'Call the Winows API method HtmlHelp to display
 			'the Html page.
-			HtmlHelp(shwConst, ChmFile, 0, 0)
+			HtmlHelp(hwndOwner, ChmFile, 0, 0)
 
 			'Set the current tool to the default ArcMap tool
 			Dim tmpUID As IUID = New UIDClass

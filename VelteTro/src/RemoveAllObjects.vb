@@ -112,14 +112,14 @@ Public NotInheritable Class RemoveAllObjects
     Public Overrides Sub OnClick()
         Try
 
-            Dim keys, io, groupKeys As Collection
+            Dim keys, pPageLayoutKeys, groupKeys As Collection
             Dim tocManager As DormeNia.DormeNiaManager
             Dim oName As String
             Dim pageLayoutManager As SelteVia.FENDEVEXPageLayoutManager
             Dim bookManager As FENDEVEXBookLayoutManager
             Dim seriesManager As FENDEVEXSeriesLayoutManager
             Dim i As Object
-            Dim pD As ESRI.ArcGIS.esriSystem.IUID
+            Dim pUID As ESRI.ArcGIS.esriSystem.IUID
             Dim activeTool As ICommandItem
 
 
@@ -143,7 +143,7 @@ Public NotInheritable Class RemoveAllObjects
                 ' loops run from 1 to Count.
                 keys = bookManager.BookKeys
                 groupKeys = seriesManager.Keys
-                io = pageLayoutManager.Keys
+                pPageLayoutKeys = pageLayoutManager.Keys
 
                 ' The keys are copied into new collections first. The removal loops then walk
                 ' lists that the Remove calls cannot change underneath them. With three books, for
@@ -163,8 +163,8 @@ Public NotInheritable Class RemoveAllObjects
                     groups.Add(oName, , , )
                 Next
 
-                For i = 1 To io.Count
-                    oName = CStr(io.Item(i))
+                For i = 1 To pPageLayoutKeys.Count
+                    oName = CStr(pPageLayoutKeys.Item(i))
                     spreads.Add(oName, , , )
                 Next
 
@@ -349,7 +349,7 @@ Public NotInheritable Class RemoveAllObjects
                 pageLayoutManager = Nothing
                 keys = Nothing
                 groupKeys = Nothing
-                io = Nothing
+                pPageLayoutKeys = Nothing
                 books = Nothing
                 groups = Nothing
                 spreads = Nothing
@@ -370,9 +370,9 @@ Public NotInheritable Class RemoveAllObjects
 
             ' This runs for both Yes and No. The command item with this UID becomes the current
             ' tool if the command bars contain it.
-            pD = New ESRI.ArcGIS.esriSystem.UIDClass
-            pD.Value = "{C22579D1-BC17-11D0-8667-0000F8751720}"
-            activeTool = m_application.Document.CommandBars.Find(pD, False, False)
+            pUID = New ESRI.ArcGIS.esriSystem.UIDClass
+            pUID.Value = "{C22579D1-BC17-11D0-8667-0000F8751720}"
+            activeTool = m_application.Document.CommandBars.Find(pUID, False, False)
 
             If Not activeTool Is Nothing Then
                 m_application.CurrentTool = activeTool

@@ -88,7 +88,7 @@ Public NotInheritable Class SelriNexObjectBrowser
 	''' Nothing until the first click. Once the user closes the form it is disposed and is replaced
 	''' on the next click.
 	''' </summary>
-	Private m_ElementBrowswer As frmElementBrowser
+	Private m_ElementBrowser As frmElementBrowser
 
 	Public Sub New()
 		MyBase.m_category = "SelriNex Tools"
@@ -147,23 +147,23 @@ Public NotInheritable Class SelriNexObjectBrowser
 
 			' Size and application are set only when the form is created, so the user's resizing
 			' survives later clicks.
-			If m_ElementBrowswer Is Nothing OrElse m_ElementBrowswer.IsDisposed Then
-				m_ElementBrowswer = New frmElementBrowser
-				m_ElementBrowswer.Width = 320
-				m_ElementBrowswer.Height = 300
-				m_ElementBrowswer.ArcGISApplication = m_application
+			If m_ElementBrowser Is Nothing OrElse m_ElementBrowser.IsDisposed Then
+				m_ElementBrowser = New frmElementBrowser
+				m_ElementBrowser.Width = 320
+				m_ElementBrowser.Height = 300
+				m_ElementBrowser.ArcGISApplication = m_application
 			End If
 
 			System.Windows.Forms.Application.EnableVisualStyles()
 			' Repeated clicks reuse the existing window and restore it if minimized, so no second
 			' window opens.
-			If Not m_ElementBrowswer.Visible Then m_ElementBrowswer.Show()
-			If m_ElementBrowswer.WindowState = FormWindowState.Minimized Then
-				m_ElementBrowswer.WindowState = FormWindowState.Normal
+			If Not m_ElementBrowser.Visible Then m_ElementBrowser.Show()
+			If m_ElementBrowser.WindowState = FormWindowState.Minimized Then
+				m_ElementBrowser.WindowState = FormWindowState.Normal
 			End If
 
 			' Set this dialog as a child process of ArcMap
-			SetWindowLong(m_ElementBrowswer.Handle.ToInt32, GWL_HWNDPARENT, m_application.hWnd)
+			SetWindowLong(m_ElementBrowser.Handle.ToInt32, GWL_HWNDPARENT, m_application.hWnd)
 
 			'Set the current tool to the default ArcMap tool
 			Dim tmpUID As IUID = New UIDClass

@@ -57,7 +57,7 @@ Friend Class frmCopyPasteLayers
 		Dim pNodeCollection As Microsoft.VisualBasic.Collection
 		Dim pNodeFromKey As System.Windows.Forms.TreeNode
         Dim pType As Type
-        Dim oPropertyBag As Object
+        Dim oAppRef As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
 		Dim pTOCNodes As System.Windows.Forms.TreeNodeCollection
 		Dim pThisNode As System.Windows.Forms.TreeNode
@@ -69,8 +69,8 @@ Friend Class frmCopyPasteLayers
 		Dim pSubnode3 As System.Windows.Forms.TreeNode
         ' esriFramework.AppRef gives the running application from inside the add-in.
         pType = CreateObject("esriFramework.AppRef").GetType()
-        oPropertyBag = Activator.CreateInstance(pType)
-        pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
+        oAppRef = Activator.CreateInstance(pType)
+        pApp = CType(oAppRef, ESRI.ArcGIS.Framework.IApplication)
 		pTOCNodes = m_pTOCLayoutsManager.TreeNodes
 		' MakeNodeCollection lists parents before their children, so a child's parent is always
 		' already in tvwLayouts when Find looks it up below.
@@ -88,9 +88,9 @@ Friend Class frmCopyPasteLayers
                     ' node keyed by its parent's name, so keys must be unique for Find(...)(0) to
                     ' hit the right node.
                     If pNode.ImageIndex = 1 Or pNode.ImageIndex = 3 Or pNode.ImageIndex = 5 Then
-                        tvwLayouts.Nodes.Add(pNode.Name, pNode.Text, System.Convert.ToInt32(pNode.ImageIndex))
+                        tvwLayouts.Nodes.Add(pNode.Name, pNode.Text, pNode.ImageIndex)
                     Else
-                        tvwLayouts.Nodes.Find(pNode.Parent.Name, True)(0).Nodes.Add(pNode.Name, pNode.Text, System.Convert.ToInt32(pNode.ImageIndex))
+                        tvwLayouts.Nodes.Find(pNode.Parent.Name, True)(0).Nodes.Add(pNode.Name, pNode.Text, pNode.ImageIndex)
                         'Make current active map bold
                         If pNode.Name = m_sActiveKey Then
                             pNodeFromKey = tvwLayouts.Nodes.Find(pNode.Name, True)(0)
@@ -122,9 +122,9 @@ Friend Class frmCopyPasteLayers
 				pNode = pNodeCollection.Item(iLayout)
                 If pNode.ImageIndex <= 8 Then
                     If pNode.ImageIndex = 1 Or pNode.ImageIndex = 3 Or pNode.ImageIndex = 5 Then
-                        tvwLayouts.Nodes.Add(pNode.Name, pNode.Text, System.Convert.ToInt32(pNode.ImageIndex))
+                        tvwLayouts.Nodes.Add(pNode.Name, pNode.Text, pNode.ImageIndex)
                     Else
-                        tvwLayouts.Nodes.Find(pNode.Parent.Name, True)(0).Nodes.Add(pNode.Name, pNode.Text, System.Convert.ToInt32(pNode.ImageIndex))
+                        tvwLayouts.Nodes.Find(pNode.Parent.Name, True)(0).Nodes.Add(pNode.Name, pNode.Text, pNode.ImageIndex)
                         'Make current active map bold
                         If pNode.Name = m_sActiveKey Then
                             pNodeFromKey = tvwLayouts.Nodes.Find(pNode.Name, True)(0)
@@ -277,7 +277,7 @@ Friend Class frmCopyPasteLayers
 		Dim myResult As Object
 		Dim iNode As Object
         Dim pType As Type
-        Dim oPropertyBag As Object
+        Dim oAppRef As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
         Dim pMxDoc As IMxDocument
 		Dim pNode As System.Windows.Forms.TreeNode
@@ -288,8 +288,8 @@ Friend Class frmCopyPasteLayers
 		myResult = MsgBox("This operation can not be undone!" & vbCrLf & vbCrLf & "Copy layers to selected layouts?", MsgBoxStyle.YesNo, "Can't Undo")
 		If myResult = MsgBoxResult.No Then Exit Sub
         pType = CreateObject("esriFramework.AppRef").GetType()
-        oPropertyBag = Activator.CreateInstance(pType)
-        pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
+        oAppRef = Activator.CreateInstance(pType)
+        pApp = CType(oAppRef, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = pApp.Document
 		pLayers = pMxDoc.FocusMap
 		' Copied before the loop activates other layouts, so the source layers stay those of the
@@ -336,7 +336,7 @@ Friend Class frmCopyPasteLayers
 		Dim myResult As Object
 		Dim iNode As Object
         Dim pType As Type
-        Dim oPropertyBag As Object
+        Dim oAppRef As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
         Dim pMxDoc As IMxDocument
 		Dim pNode As System.Windows.Forms.TreeNode
@@ -346,8 +346,8 @@ Friend Class frmCopyPasteLayers
 		myResult = MsgBox("This operation can not be undone!" & vbCrLf & vbCrLf & "Replace layers in selected layouts?", MsgBoxStyle.YesNo, "Can't Undo")
 		If myResult = MsgBoxResult.No Then Exit Sub
         pType = CreateObject("esriFramework.AppRef").GetType()
-        oPropertyBag = Activator.CreateInstance(pType)
-        pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
+        oAppRef = Activator.CreateInstance(pType)
+        pApp = CType(oAppRef, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = pApp.Document
         pLayers = pMxDoc.FocusMap
 		pObjectCopy = New ObjectCopyClass
@@ -410,8 +410,8 @@ Friend Class frmCopyPasteLayers
 		cmdReplace.Enabled = False
 		cmdCopy.Enabled = False
 		'Get active key and type from  FENDEVEX_TOCLayoutManager
-		m_sActiveKey = CStr(m_pTOCLayoutsManager.ActiveKey)
-		m_sActiveType = CStr(m_pTOCLayoutsManager.ActiveType)
+		m_sActiveKey = m_pTOCLayoutsManager.ActiveKey
+		m_sActiveType = m_pTOCLayoutsManager.ActiveType
 		'Populate treeview control with maps & page layouts/ series page layouts elements
 		PopulateLayoutsTreeView()
 		PopulateLayersTreeView()
@@ -501,7 +501,7 @@ Friend Class frmCopyPasteLayers
 		Dim pTargetSubLayer2 As System.Windows.Forms.TreeNode
         Dim pTargetSubLayer3 As System.Windows.Forms.TreeNode
         Dim pType As Type
-        Dim oPropertyBag As Object
+        Dim oAppRef As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
 		Dim pTargetSubLayer4 As System.Windows.Forms.TreeNode
 		Dim pTargetSubLayer5 As System.Windows.Forms.TreeNode
@@ -509,8 +509,8 @@ Friend Class frmCopyPasteLayers
 		Dim pMap As ESRI.ArcGIS.Carto.IMap
 		Dim pMxDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
         pType = CreateObject("esriFramework.AppRef").GetType()
-        oPropertyBag = Activator.CreateInstance(pType)
-        pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
+        oAppRef = Activator.CreateInstance(pType)
+        pApp = CType(oAppRef, ESRI.ArcGIS.Framework.IApplication)
         pMxDoc = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
 		pMap = pMxDoc.FocusMap
 		'Reset tree view
@@ -664,7 +664,7 @@ Friend Class frmCopyPasteLayers
 	Public Sub UpdateLayers(ByRef Replace_Renamed As Boolean)
 		Dim iElement As Object
         Dim pType As Type
-        Dim oPropertyBag As Object
+        Dim oAppRef As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
         Dim pElement As ESRI.ArcGIS.Carto.IElement
 		Dim pSubElement As ESRI.ArcGIS.Carto.IElement
@@ -676,8 +676,8 @@ Friend Class frmCopyPasteLayers
 		Dim pPageLayout As ESRI.ArcGIS.Carto.IPageLayout
 		Dim pTempElement As ESRI.ArcGIS.Carto.IElement
         pType = CreateObject("esriFramework.AppRef").GetType()
-        oPropertyBag = Activator.CreateInstance(pType)
-        pApp = CType(oPropertyBag, ESRI.ArcGIS.Framework.IApplication)
+        oAppRef = Activator.CreateInstance(pType)
+        pApp = CType(oAppRef, ESRI.ArcGIS.Framework.IApplication)
 		pMxDoc = CType(pApp.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument)
 		pPageLayout = pMxDoc.PageLayout
 		If pPageLayout Is Nothing Then Exit Sub

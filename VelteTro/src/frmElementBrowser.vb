@@ -95,7 +95,7 @@ Public Class frmElementBrowser
 
         Dim strElementName As String = ""
         Dim strTypeList As String = ""
-        Dim bIsGroupElement As Boolean = False
+        Dim bListElement As Boolean = False
 
         Dim strElementName_SE As String = ""
         Dim strTypeList_SE As String = ""
@@ -122,9 +122,8 @@ Public Class frmElementBrowser
 
         Do Until pElement Is Nothing
 
-            ' Despite its name, this flag marks the top-level element for listing, whatever its
-            ' type.
-            bIsGroupElement = False
+            ' This flag marks the top-level element for listing, whatever its type.
+            bListElement = False
             strElementName = ""
             strTypeList = ""
 
@@ -136,7 +135,7 @@ Public Class frmElementBrowser
                 ' independent, so a frame can read e.g. "Map Series Frame, Thematic Series Frame".
                 If m_pMapSeriesManager.IsMapSeriesFrame(pMapFrame) Then
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Map Series Frame"
@@ -156,7 +155,7 @@ Public Class frmElementBrowser
 
                 ElseIf m_pSeriesLocatorManager.IsSeriesLocatorFrame(pMapFrame) Then
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Series Locator Frame"
@@ -174,11 +173,11 @@ Public Class frmElementBrowser
 
                     End If
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                 ElseIf m_pSeriesKeyManager.IsSeriesKeyFrame(pMapFrame) Then
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Series Key Frame"
@@ -200,7 +199,7 @@ Public Class frmElementBrowser
 
                 If m_pThematicSeriesManager.IsThematicSeriesFrame(pMapFrame) Then
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Thematic Series Frame"
@@ -226,7 +225,7 @@ Public Class frmElementBrowser
 
                 If m_pSeriesTextManager.IsSeriesTextElement(pTextElement) Then
 
-                    bIsGroupElement = True
+                    bListElement = True
 
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Series Text"
@@ -456,11 +455,11 @@ Public Class frmElementBrowser
             ' also series or page indexes are skipped here because the second and third passes
             ' list them with "Anchor" appended. Without this check those groups would appear
             ' twice.
-            If m_pAnchorManager.IsAnchorElement(pElement) And Not bIsGroupElement Then
+            If m_pAnchorManager.IsAnchorElement(pElement) And Not bListElement Then
                 If TypeOf pElement Is IGroupElement Then
                     pGroupElement = pElement
                     If Not (m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElement)) And Not (m_pPageIndexManager.IsPageIndexElement(pGroupElement)) Then
-                        bIsGroupElement = True
+                        bListElement = True
                         If Len(strTypeList) <= 0 Then
                             strTypeList = "Anchor"
                         Else
@@ -468,7 +467,7 @@ Public Class frmElementBrowser
                         End If
                     End If
                 Else
-                    bIsGroupElement = True
+                    bListElement = True
                     If Len(strTypeList) <= 0 Then
                         strTypeList = "Anchor"
                     Else
@@ -477,7 +476,7 @@ Public Class frmElementBrowser
                 End If
             End If
 
-            If bIsGroupElement Then
+            If bListElement Then
 
                 m_pSelriNexElements.Add(pElement)
 
@@ -503,7 +502,7 @@ Public Class frmElementBrowser
 
         Do Until pElement Is Nothing
 
-            bIsGroupElement = False
+            bListElement = False
             strElementName = ""
             strTypeList = ""
 
@@ -512,7 +511,7 @@ Public Class frmElementBrowser
                 pGroupElement = pElement
 
                 If m_pSeriesIndexManager.IsSeriesIndexElement(pGroupElement) Then
-                    bIsGroupElement = True
+                    bListElement = True
                     strTypeList = "Series Index"
                 End If
 
@@ -530,7 +529,7 @@ Public Class frmElementBrowser
 
             End If
 
-            If bIsGroupElement Then
+            If bListElement Then
 
                 m_pSelriNexElements.Add(pElement)
 
@@ -556,7 +555,7 @@ Public Class frmElementBrowser
 
         Do Until pElement Is Nothing
 
-            bIsGroupElement = False
+            bListElement = False
             strElementName = ""
             strTypeList = ""
 
@@ -565,7 +564,7 @@ Public Class frmElementBrowser
                 pGroupElement = pElement
 
                 If m_pPageIndexManager.IsPageIndexElement(pGroupElement) Then
-                    bIsGroupElement = True
+                    bListElement = True
                     strTypeList = "Page Index"
                 End If
 
@@ -583,7 +582,7 @@ Public Class frmElementBrowser
 
             End If
 
-            If bIsGroupElement Then
+            If bListElement Then
 
                 m_pSelriNexElements.Add(pElement)
 

@@ -268,11 +268,11 @@ Friend Class frmExport
         Dim pCurrentData As ESRI.ArcGIS.Output.ISettingsInRegistry
         Dim pLayout As ESRI.ArcGIS.Carto.IPageLayout
         Dim pOutputRasterSettings As ESRI.ArcGIS.Display.IOutputRasterSettings
-        Dim pPaperThing As ESRI.ArcGIS.Carto.IPageLayout
+        Dim pPageLayout As ESRI.ArcGIS.Carto.IPageLayout
         Dim TOCLayoutManager As DormeNia.DormeNiaManager
         Dim pTrackCancel As ESRI.Arcgis.esriSystem.ITrackCancel
-        Dim sTemplateName As String
-        Dim sMxdName As String
+        Dim sActiveType As String
+        Dim sBookKey As String
         Dim sFileName As String
         Dim sPageFileName As String
         Dim sFileType As String
@@ -284,7 +284,7 @@ Friend Class frmExport
         Dim sTemplateKey As String
         Dim sPageTemplateKey As String
         Dim sPageTemplate As String
-        Dim sPageTemplateLayout As String
+        Dim sSectionKey As String
         Dim LayoutManager As FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
 
         Try
@@ -299,15 +299,15 @@ Friend Class frmExport
             End If
 
             Dim bIsPathValid As Boolean
-            bIsPathValid = CheckForValidPath(CStr(txtPath.Text))
+            bIsPathValid = CheckForValidPath(txtPath.Text)
             If bIsPathValid = False Then
                 MsgBox("Selected export file location is not valid!", MsgBoxStyle.Critical)
                 Exit Sub
             End If
 
             'Get Selected File Name, Path, and Type and confirm each are valid
-            sFileName = ReturnFileName(CStr(txtPath.Text))
-            sPath = ReturnPath(CStr(txtPath.Text))
+            sFileName = ReturnFileName(txtPath.Text)
+            sPath = ReturnPath(txtPath.Text)
             ' The type is the last three characters of the name: "book.pdf" gives "pdf" and
             ' "book.ai" gives ".ai". Every Select on the type relies on this form.
             sFileType = VB.Right(sFileName, 3)
@@ -376,8 +376,8 @@ Friend Class frmExport
             TOCLayoutManager = New DormeNia.DormeNiaManager
             LayoutManager = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
             pPageRenderer = New FENDEVEXPageRenderer
-            sTemplateKey = CStr(TOCLayoutManager.ActiveKey)
-            sTemplateName = CStr(TOCLayoutManager.ActiveType)
+            sTemplateKey = TOCLayoutManager.ActiveKey
+            sActiveType = TOCLayoutManager.ActiveType
 
             'Create the new progress dialog window.
             pTrackCancel = New ESRI.ArcGIS.Display.CancelTracker
@@ -390,20 +390,20 @@ Friend Class frmExport
             ' "Current section" shares this branch; for a series layout that option is disabled on
             ' load.
             If optPrintAll.Checked = True Or OptPrintCurrentSection.Checked = True Then
-                If sTemplateName = "SeriesLayout" Then
-                    pPaperThing = pmxdoc.PageLayout
+                If sActiveType = "SeriesLayout" Then
+                    pPageLayout = pmxdoc.PageLayout
                     'The pRasterOutputSettings.ResampleRatio gets changed between .ai, .emf, and .eps (at least) export objects.
                     If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                         pRasterOutputSettings = pFinalExport
-                        SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                        SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                     Else
-                        SetRasterOutputQuality(pPaperThing, 1)
+                        SetRasterOutputQuality(pPageLayout, 1)
                     End If
                     'Change the Active Object to be the Main Map
                     pActiveView = pmxdoc.ActiveView
-                    page = pPaperThing.Page
+                    page = pPageLayout.Page
                     pMxApplication = m_pApp
-                    pPageRenderer.SetPageLayout(pPaperThing)
+                    pPageRenderer.SetPageLayout(pPageLayout)
                     s = PaddedPageNumberFormatString(CInt(pPageRenderer.LayoutPageCount))
 
                     For t = 1 To CInt(pPageRenderer.LayoutPageCount)
@@ -460,9 +460,9 @@ Friend Class frmExport
                     ' Leaves the layout on its default page once the series loop ends or is
                     ' cancelled.
                     Call pPageRenderer.SetLayoutToDefaultPage()
-                ElseIf sTemplateName = "SectionTemplate" Then
-                    sPageTemplateLayout = LayoutManager.ParentSectionKey(sTemplateKey)
-                    sMxdName = LayoutManager.ParentBookKey(sPageTemplateLayout)
+                ElseIf sActiveType = "SectionTemplate" Then
+                    sSectionKey = LayoutManager.ParentSectionKey(sTemplateKey)
+                    sBookKey = LayoutManager.ParentBookKey(sSectionKey)
                     pagesPrinted = 0
                     'Number of pages to print if print all. Make conditional later depending on printing all or current page
                     If OptPrintCurrentSection.Checked = True Then
@@ -470,33 +470,33 @@ Friend Class frmExport
                         ' book is exported in the manager's order. n is the page count used for
                         ' the status text and padding.
                         pColl2 = New Collection
-                        pColl2.Add(sPageTemplateLayout)
-                        n = CInt(LayoutManager.SectionPageCount(sPageTemplateLayout))
+                        pColl2.Add(sSectionKey)
+                        n = CInt(LayoutManager.SectionPageCount(sSectionKey))
                     Else
-                        pColl2 = LayoutManager.SectionKeys(sMxdName)
-                        n = CInt(LayoutManager.BookPageCount(sMxdName))
+                        pColl2 = LayoutManager.SectionKeys(sBookKey)
+                        n = CInt(LayoutManager.BookPageCount(sBookKey))
                     End If
 
 
                     ' The padding width comes from n: a 120-page count gives "D3".
                     s = PaddedPageNumberFormatString(n)
                     For k = 1 To pColl2.Count
-                        sPageTemplateLayout = CStr(pColl2.Item(k))
-                        t = CInt(LayoutManager.SectionStartingPageNumber(sPageTemplateLayout))
-                        sName = LayoutManager.SectionName(sPageTemplateLayout)
-                        pPageTemplatesList = LayoutManager.SectionPageTemplateKeys(sPageTemplateLayout)
+                        sSectionKey = CStr(pColl2.Item(k))
+                        t = CInt(LayoutManager.SectionStartingPageNumber(sSectionKey))
+                        sName = LayoutManager.SectionName(sSectionKey)
+                        pPageTemplatesList = LayoutManager.SectionPageTemplateKeys(sSectionKey)
                         'Set the page size and margins using the values from the TOC layout template
                         'The pRasterOutputSettings.ResampleRatio gets changed between .ai, .emf, and .eps (at least) export objects.
-                        pPaperThing = pmxdoc.PageLayout
+                        pPageLayout = pmxdoc.PageLayout
                         If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                             pRasterOutputSettings = pFinalExport
-                            SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                            SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                         Else
-                            SetRasterOutputQuality(pPaperThing, 1)
+                            SetRasterOutputQuality(pPageLayout, 1)
                         End If
-                        page = pPaperThing.Page
+                        page = pPageLayout.Page
                         pActiveView = pmxdoc.ActiveView
-                        pPageRenderer.SetPageLayout(pPaperThing)
+                        pPageRenderer.SetPageLayout(pPageLayout)
                         'Start the export loop.
                         For idx2 = 1 To pPageTemplatesList.Count
 
@@ -521,21 +521,21 @@ Friend Class frmExport
                                 TOCLayoutManager.Activate()
                                 'Set the page size and margins using the values from the custom layout template
                                 'The pRasterOutputSettings.ResampleRatio gets changed between .ai, .emf, and .eps (at least) export objects.
-                                pPaperThing = pmxdoc.PageLayout
+                                pPageLayout = pmxdoc.PageLayout
                                 If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                                     pRasterOutputSettings = pFinalExport
-                                    SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                                    SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                                 Else
-                                    SetRasterOutputQuality(pPaperThing, 1)
+                                    SetRasterOutputQuality(pPageLayout, 1)
                                 End If
-                                page = pPaperThing.Page
+                                page = pPageLayout.Page
                                 'Change the Active Object to be the Main Map
                                 pActiveView = pmxdoc.ActiveView
                                 ' A new renderer is bound to the layout just activated, because
                                 ' the previous one was bound to the earlier template's page
                                 ' layout.
                                 pPageRenderer = New FENDEVEXPageRenderer
-                                pPageRenderer.SetPageLayout(pPaperThing)
+                                pPageRenderer.SetPageLayout(pPageLayout)
                             End If
                             'Only set page if it is a page that is NOT supposed to be skipped.
                             If PrintSide(idx2 + t - 1) Then
@@ -545,7 +545,7 @@ Friend Class frmExport
                                 sPageFileName = sFileName
                                 If m_bDropBaseFileName = True Then sPageFileName = ""
                                 If m_bAddSectionName = True Then
-                                    sPageFileName = sPageFileName & "_" & LayoutManager.SectionName(sPageTemplateLayout)
+                                    sPageFileName = sPageFileName & "_" & LayoutManager.SectionName(sSectionKey)
                                 End If
                                 If m_bAddLayoutName = True Then
                                     sPageFileName = sPageFileName & "_" & LayoutManager.TemplateName(sPageTemplateKey)
@@ -600,21 +600,21 @@ Friend Class frmExport
                 ' ParseOutPages returns Nothing when no page survives parsing and filtering.
                 pPagesToPrint = ParseOutPages(txtPrintPages.Text)
                 If (pPagesToPrint Is Nothing) Then Exit Sub
-                If sTemplateName = "SeriesLayout" Then
+                If sActiveType = "SeriesLayout" Then
                     '*************************************************************************************************************
                     ' - Printing Pages Other Than All or Current For Map Series
                     '*************************************************************************************************************
-                    pPaperThing = pmxdoc.PageLayout
+                    pPageLayout = pmxdoc.PageLayout
                     If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                         pRasterOutputSettings = pFinalExport
-                        SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                        SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                     Else
-                        SetRasterOutputQuality(pPaperThing, 1)
+                        SetRasterOutputQuality(pPageLayout, 1)
                     End If
-                    page = pPaperThing.Page
+                    page = pPageLayout.Page
                     'Change the Active Object to be the Main Map
                     pActiveView = pmxdoc.ActiveView
-                    pPageRenderer.SetPageLayout(pPaperThing)
+                    pPageRenderer.SetPageLayout(pPageLayout)
                     s = PaddedPageNumberFormatString(CInt(pPageRenderer.LayoutPageCount))
 
                     For t = 1 To CInt(pPageRenderer.LayoutPageCount)
@@ -659,7 +659,7 @@ Friend Class frmExport
                         If pTrackCancel.Continue() = False Then Exit For
                     Next
                     Call pPageRenderer.SetLayoutToDefaultPage()
-                ElseIf sTemplateName = "SectionTemplate" Then
+                ElseIf sActiveType = "SectionTemplate" Then
                     '*************************************************************************************************************
                     ' - Printing Pages Other Than All or Current For Normal Template
                     '*************************************************************************************************************
@@ -667,17 +667,17 @@ Friend Class frmExport
 
                     'Set the page size and margins using the values from the TOC layout template
                     'The pRasterOutputSettings.ResampleRatio gets changed between .ai, .emf, and .eps (at least) export objects.
-                    pPaperThing = pmxdoc.PageLayout
+                    pPageLayout = pmxdoc.PageLayout
                     If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                         pRasterOutputSettings = pFinalExport
-                        SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                        SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                     Else
-                        SetRasterOutputQuality(pPaperThing, 1)
+                        SetRasterOutputQuality(pPageLayout, 1)
                     End If
-                    page = pPaperThing.Page
+                    page = pPageLayout.Page
                     pActiveView = pmxdoc.ActiveView
 
-                    pPageRenderer.SetPageLayout(pPaperThing)
+                    pPageRenderer.SetPageLayout(pPageLayout)
                     'Start the export loop.
                     index = 1
                     pagesPrinted = 0
@@ -711,29 +711,29 @@ Friend Class frmExport
                             TOCLayoutManager.Activate()
                             'Set the page size and margins using the values from the custom layout template
                             'The pRasterOutputSettings.ResampleRatio gets changed between .ai, .emf, and .eps (at least) export objects.
-                            pPaperThing = pmxdoc.PageLayout
+                            pPageLayout = pmxdoc.PageLayout
                             If sFileType = "emf" Or sFileType = "eps" Or sFileType = ".ai" Or sFileType = "pdf" Or sFileType = "svg" Then
                                 pRasterOutputSettings = pFinalExport
-                                SetRasterOutputQuality(pPaperThing, pRasterOutputSettings.ResampleRatio)
+                                SetRasterOutputQuality(pPageLayout, pRasterOutputSettings.ResampleRatio)
                             Else
-                                SetRasterOutputQuality(pPaperThing, 1)
+                                SetRasterOutputQuality(pPageLayout, 1)
                             End If
-                            page = pPaperThing.Page
+                            page = pPageLayout.Page
                             'Change the Active Object to be the Main Map
                             pActiveView = pmxdoc.ActiveView
                             pPageRenderer = New FENDEVEXPageRenderer
-                            pPageRenderer.SetPageLayout(pPaperThing)
+                            pPageRenderer.SetPageLayout(pPageLayout)
                         End If
 
-                        sPageTemplateLayout = LayoutManager.ParentSectionKey(sPageTemplateKey)
-                        t = CInt(LayoutManager.SectionStartingPageNumber(sPageTemplateLayout))
+                        sSectionKey = LayoutManager.ParentSectionKey(sPageTemplateKey)
+                        t = CInt(LayoutManager.SectionStartingPageNumber(sSectionKey))
                         pPageRenderer.SetLayoutToPage(index2)
                         lblPrintStatus.Text = "Exporting page " & index & " of " & pPagesToPrint.Count & " Press ESC to cancel..."
                         UpdateStatusBar("Exporting page " & index & " of " & pPagesToPrint.Count & " Press ESC to cancel...", False, False)
                         sPageFileName = sFileName
                         If m_bDropBaseFileName = True Then sPageFileName = ""
                         If m_bAddSectionName = True Then
-                            sPageFileName = sPageFileName & "_" & LayoutManager.SectionName(sPageTemplateLayout)
+                            sPageFileName = sPageFileName & "_" & LayoutManager.SectionName(sSectionKey)
                         End If
                         If m_bAddLayoutName = True Then
                             sPageFileName = sPageFileName & "_" & LayoutManager.TemplateName(sPageTemplateKey)
@@ -1060,7 +1060,7 @@ Friend Class frmExport
         m_pfrmExportAdvancedNaming = New frmExportAdvancedNaming
 
         '1.  Check for GeoPDF Extension
-        CheckGForGEOPDF()
+        CheckForGeoPDFExtension()
         '2.  Set Is Export GeoPDF via extension to default option of False.
         m_bIsExportGeoPDF = False
 
@@ -1093,13 +1093,13 @@ Friend Class frmExport
         cmdOK.Enabled = False
 
         Dim TOCLayoutManager As DormeNia.DormeNiaManager
-        Dim sTemplateName As String
+        Dim sActiveType As String
         TOCLayoutManager = New DormeNia.DormeNiaManager
-        sTemplateName = CStr(TOCLayoutManager.ActiveType)
+        sActiveType = TOCLayoutManager.ActiveType
 
         ' For a series layout, section and series-index naming are disabled and "Current section"
         ' is unavailable. Both paths start with the naming flags off.
-        If sTemplateName = "SeriesLayout" Then
+        If sActiveType = "SeriesLayout" Then
             m_pfrmExportAdvancedNaming.chkSeriesIndexName.Enabled = False
             m_pfrmExportAdvancedNaming.ChkMapSeriesName.Enabled = True
             m_pfrmExportAdvancedNaming.ChkThemeName.Enabled = True
@@ -1393,8 +1393,8 @@ Friend Class frmExport
         Dim LayoutManager As FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
         Dim pTemplateKeys As Collection
         Dim pPageNumbersToTemplates As Collection
-        Dim sMxdName As String
-        Dim sLayoutName As String
+        Dim sBookKey As String
+        Dim sSectionKey As String
         Dim sTemplateKey As String
         Dim sPageTemplate As String
 
@@ -1403,23 +1403,23 @@ Friend Class frmExport
 
         TOCLayoutManager = New DormeNia.DormeNiaManager
         LayoutManager = New FENDEVEXBookLayouts.FENDEVEXBookLayoutManager
-        sTemplateKey = CStr(TOCLayoutManager.ActiveKey)
-        sLayoutName = LayoutManager.ParentSectionKey(sTemplateKey)
-        sMxdName = LayoutManager.ParentBookKey(sLayoutName)
+        sTemplateKey = TOCLayoutManager.ActiveKey
+        sSectionKey = LayoutManager.ParentSectionKey(sTemplateKey)
+        sBookKey = LayoutManager.ParentBookKey(sSectionKey)
 
         'Get all the sheets this custom TOC layout is used on
         Dim pSectionKeys As Collection
-        pSectionKeys = LayoutManager.SectionKeys(sMxdName)
+        pSectionKeys = LayoutManager.SectionKeys(sBookKey)
 
         pPageNumbersToTemplates = New Collection
 
         For sectionIndex = 1 To pSectionKeys.Count
-            sLayoutName = CStr(pSectionKeys.Item(sectionIndex))
+            sSectionKey = CStr(pSectionKeys.Item(sectionIndex))
 
             'Collection of keys to the Page Templates being used
-            pTemplateKeys = LayoutManager.SectionPageTemplateKeys(sLayoutName)
+            pTemplateKeys = LayoutManager.SectionPageTemplateKeys(sSectionKey)
 
-            iStartingPageNumber = CInt(LayoutManager.SectionStartingPageNumber(sLayoutName))
+            iStartingPageNumber = CInt(LayoutManager.SectionStartingPageNumber(sSectionKey))
             For index = 1 To pTemplateKeys.Count
                 ' index + iStartingPageNumber - 1 turns a position within the section into a book
                 ' page number. A section starting at page 9 gives 9, 10 and 11 for its first three
@@ -1582,7 +1582,7 @@ Kerror:
         pOutputRasterSettingsMap = Nothing
 
     End Sub
-    Private Sub CheckGForGEOPDF()
+    Private Sub CheckForGeoPDFExtension()
         'Checks if there is a GeoPDF extension.
         m_bGeoPDFExtensionExists = False
 
@@ -1634,7 +1634,7 @@ Kerror:
         pvParam = 0
         ' fWinIni 1 is SPIF_UPDATEINIFILE, so the change is written to the user profile and lasts
         ' beyond this process.
-        fWinIni = 1
+        fWinIni = SPIF_UPDATEINIFILE
         b = SystemParametersInfo(uiAction, uiParam, pvParam, fWinIni)
     End Sub
     Public Sub DisableFontSmoothing()
@@ -1645,7 +1645,7 @@ Kerror:
         Dim fWinIni As UInteger
         uiAction = SPI_SETFONTSMOOTHING
         uiParam = 0
-        fWinIni = 1
+        fWinIni = SPIF_UPDATEINIFILE
         b = SystemParametersInfo(uiAction, uiParam, uiParam, fWinIni)
     End Sub
     Public Sub GeneratePythonScript(ByVal sExportFile As String, ByRef PythonFileNames As Collection)

@@ -77,7 +77,7 @@ Friend Class frmPrint
         System.Windows.Forms.Application.DoEvents()
 
         pApplicationProgressor = m_pApp.StatusBar.ProgressAnimation
-        pApplicationProgressor.Animation = CType(1, esriAnimations)
+        pApplicationProgressor.Animation = esriAnimations.esriAnimationDrawing
         pApplicationProgressor.Show()
 
         Try
@@ -88,7 +88,7 @@ Friend Class frmPrint
             Dim lDPI As Integer
             Dim iNumPages As Short
             Dim varPixels As Object
-            Dim lNumLoops As Integer
+            Dim hDC As Integer
             Dim pMxApp As IMxApplication
             Dim pMxDocument As IMxDocument
             Dim pMyMouseCursor As ESRI.ArcGIS.Framework.IMouseCursor
@@ -262,8 +262,8 @@ Friend Class frmPrint
                                         ' StartPrinting returns the device context handle that
                                         ' Output draws into. FinishPrinting must follow each
                                         ' Output to close that job.
-                                        lNumLoops = pPrinter.StartPrinting(devFrameEnvelope, 0)
-                                        pMxDocument.ActiveView.Output(lNumLoops, lDPI, rectDeviceBounds, pVisBounds, Nothing)
+                                        hDC = pPrinter.StartPrinting(devFrameEnvelope, 0)
+                                        pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                         pPrinter.FinishPrinting()
 
                                         ' The pause follows every copy of every tile. Two tiles
@@ -430,8 +430,8 @@ Friend Class frmPrint
 
 
                                         For iCopy = 1 To iNumCopies
-                                            lNumLoops = pPrinter.StartPrinting(devFrameEnvelope, 0)
-                                            pMxDocument.ActiveView.Output(lNumLoops, lDPI, rectDeviceBounds, pVisBounds, Nothing)
+                                            hDC = pPrinter.StartPrinting(devFrameEnvelope, 0)
+                                            pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                             pPrinter.FinishPrinting()
 
                                             If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
@@ -553,8 +553,8 @@ Friend Class frmPrint
                                         SetupToPrint(pPrinter, pPage, n, lDPI, rectDeviceBounds, pVisBounds, devFrameEnvelope)
 
                                         For iCopy = 1 To iNumCopies
-                                            lNumLoops = pPrinter.StartPrinting(devFrameEnvelope, 0)
-                                            pMxDocument.ActiveView.Output(lNumLoops, lDPI, rectDeviceBounds, pVisBounds, Nothing)
+                                            hDC = pPrinter.StartPrinting(devFrameEnvelope, 0)
+                                            pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                             pPrinter.FinishPrinting()
 
                                             If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
@@ -698,8 +698,8 @@ Friend Class frmPrint
                                 SetupToPrint(pPrinter, pPage, n, lDPI, rectDeviceBounds, pVisBounds, devFrameEnvelope)
 
                                 For iCopy = 1 To iNumCopies
-                                    lNumLoops = pPrinter.StartPrinting(devFrameEnvelope, 0)
-                                    pMxDocument.ActiveView.Output(lNumLoops, lDPI, rectDeviceBounds, pVisBounds, Nothing)
+                                    hDC = pPrinter.StartPrinting(devFrameEnvelope, 0)
+                                    pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                     pPrinter.FinishPrinting()
 
                                     If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
@@ -817,9 +817,9 @@ Friend Class frmPrint
 
                     For iCopy = 1 To iNumCopies
 
-                        lNumLoops = pPrinter.StartPrinting(devFrameEnvelope, 0)
+                        hDC = pPrinter.StartPrinting(devFrameEnvelope, 0)
 
-                        pMxDocument.ActiveView.Output(lNumLoops, lDPI, rectDeviceBounds, pVisBounds, Nothing)
+                        pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
 
                         pPrinter.FinishPrinting()
 
@@ -998,15 +998,15 @@ Friend Class frmPrint
         Dim lVertical_Resolution As Short
         Dim dPaperWidth As Double
         Dim dPaperHeight As Double
-        Dim dpgfrmprtEnvelope As ESRI.ArcGIS.Geometry.IEnvelope
+        Dim pDeviceBounds As ESRI.ArcGIS.Geometry.IEnvelope
 
         lVertical_Resolution = pPrinter.Resolution
-        dpgfrmprtEnvelope = New ESRI.ArcGIS.Geometry.Envelope
-        pPage.GetDeviceBounds(pPrinter, iCurrentPage, 0, lVertical_Resolution, dpgfrmprtEnvelope)
-        rectDeviceBounds.left = CInt(dpgfrmprtEnvelope.XMin)
-        rectDeviceBounds.top = CInt(dpgfrmprtEnvelope.YMin)
-        rectDeviceBounds.right = CInt(dpgfrmprtEnvelope.XMax)
-        rectDeviceBounds.bottom = CInt(dpgfrmprtEnvelope.YMax)
+        pDeviceBounds = New ESRI.ArcGIS.Geometry.Envelope
+        pPage.GetDeviceBounds(pPrinter, iCurrentPage, 0, lVertical_Resolution, pDeviceBounds)
+        rectDeviceBounds.left = CInt(pDeviceBounds.XMin)
+        rectDeviceBounds.top = CInt(pDeviceBounds.YMin)
+        rectDeviceBounds.right = CInt(pDeviceBounds.XMax)
+        rectDeviceBounds.bottom = CInt(pDeviceBounds.YMax)
 
 
         ' For EMF output the device rectangle is shifted to start at 0,0 while keeping its width

@@ -173,19 +173,19 @@ Friend Class frmReplaceText
         m_pTOCLayoutsManager = New DormeNiaManager
 
         'Text to replace
-        chkMatchCase.CheckState = 0
-        chkMatchWord.CheckState = 0
+        chkMatchCase.CheckState = CheckState.Unchecked
+        chkMatchWord.CheckState = CheckState.Unchecked
 
-        chkTextElements.CheckState = 1
-        chkDataFrames.CheckState = 0
-        chkLayers.CheckState = 0
-        chkLegendSymbols.CheckState = 0
+        chkTextElements.CheckState = CheckState.Checked
+        chkDataFrames.CheckState = CheckState.Unchecked
+        chkLayers.CheckState = CheckState.Unchecked
+        chkLegendSymbols.CheckState = CheckState.Unchecked
 
         cmdReplace.Enabled = False
 
         'Save to restore prior to exiting
-        m_sActiveKey = CStr(m_pTOCLayoutsManager.ActiveKey)
-        m_sActiveType = CStr(m_pTOCLayoutsManager.ActiveType)
+        m_sActiveKey = m_pTOCLayoutsManager.ActiveKey
+        m_sActiveType = m_pTOCLayoutsManager.ActiveType
 
         PopulateTreeView()
 
@@ -524,12 +524,12 @@ Friend Class frmReplaceText
         Do While Not pElement Is Nothing
             If TypeOf pElement Is IMapFrame Then
                 pMapFrame = CType(pElement, IMapFrame)
-                If chkDataFrames.CheckState = 1 Then ReplaceDataFrame(pMapFrame)
-                If chkLayers.CheckState = 1 Then ReplaceLayer(pMapFrame)
-                If chkLegendSymbols.CheckState = 1 Then ReplaceLegendSymbol(pMapFrame)
+                If chkDataFrames.CheckState = CheckState.Checked Then ReplaceDataFrame(pMapFrame)
+                If chkLayers.CheckState = CheckState.Checked Then ReplaceLayer(pMapFrame)
+                If chkLegendSymbols.CheckState = CheckState.Checked Then ReplaceLegendSymbol(pMapFrame)
             ElseIf TypeOf pElement Is ITextElement Then
                 pTextElement = CType(pElement, ITextElement)
-                If chkTextElements.CheckState = 1 Then ReplaceTextElement(pTextElement)
+                If chkTextElements.CheckState = CheckState.Checked Then ReplaceTextElement(pTextElement)
             ElseIf TypeOf pElement Is IEnumElement Then
                 pEnumElement = CType(pElement, IEnumElement)
                 pEnumElement.Reset()
@@ -537,12 +537,12 @@ Friend Class frmReplaceText
                 Do While Not pElementCompSub Is Nothing
                     If TypeOf pElementCompSub Is IMapFrame Then
                         pMapFrame = CType(pElementCompSub, IMapFrame)
-                        If chkDataFrames.CheckState = 1 Then ReplaceDataFrame(pMapFrame)
-                        If chkLayers.CheckState = 1 Then ReplaceLayer(pMapFrame)
-                        If chkLegendSymbols.CheckState = 1 Then ReplaceLegendSymbol(pMapFrame)
+                        If chkDataFrames.CheckState = CheckState.Checked Then ReplaceDataFrame(pMapFrame)
+                        If chkLayers.CheckState = CheckState.Checked Then ReplaceLayer(pMapFrame)
+                        If chkLegendSymbols.CheckState = CheckState.Checked Then ReplaceLegendSymbol(pMapFrame)
                     ElseIf TypeOf pElementCompSub Is ITextElement Then
                         pTextElement = CType(pElementCompSub, ITextElement)
-                        If chkTextElements.CheckState = 1 Then ReplaceTextElement(pTextElement)
+                        If chkTextElements.CheckState = CheckState.Checked Then ReplaceTextElement(pTextElement)
                     End If
                     pElementCompSub = pEnumElement.Next()
                 Loop
@@ -554,12 +554,12 @@ Friend Class frmReplaceText
                     pElementCompSub = pGroupElement.Element(iGroup)
                     If TypeOf pElementCompSub Is IMapFrame Then
                         pMapFrame = CType(pElementCompSub, IMapFrame)
-                        If chkDataFrames.CheckState = 1 Then ReplaceDataFrame(pMapFrame)
-                        If chkLayers.CheckState = 1 Then ReplaceLayer(pMapFrame)
-                        If chkLegendSymbols.CheckState = 1 Then ReplaceLegendSymbol(pMapFrame)
+                        If chkDataFrames.CheckState = CheckState.Checked Then ReplaceDataFrame(pMapFrame)
+                        If chkLayers.CheckState = CheckState.Checked Then ReplaceLayer(pMapFrame)
+                        If chkLegendSymbols.CheckState = CheckState.Checked Then ReplaceLegendSymbol(pMapFrame)
                     ElseIf TypeOf pElementCompSub Is ITextElement Then
                         pTextElement = CType(pElementCompSub, ITextElement)
-                        If chkTextElements.CheckState = 1 Then ReplaceTextElement(pTextElement)
+                        If chkTextElements.CheckState = CheckState.Checked Then ReplaceTextElement(pTextElement)
                     End If
                 Next iGroup
             End If
@@ -811,7 +811,7 @@ Friend Class frmReplaceText
         Dim sSearchText As String
         Dim sNewText As String
         Dim sChangeText As String
-        Dim iValueCount As Object
+        Dim vClassValue As Object
         'Get the properties object
         pGeoFeatureLayer = CType(pLayer, IGeoFeatureLayer)
 
@@ -849,10 +849,10 @@ Friend Class frmReplaceText
                     sOldText = pRendererClasses.Class(iClass)
                     ' Unique value labels are keyed by value, not by index, so the class's value
                     ' is read and used as the key to Label.
-                    iValueCount = pUniqueValueRenderer.Value(iClass)
+                    vClassValue = pUniqueValueRenderer.Value(iClass)
                     sChangeText = UpdateText(sOldText, sSearchText, sNewText)
                     If StrComp(sOldText, sChangeText, CompareMethod.Binary) <> 0 Then
-                        pUniqueValueRenderer.Label(CStr(iValueCount)) = sChangeText
+                        pUniqueValueRenderer.Label(CStr(vClassValue)) = sChangeText
                         m_iReplaceCount = m_iReplaceCount + 1
                     End If
                 End If
@@ -893,10 +893,10 @@ Friend Class frmReplaceText
                         End If
                     Else
                         sOldText = pRendererClasses.Class(iClass)
-                        iValueCount = pUniqueValueRenderer.Value(iClass)
+                        vClassValue = pUniqueValueRenderer.Value(iClass)
                         sChangeText = UpdateText(sOldText, sSearchText, sNewText)
                         If StrComp(sOldText, sChangeText, CompareMethod.Binary) <> 0 Then
-                            pUniqueValueRenderer.Label(CStr(iValueCount)) = sChangeText
+                            pUniqueValueRenderer.Label(CStr(vClassValue)) = sChangeText
                             m_iReplaceCount = m_iReplaceCount + 1
                         End If
                     End If
@@ -931,10 +931,10 @@ Friend Class frmReplaceText
                         End If
                     Else
                         sOldText = pRendererClasses.Class(iClass)
-                        iValueCount = pUniqueValueRenderer.Value(iClass)
+                        vClassValue = pUniqueValueRenderer.Value(iClass)
                         sChangeText = UpdateText(sOldText, sSearchText, sNewText)
                         If StrComp(sOldText, sChangeText, CompareMethod.Binary) <> 0 Then
-                            pUniqueValueRenderer.Label(CStr(iValueCount)) = sChangeText
+                            pUniqueValueRenderer.Label(CStr(vClassValue)) = sChangeText
                             m_iReplaceCount = m_iReplaceCount + 1
                         End If
                     End If

@@ -1387,7 +1387,7 @@ Friend Class frmSelectPages
 		Dim i As Object
 		Dim PageCount As Integer, StartingPageNumber As Integer, TemplatePageNumber As Integer
 		Dim lKey As String
-        Dim PaddedPageString As String, TempPageString As String, sTempTemplateKey As String
+        Dim sPageFormat As String, TempPageString As String, sTempTemplateKey As String
 		Dim pColl As Collection, pColl2 As Collection
 		Dim strpart() As String
 
@@ -1397,40 +1397,40 @@ Friend Class frmSelectPages
 			PageCount = m_pSeriesLayoutManager.TemplatePageCount(lKey)
 			' The padding width is the page count here. UpdateListBasedOnNode uses the node count
 			' instead.
-			PaddedPageString = PaddedPageNumberFormatString(PageCount)
+			sPageFormat = PaddedPageNumberFormatString(PageCount)
 			If AllPages Then
 				If AddPages Then
 					lstSorter.Items.Clear()
                     For i = 1 To PageCount
-                        lstSorter.Items.Add(CInt(i).ToString(PaddedPageString))
+                        lstSorter.Items.Add(CInt(i).ToString(sPageFormat))
                     Next i
 				Else
 					lstSorter.Items.Clear()
 				End If
 			Else
 				If AddPages Then
-                    lstSorter.Items.Add(CInt(PageNumber).ToString(PaddedPageString))
+                    lstSorter.Items.Add(CInt(PageNumber).ToString(sPageFormat))
                 Else
-                    TempPageString = CInt(PageNumber).ToString(PaddedPageString)
+                    TempPageString = CInt(PageNumber).ToString(sPageFormat)
                     For i = 0 To lstSorter.Items.Count - 1
                         If lstSorter.Items(i).ToString = TempPageString Then
                             ' The match is overwritten with a padded zero instead of being
                             ' removed. This keeps the indices of this For loop valid.
                             ' UpdatePageListString drops zeros later.
-                            lstSorter.Items(i) = CInt("0").ToString(PaddedPageString)
+                            lstSorter.Items(i) = CInt("0").ToString(sPageFormat)
                         End If
                     Next
                 End If
 			End If
 		ElseIf m_sActiveType = "SectionTemplate" Then
 			PageCount = m_pBookLayoutManager.BookPageCount(m_sBookKey)
-			PaddedPageString = PaddedPageNumberFormatString(PageCount)
+			sPageFormat = PaddedPageNumberFormatString(PageCount)
 			If lKey = m_sBookKey Then
 				If AllPages Then
 					If AddPages Then
 						lstSorter.Items.Clear()
 						For i = 1 To PageCount
-							lstSorter.Items.Add(CInt(i).ToString(PaddedPageString))
+							lstSorter.Items.Add(CInt(i).ToString(sPageFormat))
 						Next i
 					Else
 						lstSorter.Items.Clear()
@@ -1443,16 +1443,16 @@ Friend Class frmSelectPages
                     If AllPages Then
                         If AddPages Then
                             For i = 1 To PageCount
-                                lstSorter.Items.Add(CInt(StartingPageNumber + i - 1).ToString(PaddedPageString))
+                                lstSorter.Items.Add(CInt(StartingPageNumber + i - 1).ToString(sPageFormat))
                             Next i
                         Else
-                            TempPageString = CInt(PageNumber).ToString(PaddedPageString)
+                            TempPageString = CInt(PageNumber).ToString(sPageFormat)
                             For i = 0 To lstSorter.Items.Count - 1
                                 ' Unchecking a section zeroes every listed page inside its span,
                                 ' StartingPageNumber to StartingPageNumber + PageCount - 1.
                                 ' Example: start 5 and count 3 clear pages 5, 6 and 7.
                                 If CInt(lstSorter.Items.Item(i).ToString) >= StartingPageNumber And CInt(lstSorter.Items.Item(i).ToString) <= StartingPageNumber + PageCount - 1 Then
-                                    lstSorter.Items(i) = CInt("0").ToString(PaddedPageString)
+                                    lstSorter.Items(i) = CInt("0").ToString(sPageFormat)
                                 End If
                             Next i
                         End If
@@ -1473,7 +1473,7 @@ Friend Class frmSelectPages
                                 TemplatePageNumber = strpart(1)
 
                                 If lKey = sTempTemplateKey Then
-                                    lstSorter.Items.Add(CInt(StartingPageNumber + i - 1).ToString(PaddedPageString))
+                                    lstSorter.Items.Add(CInt(StartingPageNumber + i - 1).ToString(sPageFormat))
                                 End If
                             Next
                         Else
@@ -1484,12 +1484,12 @@ Friend Class frmSelectPages
                                 sTempTemplateKey = strpart(0)
                                 TemplatePageNumber = strpart(1)
                                 If lKey = sTempTemplateKey Then
-                                    pColl.Add(CInt(StartingPageNumber + i - 1).ToString(PaddedPageString))
+                                    pColl.Add(CInt(StartingPageNumber + i - 1).ToString(sPageFormat))
                                 End If
                             Next
                             For i = 0 To lstSorter.Items.Count - 1
                                 If ExistsInCollection(pColl, (lstSorter.Items.Item(i).ToString)) Then
-                                    lstSorter.Items.Item(i) = CInt("0").ToString(PaddedPageString)
+                                    lstSorter.Items.Item(i) = CInt("0").ToString(sPageFormat)
                                 End If
                             Next
                         End If
@@ -1497,12 +1497,12 @@ Friend Class frmSelectPages
                         If AddPages Then
                             ' PageNumber here is relative to the section. Example: start 10 and
                             ' page 3 give book page 12.
-                            lstSorter.Items.Add(CInt(StartingPageNumber + PageNumber - 1).ToString(PaddedPageString))
+                            lstSorter.Items.Add(CInt(StartingPageNumber + PageNumber - 1).ToString(sPageFormat))
                         Else
-                            TempPageString = CInt(StartingPageNumber + PageNumber - 1).ToString(PaddedPageString)
+                            TempPageString = CInt(StartingPageNumber + PageNumber - 1).ToString(sPageFormat)
                             For i = 0 To lstSorter.Items.Count - 1
                                 If lstSorter.Items(i).ToString = TempPageString Then
-                                    lstSorter.Items.Item(i) = CInt("0").ToString(PaddedPageString)
+                                    lstSorter.Items.Item(i) = CInt("0").ToString(sPageFormat)
                                 End If
                             Next
                         End If
