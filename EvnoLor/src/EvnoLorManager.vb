@@ -466,7 +466,7 @@ End Sub
         Dim pEnvelope As IEnvelope
         Dim pStdFont As stdole.StdFont
         Dim pFrameElement As IFrameElement
-        Dim MergeWithBreakGroup As IElement
+        Dim pLastElement As IElement
         Dim pRowElement As IElement
 
         pAppRefType = CreateObject("esriFramework.AppRef").GetType()
@@ -586,7 +586,7 @@ End Sub
                         m_pIndexElement.AddElement(pElement)
                         pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
                         bUseAlternateBackground = Not bUseAlternateBackground
-                        MergeWithBreakGroup = pElement
+                        pLastElement = pElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
                         vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
@@ -612,7 +612,7 @@ End Sub
                             m_pIndexElement.AddElement(pElement)
                             pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
                             bUseAlternateBackground = Not bUseAlternateBackground
-                            MergeWithBreakGroup = pElement
+                            pLastElement = pElement
                         Else
                             pRowElement = MakeRowGroup(vBrokenRowOID, pTmpPoint, pDisplay, bUseAlternateBackground)
                             vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
@@ -643,7 +643,7 @@ End Sub
                         m_pIndexElement.AddElement(pElement)
                         pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
                         bUseAlternateBackground = Not bUseAlternateBackground
-                        MergeWithBreakGroup = pElement
+                        pLastElement = pElement
                     Else
                         pRowElement = MakeRowGroup(vOID, pTmpPoint, pDisplay, bUseAlternateBackground)
                         vRowHeight = vCurrentPageHeight + GetElementHeight(pRowElement, pDisplay)
@@ -668,7 +668,7 @@ End Sub
                 m_pIndexElement.AddElement(pElement)
                 pTmpPoint.Y = pTmpPoint.Y - GetElementHeight(pElement, pDisplay)
                 bUseAlternateBackground = Not bUseAlternateBackground
-                MergeWithBreakGroup = pElement
+                pLastElement = pElement
                 'If this is the last listing on a page and ther is not another break then
                 'if listing page option is on, make all backgrounds the same height.
                 If (vTmp = pColumns.Count - 1 And Not (PageNumber = m_lPageCount)) Or m_bSamplePage Then
@@ -686,7 +686,7 @@ End Sub
                 vBrokenRowOID = vOID
                 vBrokenPreviousRowOID = vPreviousRowOID
                 'Stretch the last background to the bottom of the column.
-                MakeBackgroundsSameHeight(GetElementHeight(MergeWithBreakGroup, pDisplay) + vMaxColumnHeight - (pUpperLeft.Y - pTmpPoint.Y), MergeWithBreakGroup)
+                MakeBackgroundsSameHeight(GetElementHeight(pLastElement, pDisplay) + vMaxColumnHeight - (pUpperLeft.Y - pTmpPoint.Y), pLastElement)
                 'Set up for the next column
                 vCurrentPageWidth = vCurrentPageWidth + GetElementWidth(pElement, pDisplay)
                 ' Another column is started only if one more column width plus the spacing still
@@ -1141,7 +1141,7 @@ End Sub
         Dim pSelriNexProperties As IPropertySet, pDatabaseTable As ITable
         Dim pElement As IElement
         Dim pElementProperties As IElementProperties
-        Dim pFileClass As IFeatureClass
+        Dim pFeatureClass As IFeatureClass
         Dim pWorkspace As IFeatureWorkspace
         Dim sName As String
         Dim pLayer As IFeatureLayer
@@ -1239,8 +1239,8 @@ End Sub
                         m_pMapSeriesManager.Reset()
                         m_pMapSeriesManager.SetMapFrame(pMapFrame)
                         pLayer = m_pMapSeriesManager.IndexLayer
-                        pFileClass = pLayer.FeatureClass
-                        pLayerTable = pFileClass
+                        pFeatureClass = pLayer.FeatureClass
+                        pLayerTable = pFeatureClass
                         bValidMapSeriesFrameName = True
                     End If
                 Next
@@ -1519,12 +1519,12 @@ End Sub
         Dim pFeature As IFeature
         Dim bIsIndexGridPage As Boolean
         Dim bFromDB As Boolean
-        Dim vColPage As Int32
+        Dim lStartingPage As Int32
         Dim vTmp
         Dim pIndexCursor As ICursor
         Dim pTableSort As ITableSort
-        Dim bKeepGoing As Boolean
-        Dim bPreviousSetting As Boolean
+        Dim bHaveSortField As Boolean
+        Dim bSortOnField As Boolean
         Dim sFieldName As String
         Dim vFieldNames, vFieldValues
         Dim sFields As String
@@ -1610,7 +1610,7 @@ End Sub
             'Now determine if the map series frame has a visible index grid
             m_pMapSeriesManager.Reset()
             m_pMapSeriesManager.SetMapFrame(m_pMapSeriesFrame)
-            vColPage = m_pMapSeriesManager.StartingPage
+            lStartingPage = m_pMapSeriesManager.StartingPage
             pMapGrids = m_pMapSeriesFrame
             bIsIndexGridPage = False
             ' The first visible index grid supplies the row and column labels below. Without one,
@@ -1701,7 +1701,7 @@ End Sub
                         vPage = pRow.Value(lPageFld)
                         ' For example, total start 5, starting page 1 and page 3 give 5 + 1 + 3 -
                         ' 2 = 7. With both starts at 1, page 1 stays 1.
-                        pCol.Add(vTotalStartIndex + vColPage + vPage - 2, "PAGE_NUMBER")
+                        pCol.Add(vTotalStartIndex + lStartingPage + vPage - 2, "PAGE_NUMBER")
                     Else
                         pCol.Add(0, "PAGE_NUMBER")
                     End If
@@ -1770,21 +1770,21 @@ End Sub
 
             pTableSortCallBack = New clsTableSortNumberAware
 
-            bKeepGoing = False
+            bHaveSortField = False
 
             ' The sort fields are the ColumnSortOrder entries set to True, joined with commas in
             ' the order GetAllProperties returns them. The same direction applies to every field,
             ' and case is ignored.
             m_pColumnSortOrder.GetAllProperties(vFieldNames, vFieldValues)
             For vTmp = 0 To m_pColumnSortOrder.Count - 1
-                bPreviousSetting = vFieldValues(vTmp)
+                bSortOnField = vFieldValues(vTmp)
                 sFieldName = vFieldNames(vTmp)
-                If bPreviousSetting = True Then
-                    If bKeepGoing = True Then
+                If bSortOnField = True Then
+                    If bHaveSortField = True Then
                         sFields = sFields & "," & sFieldName
                     Else
                         sFields = sFieldName
-                        bKeepGoing = True
+                        bHaveSortField = True
                     End If
                 End If
             Next
@@ -1792,9 +1792,9 @@ End Sub
             pTableSort.Fields = sFields
 
             For vTmp = 0 To m_pColumnSortOrder.Count - 1
-                bPreviousSetting = vFieldValues(vTmp)
+                bSortOnField = vFieldValues(vTmp)
                 sFieldName = vFieldNames(vTmp)
-                If bPreviousSetting = True Then
+                If bSortOnField = True Then
                     pTableSort.Ascending(sFieldName) = m_bSortAscending
                     pTableSort.CaseSensitive(sFieldName) = False
                 End If
@@ -1865,7 +1865,7 @@ End Sub
         Dim pBackgroundSymbol As ISymbol = pColumnProperties.GetProperty("BackgroundSymbol")
         Dim bAlternateBack As Boolean = pColumnProperties.GetProperty("AlternateBackground")
         Dim pAlternateBackgroundSymbol As ISymbol = pColumnProperties.GetProperty("AlternateBackgroundSymbol")
-        Dim dWidthPercent As Double = pColumnProperties.GetProperty("ColumnWidth")
+        Dim dColumnWidth As Double = pColumnProperties.GetProperty("ColumnWidth")
         Dim dTopMargin As Double = pColumnProperties.GetProperty("MarginTop")
         Dim dBottomMargin As Double = pColumnProperties.GetProperty("MarginBottom")
         Dim dLeftMargin As Double = pColumnProperties.GetProperty("MarginLeft")
@@ -1887,7 +1887,7 @@ End Sub
         ' row removed it. It is stripped here so it never shows.
         RowText = Replace(RowText, "$$LASTCOMBINE", "")
         ' With column width 2 and margins of 0.1 on each side, 1.8 is left for text.
-        dTextWidth = dWidthPercent - dLeftMargin - dRightMargin
+        dTextWidth = dColumnWidth - dLeftMargin - dRightMargin
         Dim pTextElement As ITextElement
         pTextElement = New TextElement
         'Add text and get text dimensions.
@@ -1959,7 +1959,7 @@ End Sub
         pEnvelope = New Envelope
         ' The rectangle is built at the origin and then moved, so it spans from UpperLeft.Y -
         ' height up to UpperLeft.Y.
-        pEnvelope.PutCoords(0, 0, dWidthPercent, dColumnHeight)
+        pEnvelope.PutCoords(0, 0, dColumnWidth, dColumnHeight)
         Dim pTransform2d As ITransform2D
         pTransform2d = pEnvelope
         pTransform2d.Move(UpperLeft.X, UpperLeft.Y - dColumnHeight)
@@ -1970,7 +1970,7 @@ End Sub
         ' Left and Justify both anchor the text at the left margin. With width 2, margins 0.1 and
         ' Center alignment, X is UpperLeft.X + 0.1 + 0.9 = UpperLeft.X + 1.0.
         If sAlignment = "Right" Then
-            pPoint.X = UpperLeft.X + dWidthPercent - dRightMargin
+            pPoint.X = UpperLeft.X + dColumnWidth - dRightMargin
         ElseIf sAlignment = "Center" Then
             pPoint.X = UpperLeft.X + dLeftMargin + dTextWidth / 2
         Else
@@ -2076,12 +2076,12 @@ End Sub
         Dim pTextDrawSupport As ITextDrawSupport
         Dim pFontArray As Object
         Dim sDots As String
-        Dim vJustForNow As Object
+        Dim vDotsPosition As Object
         sBaseText = sExpression
 
         'Check for $$DOTS
-        vJustForNow = InStr(1, sExpression, "$$DOTS", vbTextCompare)
-        If vJustForNow > 0 Then
+        vDotsPosition = InStr(1, sExpression, "$$DOTS", vbTextCompare)
+        If vDotsPosition > 0 Then
             bUseDots = True
         Else
             bUseDots = False
@@ -2089,7 +2089,7 @@ End Sub
         sExpression = Replace(sExpression, "$$DOTS", "")
         ' Dots are added after wrapping only when the marker ends the text. For "Main St$$DOTS"
         ' the length after removal is 7, which equals the marker position 8 minus 1.
-        If Len(sExpression) = vJustForNow - 1 Then
+        If Len(sExpression) = vDotsPosition - 1 Then
             bIsLast = True
         Else
             bIsLast = False
@@ -2098,21 +2098,21 @@ End Sub
         pTextElement = New TextElement
         pSymbolString = pSymbol
         pTextDrawSupport = pTextElement.Symbol
-        Dim sBoldText As String
+        Dim sDrawText As String
         Dim vFontArrayPad As Object
         'If the row has tags then strip the tags to get the base text
         If bHasTags = True Then
-            pTextDrawSupport.GetDrawText(sExpression, sBoldText, pFontArray)
+            pTextDrawSupport.GetDrawText(sExpression, sDrawText, pFontArray)
         End If
         'If the stripped row has tags in it then there is a problem with the tags.  Ignore tags
-        If HasTags(sBoldText) = True Then
+        If HasTags(sDrawText) = True Then
             bHasTags = False
         End If
         'now scale using stripped text if has tags
         pTextElement.Symbol = pSymbolString
 
         If bHasTags = True Then
-            pTextElement.Text = sBoldText
+            pTextElement.Text = sDrawText
         Else
             pTextElement.Text = sExpression
         End If
@@ -2156,11 +2156,11 @@ End Sub
                         bIsOK = IsInArray(pFontArray, vTmp - 1)
                         If bIsOK = True Then
                             'Since we are only checking for tags then changing the symbol won't matter too much
-                            pTextDrawSupport.GetDrawText(sTest, sBoldText, vFontArrayPad)
-                            If HasTags(sBoldText) Then
-                                sBoldText = StripTags(sBoldText)
+                            pTextDrawSupport.GetDrawText(sTest, sDrawText, vFontArrayPad)
+                            If HasTags(sDrawText) Then
+                                sDrawText = StripTags(sDrawText)
                             End If
-                            sTest = sBoldText
+                            sTest = sDrawText
                         End If
                     Else
                         bIsOK = True
@@ -2219,8 +2219,8 @@ End Sub
 
             If bUseDots And bIsLast Then
                 If bHasTags Then
-                    pTextDrawSupport.GetDrawText(sSplitText, sBoldText, vFontArrayPad)
-                    pTextElement.Text = sBoldText
+                    pTextDrawSupport.GetDrawText(sSplitText, sDrawText, vFontArrayPad)
+                    pTextElement.Text = sDrawText
                 Else
                     pTextElement.Text = sSplitText
                 End If
@@ -2235,8 +2235,8 @@ End Sub
                 Do While dCurrentWidth <= dWidth
                     sTest = sSplitText & sDots
                     If bHasTags Then
-                        pTextDrawSupport.GetDrawText(sTest, sBoldText, vFontArrayPad)
-                        pTextElement.Text = sBoldText
+                        pTextDrawSupport.GetDrawText(sTest, sDrawText, vFontArrayPad)
+                        pTextElement.Text = sDrawText
                     Else
                         pTextElement.Text = sTest
                     End If
@@ -2258,8 +2258,8 @@ End Sub
                 Do While dCurrentWidth <= dWidth
                     sTest = Replace(sBaseText, "$$DOTS", sDots)
                     If bHasTags Then
-                        pTextDrawSupport.GetDrawText(sTest, sBoldText, vFontArrayPad)
-                        pTextElement.Text = sBoldText
+                        pTextDrawSupport.GetDrawText(sTest, sDrawText, vFontArrayPad)
+                        pTextElement.Text = sDrawText
                     Else
                         pTextElement.Text = sTest
                     End If
@@ -2279,12 +2279,12 @@ End Sub
         End If
         'Trim off the extra characters and return data in column coordinates.
         If bHasTags Then
-            pTextDrawSupport.GetDrawText(sSplitText, sBoldText, vFontArrayPad)
-            sBoldText = RTrim(sBoldText)
-            If Len(sBoldText) > 0 Then
+            pTextDrawSupport.GetDrawText(sSplitText, sDrawText, vFontArrayPad)
+            sDrawText = RTrim(sDrawText)
+            If Len(sDrawText) > 0 Then
                 ' If the drawn text ends in a line feed, the last line break and everything after
                 ' it are removed, so no empty line adds height.
-                If Asc(Right(sBoldText, 1)) = 10 Then
+                If Asc(Right(sDrawText, 1)) = 10 Then
                     sSplitText = Left(sSplitText, InStrRev(sSplitText, vbCrLf) - 1)
                 End If
             End If
@@ -2492,7 +2492,7 @@ End Sub
     ''' </summary>
     Private Sub MakeBackgroundsSameHeight(ByRef Height As Object, ByRef pGroupElement As IGroupElement)
         Dim vTmp1, vTmp2, vOldHeight
-        Dim pColumnProperties As IElementProperties
+        Dim pCellProperties As IElementProperties
         Dim pEnvelope As IEnvelope
         Dim pElement As IElement
         Dim pGroup As IGroupElement
@@ -2504,8 +2504,8 @@ End Sub
                     pGroup = pElement
                     For vTmp2 = 0 To pGroup.ElementCount - 1
                         pElement = pGroup.Element(vTmp2)
-                        pColumnProperties = pElement
-                        If pColumnProperties.Name = "COLUMNBACKGROUND" Then
+                        pCellProperties = pElement
+                        If pCellProperties.Name = "COLUMNBACKGROUND" Then
                             pElement.Geometry.Envelope.Height = Height
                             'Have to move the bottom of the element to the bottom of the group.
                             pEnvelope = pElement.Geometry.Envelope
@@ -2899,10 +2899,10 @@ End Sub
         Dim pApp As IApplication
         Dim pAppRefType As Type
         Dim pAppRefObj As Object
-        Dim pListsPerPage As IPropertySet
+        Dim pColumnListings As IPropertySet
         Dim pRow As IRow
         Dim pColValuesProperties As IPropertySet
-        Dim vColumnName
+        Dim lFieldIndex
         Dim vColumnHeading
         Dim lCounter
         Dim lRow As Int32
@@ -2924,10 +2924,10 @@ End Sub
         pApp = CType(pAppRefObj, IApplication)
         'Dimension the property collection
         m_pColumnDisplayOrder.GetAllProperties(vColumnHeading, vCount)
-        pListsPerPage = New PropertySet
+        pColumnListings = New PropertySet
         For vTmp = 0 To (m_pColumnDisplayOrder.Count - 1)
             pColValuesProperties = New PropertySet
-            pListsPerPage.SetProperty(vColumnHeading(vTmp), pColValuesProperties)
+            pColumnListings.SetProperty(vColumnHeading(vTmp), pColValuesProperties)
         Next
 
         'Now loop through rows and store a property array for each
@@ -2951,9 +2951,9 @@ End Sub
             ' sTmp joins all column values, and sCD joins every column except the last. Combining
             ' compares sCD, so the last display column is the one that gets merged.
             For vTmp = 0 To m_pColumnDisplayOrder.Count - 1
-                pColValuesProperties = pListsPerPage.GetProperty(vColumnHeading(vTmp))
-                vColumnName = pTable.FindField(vColumnHeading(vTmp))
-                sTest = pRow.Value(vColumnName)
+                pColValuesProperties = pColumnListings.GetProperty(vColumnHeading(vTmp))
+                lFieldIndex = pTable.FindField(vColumnHeading(vTmp))
+                sTest = pRow.Value(lFieldIndex)
                 sTmp = sTmp & sTest
                 If vTmp <= CInt(m_pColumnDisplayOrder.Count - 2) Then
                     sCD = sCD & sTest
@@ -2966,7 +2966,7 @@ End Sub
                 ' Every column's entry for this OID is removed, so all columns keep the same set
                 ' of keys.
                 For vTmp = 0 To (m_pColumnDisplayOrder.Count - 1)
-                    pColValuesProperties = pListsPerPage.GetProperty(vColumnHeading(vTmp))
+                    pColValuesProperties = pColumnListings.GetProperty(vColumnHeading(vTmp))
                     pColValuesProperties.RemoveProperty(CStr(lRow))
                 Next
             Else
@@ -2981,7 +2981,7 @@ End Sub
                     ' "A1, B2, C3".
                     If StrComp(sCD, sPrevCD, vbTextCompare) = 0 Then
                         'Combine the last column value of the current row with that of the previous row.
-                        pColValuesProperties = pListsPerPage.GetProperty(vColumnHeading(m_pColumnDisplayOrder.Count - 1))
+                        pColValuesProperties = pColumnListings.GetProperty(vColumnHeading(m_pColumnDisplayOrder.Count - 1))
                         'Then remove all properites of the current row.
                         sCurCDMap = pColValuesProperties.GetProperty(CStr(lRow))
                         sPrevCDMap = pColValuesProperties.GetProperty(CStr(lPrevious))
@@ -3008,7 +3008,7 @@ End Sub
                         pColValuesProperties.SetProperty(CStr(lPrevious), sPrevCDMap)
                         'Finally clean up the remaining table.
                         For vTmp = 0 To (m_pColumnDisplayOrder.Count - 1)
-                            pColValuesProperties = pListsPerPage.GetProperty(vColumnHeading(vTmp))
+                            pColValuesProperties = pColumnListings.GetProperty(vColumnHeading(vTmp))
                             pColValuesProperties.RemoveProperty(CStr(lRow))
                         Next
                         sPrevious = sTmp
@@ -3037,7 +3037,7 @@ End Sub
             pRow = pCursor.NextRow
         Loop
 
-        PopulateRowsValuesPropertySet = pListsPerPage
+        PopulateRowsValuesPropertySet = pColumnListings
     End Function
     ''' <summary>
     ''' A page's first and last listings are built from its first and last stored OIDs. Every

@@ -317,17 +317,17 @@ Partial Public Class SeriesIndexPropertyPage
         m_sLastColumnName = ""
 
         'Populate the column names list
-        Dim reserved As Object
-        Dim varValue As Object
-        ' GetAllProperties returns the names in reserved and the values in varValue. The column
+        Dim vNames As Object
+        Dim vValues As Object
+        ' GetAllProperties returns the names in vNames and the values in vValues. The column
         ' list shows the values of ColumnNames, while the display and sort order lists below show
         ' the names.
-        m_pColumnNames.GetAllProperties(reserved, varValue)
+        m_pColumnNames.GetAllProperties(vNames, vValues)
         lstListingColumns.Items.Clear()
         ' With no column names the loop does not run, and the column property tab is disabled
         ' below.
         For i = 0 To m_pColumnNames.Count - 1
-            lstListingColumns.Items.Add(varValue(i))
+            lstListingColumns.Items.Add(vValues(i))
         Next i
 
         If lstListingColumns.Items.Count > 0 Then
@@ -338,10 +338,10 @@ Partial Public Class SeriesIndexPropertyPage
         End If
 
         'Populate the column display order boxes
-        m_pColumnDisplayOrder.GetAllProperties(reserved, varValue)
+        m_pColumnDisplayOrder.GetAllProperties(vNames, vValues)
         lstDisplayOrder.Items.Clear()
         For i = 0 To m_pColumnDisplayOrder.Count - 1
-            lstDisplayOrder.Items.Add(reserved(i))
+            lstDisplayOrder.Items.Add(vNames(i))
         Next i
         If lstDisplayOrder.Items.Count > 0 Then
             lstDisplayOrder.SelectedIndex = 0
@@ -353,13 +353,13 @@ Partial Public Class SeriesIndexPropertyPage
         OptDisplayDirectionRtoL.Checked = Not (m_bDisplayLeftToRight)
 
         'Populate the sort order boxes
-        m_pColumnSortOrder.GetAllProperties(reserved, varValue)
+        m_pColumnSortOrder.GetAllProperties(vNames, vValues)
 
         lstSortOrder.Items.Clear()
         For i = 0 To m_pColumnSortOrder.Count - 1
-            lstSortOrder.Items.Add(reserved(i))
+            lstSortOrder.Items.Add(vNames(i))
             ' The stored value of each sort-order entry sets its check box.
-            lstSortOrder.SetItemChecked(i, m_pColumnSortOrder.GetProperty(reserved(i)))
+            lstSortOrder.SetItemChecked(i, m_pColumnSortOrder.GetProperty(vNames(i)))
         Next i
         If lstSortOrder.Items.Count > 0 Then
             lstSortOrder.SelectedIndex = 0
