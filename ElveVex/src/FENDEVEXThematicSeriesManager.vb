@@ -145,7 +145,7 @@ Public Class FENDEVEXThematicSeriesManager
             Dim pCustomTextNames, pCustomTexts As IPropertySet
             Dim bCustomTextNameExists, bCustomTextExists As Boolean
             Dim vCustomTextNames As Object
-            Dim vCustomTexts As Object
+            Dim vCustomTextIDs As Object
             Dim vKey As Object
             Dim sCustomTextID As String
 
@@ -172,12 +172,12 @@ Public Class FENDEVEXThematicSeriesManager
                     ' In CustomTextNames the keys are custom text IDs and the values are display
                     ' names. GetAllProperties returns both arrays in the same order, so index vKey
                     ' pairs a name with its ID.
-                    pCustomTextNames.GetAllProperties(vCustomTexts, vCustomTextNames)
+                    pCustomTextNames.GetAllProperties(vCustomTextIDs, vCustomTextNames)
 
                     'Get custom text id
                     For vKey = 0 To pCustomTextNames.Count - 1
                         If vCustomTextNames(vKey) = CustomTextName Then
-                            sCustomTextID = vCustomTexts(vKey)
+                            sCustomTextID = vCustomTextIDs(vKey)
                             ' When several IDs share a name, the first one in enumeration order
                             ' wins.
                             Exit For

@@ -137,16 +137,16 @@ UserErrHandler:
 		Dim pFieldFormats As Integer
 		Dim pIndex As Short
 		Dim pFields As IFields
-		Dim pFeature As Collection
+		Dim pPart As Collection
 		Dim pType_Renamed As String
 		Dim pEvaluate As String
 		If Not pTable Is Nothing Then pFields = pTable.Fields
 		If EvaluateExpression(pExpression) = False Then Exit Function
-		For Each pFeature In pPartsList
-			pEvaluate = pFeature.Item(1)
+		For Each pPart In pPartsList
+			pEvaluate = pPart.Item(1)
 			If pEvaluate = "Field" Then
 				If Not pTable Is Nothing Then
-					pField = pFeature.Item(2)
+					pField = pPart.Item(2)
 					' FindField returns -1 when the name is not in the table.
 					pIndex = pTable.FindField(pField)
 					If pIndex = -1 Then
@@ -160,13 +160,13 @@ UserErrHandler:
 								GoTo BreakPoint
 						End Select
 					End If
-					pFormatParams = pFeature.Item(3)
+					pFormatParams = pPart.Item(3)
 				Else
 					pMsg = "Field " & Chr(34) & "[" & pField & "]" & Chr(34) & " is invalid in scope of expression!"
 					GoTo BreakPoint
 				End If
 			End If
-		Next pFeature
+		Next pPart
 		pStatus = True
 		VerifyExpression = pStatus
 		' The summary is built from pPartsList. The first part is prefixed "PUT" and later parts
@@ -175,50 +175,50 @@ UserErrHandler:
 			Dim pField3 As String
 			Dim pFieldCount As Integer
 			Dim pFormatParams2 As Collection
-			Dim pFrameNames As Collection
+			Dim pModifier As Collection
 			Dim pReservedWord As String
 			Dim pMsgString As String
 			If pPopupResults = True Then
 				pMsgString = ""
 				pMsgString = pMsgString & "Labeling Instructions:" & vbNewLine
 				pFieldCount = 0
-				For Each pFeature In pPartsList
+				For Each pPart In pPartsList
 					If pFieldCount <> 0 Then
 						pMsgString = pMsgString & vbTab & "AND" & vbTab
 					Else
 						pMsgString = pMsgString & vbTab & "PUT" & vbTab
 					End If
-					pEvaluate = pFeature.Item(1)
-					pField3 = pFeature.Item(2)
+					pEvaluate = pPart.Item(1)
+					pField3 = pPart.Item(2)
 					If pEvaluate = "Field" Then
-						pFormatParams2 = pFeature.Item(3)
+						pFormatParams2 = pPart.Item(3)
 						pFieldFormats = 0
-						For Each pFrameNames In pFormatParams2
+						For Each pModifier In pFormatParams2
 							' The first modifier shares the field's line and shows only its name.
 							' Later modifiers each get an indented FORMAT line with both
 							' parameters.
 							If pFieldFormats <> 0 Then
 								pMsgString = pMsgString & vbTab & vbTab
-								pMsgString = pMsgString & vbTab & "FORMAT:" & pFrameNames.Item(1) & "," & pFrameNames.Item(2) & "," & pFrameNames.Item(3) & vbNewLine
+								pMsgString = pMsgString & vbTab & "FORMAT:" & pModifier.Item(1) & "," & pModifier.Item(2) & "," & pModifier.Item(3) & vbNewLine
 								pFieldFormats = 1
 							Else
-								pMsgString = pMsgString & UCase(pEvaluate) & ":" & pField3 & "," & pFrameNames.Item(1) & vbNewLine
+								pMsgString = pMsgString & UCase(pEvaluate) & ":" & pField3 & "," & pModifier.Item(1) & vbNewLine
 								pFieldFormats = 1
 							End If
-						Next pFrameNames
+						Next pModifier
 					Else
 						If pEvaluate = "RESERVEDWORD" Then
-							pReservedWord = pFeature.Item(2)
+							pReservedWord = pPart.Item(2)
 							pMsgString = pMsgString & UCase(pEvaluate) & ":" & pReservedWord & vbNewLine
 						Else
 							' Text parts are shown in quotes so leading and trailing spaces stay
 							' visible.
-							pReservedWord = pFeature.Item(2)
+							pReservedWord = pPart.Item(2)
 							pMsgString = pMsgString & UCase(pEvaluate) & ":" & Chr(34) & pReservedWord & Chr(34) & vbNewLine
 						End If
 					End If
 					pFieldCount = 1
-				Next pFeature
+				Next pPart
 				MsgBox(pMsgString, vbInformation, "Valid Expression")
 			End If
 		End If
@@ -252,7 +252,7 @@ UserErrHandler:
 		Dim pResults As Collection
 		Dim pFormatParams As Collection
 		Dim pFormatParams2 As Collection
-		Dim pNewFeature As Collection
+		Dim pPart As Collection
 		Dim pOpenOffset As Integer
 		Dim pEvaluate As String
 		pPartsList = New Collection
@@ -269,9 +269,9 @@ UserErrHandler:
 		If InStr(1, pExpression, "[", CompareMethod.Text) = 0 And InStr(1, pExpression, "]", CompareMethod.Text) = 0 Then
 			pMsg = "Expression is Valid!"
 			pResults = EvaluateText2(pExpression)
-			For Each pNewFeature In pResults
-				pPartsList.Add(pNewFeature)
-			Next pNewFeature
+			For Each pPart In pResults
+				pPartsList.Add(pPart)
+			Next pPart
 		Else
 			' These two checks catch a missing "[" or "]" kind outright. Unbalanced counts are
 			' caught during the scan.
@@ -296,17 +296,17 @@ UserErrHandler:
 						pOpenOffset = pCloseBracketOffset + 1
 						pExpressionPart = Mid(pExpression, pOpenOffset, pOffset - pOpenOffset)
 						pResults = EvaluateText2(pExpressionPart)
-						For Each pNewFeature In pResults
-							pPartsList.Add(pNewFeature)
-						Next pNewFeature
+						For Each pPart In pResults
+							pPartsList.Add(pPart)
+						Next pPart
 					End If
 					' Emits the text before the first "[". At offset 1 there is none.
 					If pPrevBracket = "None" And pOffset > 1 Then
 						pExpressionPart = Mid(pExpression, 1, pOffset - 1)
 						pResults = EvaluateText2(pExpressionPart)
-						For Each pNewFeature In pResults
-							pPartsList.Add(pNewFeature)
-						Next pNewFeature
+						For Each pPart In pResults
+							pPartsList.Add(pPart)
+						Next pPart
 					End If
 					pPrevBracket = "Open"
 					pOpenBracketOffset = pOffset
@@ -354,11 +354,11 @@ UserErrHandler:
 							pMsg = pResults(2)
 							GoTo BreakPoint
 						End If
-						pNewFeature = New Collection
-						pNewFeature.Add(pEvaluate)
-						pNewFeature.Add(pField)
-						pNewFeature.Add(pFormatParams2)
-						pPartsList.Add(pNewFeature)
+						pPart = New Collection
+						pPart.Add(pEvaluate)
+						pPart.Add(pField)
+						pPart.Add(pFormatParams2)
+						pPartsList.Add(pPart)
 					End If
 					pPrevBracket = "Close"
 					' pOffset has already been moved past any modifiers, so this records the end
@@ -376,9 +376,9 @@ UserErrHandler:
 							pOpenOffset = pCloseBracketOffset + 1
 							pExpressionPart = Mid(pExpression, pOpenOffset, pOffset - pOpenOffset + 1)
 							pResults = EvaluateText2(pExpressionPart)
-							For Each pNewFeature In pResults
-								pPartsList.Add(pNewFeature)
-							Next pNewFeature
+							For Each pPart In pResults
+								pPartsList.Add(pPart)
+							Next pPart
 						End If
 					End If
 				End If
@@ -1257,12 +1257,12 @@ BreakPoint:
 	''' regions.
 	''' </summary>
 	Private Function MakeLabelString(ByRef pTable As ITable, ByRef pRow As IRow) As Boolean
-		Dim pDatasetCollection As New Collection
+		Dim pFieldNames As New Collection
 		Dim pCollection As Collection
 		Dim pItem As Object
 		Dim pFieldIndex As Short
 		Dim pFormatParams As Collection
-		Dim pFields As Collection
+		Dim pModifiers As Collection
 		Dim pNewString As Object
 		Dim pField As String
 		Dim pFieldName As Object
@@ -1284,15 +1284,15 @@ BreakPoint:
 				'Add the field names to a collection that is set to not except duplicate keys. This limits the
 				'field names to a unique list that can be used with pRow to read and store values.
 				On Error Resume Next 'An error will occur when a duplicate key is added, this is ok since the key is already in the list and we only want one instance of the key.
-				pDatasetCollection.Add(pField, pField)
+				pFieldNames.Add(pField, pField)
 				On Error GoTo FillCollection2Err
 			End If
 		Next pItem
 		pCollection = New Collection
 		' Each distinct field is read from the row once, keyed by name. Collection keys ignore
 		' case, so "[Name]" and "[NAME]" share one value.
-		For Each pFieldName In pDatasetCollection
-				pField = pDatasetCollection(pFieldName)
+		For Each pFieldName In pFieldNames
+				pField = pFieldNames(pFieldName)
 				pFieldIndex = pTable.FindField(pField)
 				pOldValue = pRow.Value(pFieldIndex)
 				pCollection.Add(pOldValue, pField)
@@ -1302,8 +1302,8 @@ BreakPoint:
 			pField = pItem.Item(2)
 			If pEvaluate = "Field" Then
 				pNewString = pCollection(pField)
-				pFields = pItem.Item(3)
-				For Each pFormatParams In pFields
+				pModifiers = pItem.Item(3)
+				For Each pFormatParams In pModifiers
 					pModifier = pFormatParams.Item(1)
 					pParam1 = pFormatParams.Item(2)
 					pParam2 = pFormatParams.Item(3)
@@ -1416,7 +1416,7 @@ ErrorProc:
 		pPopupResults = False
 	End Sub
 	Private Function EvaluateText2(ByRef pTextString As String) As Collection
-		Dim pTextDivider As String
+		Dim sPartKind As String
 		Dim pDividerOffset As Integer
 		Dim pTextEntry As Collection
 		Dim pText As String
@@ -1424,7 +1424,7 @@ ErrorProc:
 		Dim pTextCollection As New Collection
 		pDividerOffset = InStr(1, pTextString, "$$", CompareMethod.Text)
 		Dim pTextPart As String
-		Dim pNewDivider As Object
+		Dim i As Object
 		Dim pCharacter As String
 		' Splits plain text at each "$$". The run of letters, digits and underscores after it
 		' becomes a RESERVEDWORD part, and the first other character ends the run. The name is not
@@ -1433,30 +1433,30 @@ ErrorProc:
 		Do While pDividerOffset > 0
 			pText = Microsoft.VisualBasic.Left(pTextString, pDividerOffset - 1)
 			If pText <> "" Then
-				pTextDivider = "Text"
+				sPartKind = "Text"
 				pTextEntry = New Collection
-				pTextEntry.Add(pTextDivider)
+				pTextEntry.Add(sPartKind)
 				pTextEntry.Add(pText)
 				pTextCollection.Add(pTextEntry)
 			End If
 			pTextPart = Microsoft.VisualBasic.Right(pTextString, Len(pTextString) - pDividerOffset - 1)
 			pStrCheck = ""
-			For pNewDivider = 1 To Len(pTextPart)
-				pCharacter = Microsoft.VisualBasic.Mid(pTextPart, pNewDivider, 1)
+			For i = 1 To Len(pTextPart)
+				pCharacter = Microsoft.VisualBasic.Mid(pTextPart, i, 1)
 				If (pCharacter >= "A" And pCharacter <= "Z") Or (pCharacter >= "a" And pCharacter <= "z") Or pCharacter = "_" Or (pCharacter >= "0" And pCharacter <= "9") Then
 					pStrCheck = pStrCheck & pCharacter
 				Else
 					Exit For
 				End If
-			Next pNewDivider
+			Next i
 			' Compared case-insensitively. For "$$DOTS", only the "$$" becomes a Text part and
 			' "DOTS" stays in the remaining text, so it renders literally.
 			If pStrCheck = "DOTS" Then pStrCheck = ""
 
 			If Len(pStrCheck) > 0 Then
-				pTextDivider = "RESERVEDWORD"
+				sPartKind = "RESERVEDWORD"
 				pTextEntry = New Collection
-				pTextEntry.Add(pTextDivider)
+				pTextEntry.Add(sPartKind)
 				pTextEntry.Add(pStrCheck)
 				pTextCollection.Add(pTextEntry)
 				' This drops everything through the end of the keyword. The keyword starts at
@@ -1466,9 +1466,9 @@ ErrorProc:
 			Else
 				' Nothing usable follows "$$", so the two characters are kept as literal text and
 				' scanning resumes after them.
-				pTextDivider = "Text"
+				sPartKind = "Text"
 				pTextEntry = New Collection
-				pTextEntry.Add(pTextDivider)
+				pTextEntry.Add(sPartKind)
 				pTextEntry.Add("$$")
 				pTextCollection.Add(pTextEntry)
 				pTextString = Microsoft.VisualBasic.Right(pTextString, Len(pTextString) - (pDividerOffset + 1))
@@ -1476,9 +1476,9 @@ ErrorProc:
 			pDividerOffset = InStr(1, pTextString, "$$", CompareMethod.Text)
 		Loop
 		If pTextString <> "" Then
-			pTextDivider = "Text"
+			sPartKind = "Text"
 			pTextEntry = New Collection
-			pTextEntry.Add(pTextDivider)
+			pTextEntry.Add(sPartKind)
 			pTextEntry.Add(pTextString)
 			pTextCollection.Add(pTextEntry)
 		End If

@@ -107,18 +107,18 @@ End Sub
 
 Public Sub RemoveLayout(ByRef Key As String)
 
-  Dim pValue As Object
+  Dim i As Object
   Dim KeyOK As Boolean
   ' Keys can only be searched by position. Under Option Compare Text the match ignores case.
-  For pValue = 1 To Keys.Count
-    If Key = Keys.Item(pValue) Then
+  For i = 1 To Keys.Count
+    If Key = Keys.Item(i) Then
       KeyOK = True
       Exit For
     End If
   Next
 
   If KeyOK Then
-    Keys.Remove(pValue)
+    Keys.Remove(i)
   Else
     Exit Sub
   End If

@@ -87,13 +87,13 @@ Partial Public Class clsExtension
     End Property
 
     Private Sub IPersistVariant_Load(ByVal Stream As IVariantStream) Implements IPersistVariant.Load
-        Dim nRetVal As Integer
+        Dim nVersion As Integer
 
-        nRetVal = Stream.Read()
+        nVersion = Stream.Read()
 
         ' Save writes the marker 1 and then the collection, so a value below 1 means no layout
         ' collection follows in the stream.
-        If nRetVal < 1 Then GoTo Exit_Load
+        If nVersion < 1 Then GoTo Exit_Load
         Call LoadLayoutCollection(Stream)
 
 Exit_Load:
