@@ -117,53 +117,53 @@ Module General_Functions
         ' When no device context is obtained, drawing is skipped and a blank bitmap is still
         ' returned.
         Try
-        If DeviceContext <> IntPtr.Zero Then
+            If DeviceContext <> IntPtr.Zero Then
 
-            'create the raw geometry for the symbol
-            ' to fit in...in the Picturebox
-            Dim f_OutlineBox As IEnvelope = New EnvelopeClass()
-            'Fix for the vertical line symbols
-            If TypeOf symbol Is IMarkerSymbol Then
-                ' Markers are drawn at the centroid of this box. For a 32 x 16 image the box is
-                ' (0,8)-(32,16), so the point is (16,12).
-                f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
-            ElseIf TypeOf symbol Is ITextSymbol Then
-                ' Text symbols match this branch first, so the combined test below only ever
-                ' matches line symbols.
-                f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
-            ElseIf (TypeOf symbol Is ILineSymbol) Or (TypeOf symbol Is ITextSymbol) Then
-                ' The shape is the bottom edge of this box, so the line lies at half the height.
-                ' For a 32 x 16 image it runs from (0,8) to (32,8).
-                f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
-            Else
-                ' Fill and any other symbol types use the whole image as their envelope.
-                f_OutlineBox.PutCoords(CType(margin, Double), CType(margin, Double), CType(width - margin, Double), CType(height - margin, Double))
+                'create the raw geometry for the symbol
+                ' to fit in...in the Picturebox
+                Dim f_OutlineBox As IEnvelope = New EnvelopeClass()
+                'Fix for the vertical line symbols
+                If TypeOf symbol Is IMarkerSymbol Then
+                    ' Markers are drawn at the centroid of this box. For a 32 x 16 image the box is
+                    ' (0,8)-(32,16), so the point is (16,12).
+                    f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
+                ElseIf TypeOf symbol Is ITextSymbol Then
+                    ' Text symbols match this branch first, so the combined test below only ever
+                    ' matches line symbols.
+                    f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
+                ElseIf (TypeOf symbol Is ILineSymbol) Or (TypeOf symbol Is ITextSymbol) Then
+                    ' The shape is the bottom edge of this box, so the line lies at half the height.
+                    ' For a 32 x 16 image it runs from (0,8) to (32,8).
+                    f_OutlineBox.PutCoords(CType(margin, Double), CType((height - margin) / 2, Double), CType(width - margin, Double), CType(height - margin, Double))
+                Else
+                    ' Fill and any other symbol types use the whole image as their envelope.
+                    f_OutlineBox.PutCoords(CType(margin, Double), CType(margin, Double), CType(width - margin, Double), CType(height - margin, Double))
+                End If
+
+                'create the transformation
+                Dim pTransformation As ITransformation = CreateTransFromDC(CType(DeviceContext, Integer), width, height)
+                'set the output shape to be the geometry
+                iOutlineBox = CreateSymShape(symbol, f_OutlineBox)
+                ' Both the transformation and the shape are required; if either is missing, error
+                ' vbObjectError + 7008 is raised.
+                If Not (pTransformation Is Nothing) And Not (iOutlineBox Is Nothing) Then
+                    ' Set up and draw the symbol.
+                    symbol.SetupDC(DeviceContext, pTransformation)
+                    ' SetupDC must come before Draw, and ResetDC must follow it so the symbol no
+                    ' longer holds the device context.
+                    symbol.Draw(iOutlineBox)
+                    symbol.ResetDC()
+
+                Else
+                    Err.Raise(vbObjectError + 7008, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
+                End If
             End If
-
-            'create the transformation
-            Dim pTransformation As ITransformation = CreateTransFromDC(CType(DeviceContext, Integer), width, height)
-            'set the output shape to be the geometry
-            iOutlineBox = CreateSymShape(symbol, f_OutlineBox)
-            ' Both the transformation and the shape are required; if either is missing, error
-            ' vbObjectError + 7008 is raised.
-            If Not (pTransformation Is Nothing) And Not (iOutlineBox Is Nothing) Then
-                ' Set up and draw the symbol.
-                symbol.SetupDC(DeviceContext, pTransformation)
-                ' SetupDC must come before Draw, and ResetDC must follow it so the symbol no
-                ' longer holds the device context.
-                symbol.Draw(iOutlineBox)
-                symbol.ResetDC()
-
-            Else
-                Err.Raise(vbObjectError + 7008, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
-            End If
-        End If
         Finally
-        'release the hdc and dispose the graphics
-        iGraphic.ReleaseHdc(DeviceContext)
-        ' The device context is released before the Graphics is disposed, and both happen before
-        ' the bitmap is handed out.
-        iGraphic.Dispose()
+            'release the hdc and dispose the graphics
+            iGraphic.ReleaseHdc(DeviceContext)
+            ' The device context is released before the Graphics is disposed, and both happen before
+            ' the bitmap is handed out.
+            iGraphic.Dispose()
         End Try
 
         ' The caller owns the returned Bitmap and is responsible for disposing it.
