@@ -490,6 +490,7 @@ Friend Class ThemeProperties
                 ' Error Resume Next stays in effect for the rest of this handler, so later errors
                 ' in Load are passed over as well.
                 On Error Resume Next
+                pNode = Nothing
                 pNode = tvwLayers.Nodes.Find(sKey, True)(0)
                 If Not pNode Is Nothing Then pNode.Checked = bVis
 

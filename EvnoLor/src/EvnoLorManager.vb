@@ -2008,8 +2008,8 @@ End Sub
     End Function
     ''' <summary>
     ''' The symbol reports its size in points. Points are returned as is. For centimetres, 36 points
-    ''' gives 36 / 72 × 2.54 = 1.27. Every other page unit takes the inch branch, where 36 points
-    ''' gives 0.5.
+    ''' gives 36 / 72 × 2.54 = 1.27, and for millimetres 12.7. Every other page unit takes the inch
+    ''' branch, where 36 points gives 0.5.
     ''' </summary>
     Private Sub GetTextSize(ByVal pTextElement As ITextElement, ByRef dWidth As Double, ByRef dHeight As Double, ByRef Display As IDisplay)
         Dim dWidthPaperUnits As Double
@@ -2025,6 +2025,9 @@ End Sub
         ElseIf m_pPageUnits = esriUnits.esriCentimeters Then
             dWidth = dWidthPaperUnits / 72 * 2.54
             dHeight = dHeightPaperUnits / 72 * 2.54
+        ElseIf m_pPageUnits = esriUnits.esriMillimeters Then
+            dWidth = dWidthPaperUnits / 72 * 25.4
+            dHeight = dHeightPaperUnits / 72 * 25.4
         Else
             dWidth = dWidthPaperUnits / 72
             dHeight = dHeightPaperUnits / 72

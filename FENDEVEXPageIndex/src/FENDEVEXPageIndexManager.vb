@@ -157,13 +157,15 @@ Public Class FENDEVEXPageIndexManager
         Return pFeature.Value(pFeature.Fields.FindField(m_sPageNameFieldName)) & "  " & lNumber
     End Function
 
-    ''' <summary>A length in points in the layout's page units (inches unless centimetres or points).</summary>
+    ''' <summary>A length in points in the layout's page units (inches unless centimetres, millimetres or points).</summary>
     Private Function PointsToPageUnits(ByVal dPoints As Double) As Double
         Select Case ActivePageLayout().Page.Units
             Case esriUnits.esriPoints
                 PointsToPageUnits = dPoints
             Case esriUnits.esriCentimeters
                 PointsToPageUnits = dPoints / 72 * 2.54
+            Case esriUnits.esriMillimeters
+                PointsToPageUnits = dPoints / 72 * 25.4
             Case Else
                 PointsToPageUnits = dPoints / 72
         End Select

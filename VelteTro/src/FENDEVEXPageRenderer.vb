@@ -744,6 +744,7 @@ Friend Class FENDEVEXPageRenderer
                     pEnvelope = pClone.Clone
                     On Error Resume Next
                     pElement.Geometry = pEnvelope
+                    On Error GoTo 0
                 End If
 
                 ' Convert to a page within this series. Example: a StartingPage of 5 and a series
@@ -809,6 +810,7 @@ Friend Class FENDEVEXPageRenderer
                             pEnvelope = pClone.Clone
                             On Error Resume Next
                             pSeriesLocatorElement.Geometry = pEnvelope
+                            On Error GoTo 0
                         End If
                         m_pSeriesLocatorManager.SetMapToPageNumber(lSeriesPage)
                     End If
@@ -827,6 +829,7 @@ Friend Class FENDEVEXPageRenderer
                 pEnvelope.Height = 0
                 On Error Resume Next
                 pElement.Geometry = pEnvelope
+                On Error GoTo 0
 
                 For j = 1 To m_pSeriesLocatorFrames.Count
                     pSeriesMapFrame = m_pSeriesLocatorFrames.Item(j)
@@ -844,6 +847,7 @@ Friend Class FENDEVEXPageRenderer
                             pEnvelope.Height = 0
                             On Error Resume Next
                             pSeriesLocatorElement.Geometry = pEnvelope
+                            On Error GoTo 0
                         End If
                     End If
                 Next j
@@ -967,7 +971,7 @@ Friend Class FENDEVEXPageRenderer
 
             lMapPageCount = pMapSeriesManager.PageCount
             lIndex = pMapSeriesManager.StartingPage
-            If m_pCurrentPage <= lIndex + lMapPageCount - 1 And m_pCurrentPage >= lIndex Then
+            If lMapSeriesPageStart <= lIndex + lMapPageCount - 1 And lMapSeriesPageStart >= lIndex Then
                 ' These after-macros receive lSeriesPage as it was left by the drawing loop above.
                 If pMapSeriesManager.HasAfterMacro Then
                     id = pMapSeriesManager.AfterMacro
@@ -1607,9 +1611,11 @@ Friend Class FENDEVEXPageRenderer
             pLayer = pMapFrame.Map.Layer(lLayerIndex)
             If TypeOf pLayer Is ICompositeLayer Then
                 pGroupLayer = pLayer
-                ' Group layers are walked here through CheckCompositeLayerLayers, which adds their
-                ' auto-refreshed feature layers to m_pAutoRefreshLayers.
-                CheckCompositeLayerLayers(pGroupLayer)
+                ' Group layers are walked through CompositeHasAutoRefreshLayers.
+                If CompositeHasAutoRefreshLayers(pGroupLayer) Then
+                    bReturn = True
+                    Exit For
+                End If
                 pLayer = pGroupLayer
             Else
                 If m_pLegendLabeler.IsAutoRefreshedLegend(pLayer) Then
@@ -1633,7 +1639,10 @@ Friend Class FENDEVEXPageRenderer
                 pLayer = pCompLayer.Layer(lLayerIndex)
                 If TypeOf pLayer Is ICompositeLayer Then
                     pGroupLayer = pLayer
-                    CompositeHasAutoRefreshLayers(pGroupLayer)
+                    If CompositeHasAutoRefreshLayers(pGroupLayer) Then
+                        bReturn = True
+                        Exit For
+                    End If
                     pLayer = pGroupLayer
                 Else
                     If m_pLegendLabeler.IsAutoRefreshedLegend(pLayer) Then

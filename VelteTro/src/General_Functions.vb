@@ -1110,7 +1110,7 @@ Partial Module General_Functions
     Public Sub ExecuteCommand(ByVal sCommand As String)
         Try
             ' Running through "cmd /c" lets shell syntax in sCommand work and closes the window
-            ' when the command ends. The process is started without waiting for it to finish.
+            ' when the command ends. It is waited for, so that files it reads can be deleted after.
             Dim cmdPage_process As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("cmd", "/c " & sCommand)
             cmdPage_process.RedirectStandardOutput = False
             cmdPage_process.UseShellExecute = True
@@ -1118,6 +1118,7 @@ Partial Module General_Functions
             Dim myProcess As New System.Diagnostics.Process
             myProcess.StartInfo = cmdPage_process
             myProcess.Start()
+            myProcess.WaitForExit()
 
         Catch ex As Exception
 

@@ -1004,8 +1004,12 @@ Friend Class frmCopyPasteLayers
                                         End If
                                     Else
                                         ' Last index in the path, so the copy is inserted in this
-                                        ' group at that position.
-                                        pGTargetLayers.InsertLayerInGroup(pGroupLayer, pNewLayer, False, CInt(Val(sExportName)))
+                                        ' group at that position, or at its bottom past its count.
+                                        If Val(sExportName) <= pSourceGroupLayer.Count Then
+                                            pGTargetLayers.InsertLayerInGroup(pGroupLayer, pNewLayer, False, CInt(Val(sExportName)))
+                                        Else
+                                            pGroupLayer.Add(pNewLayer)
+                                        End If
                                         Exit Do
                                     End If
                                 Loop While InStr(1, sExportName, "$$", CompareMethod.Text) > 0

@@ -241,8 +241,8 @@ Friend Class frmExport
         'Turn off map refreshing during processing
         Dim pMxApp As ESRI.ArcGIS.ArcMapUI.IMxApplication2
         pMxApp = m_pApp
-        ' The drawing pause is undone both after the export and in the Catch, so both places must
-        ' stay in step with this line.
+        ' The drawing pause is undone after the export, in the Catch and before each early exit,
+        ' so all those places must stay in step with this line.
         If ChkPauseDrawing.Checked = True Then pMxApp.PauseDrawing = True
         ' Lets the status bar animation and the drawing pause take effect before the long export
         ' starts.
@@ -295,6 +295,9 @@ Friend Class frmExport
             'Test other needed criteria (defined elsewhere.)  Grid Layer isn't defined until just now.
             If txtPath.Text = "" Then
                 MsgBox("Selected export file location is not valid!", MsgBoxStyle.Critical)
+                pAnime.Hide()
+                If ChkPauseDrawing.Checked = True Then pMxApp.PauseDrawing = False
+                If bTurnOnFontSmoothing = True Then EnableFontSmoothing()
                 Exit Sub
             End If
 
@@ -302,6 +305,9 @@ Friend Class frmExport
             bIsPathValid = CheckForValidPath(txtPath.Text)
             If bIsPathValid = False Then
                 MsgBox("Selected export file location is not valid!", MsgBoxStyle.Critical)
+                pAnime.Hide()
+                If ChkPauseDrawing.Checked = True Then pMxApp.PauseDrawing = False
+                If bTurnOnFontSmoothing = True Then EnableFontSmoothing()
                 Exit Sub
             End If
 
@@ -442,7 +448,7 @@ Friend Class frmExport
                             pFinalExport.Cleanup()
                             ' A pause runs only when the box is checked and the value is above
                             ' zero. txtPause allows 0 to 300 seconds.
-                            If chkPause.CheckState = System.Windows.Forms.CheckState.Checked And CDbl(txtPause.Text) > 0 Then
+                            If chkPause.CheckState = System.Windows.Forms.CheckState.Checked AndAlso CDbl(txtPause.Text) > 0 Then
                                 lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                 UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                 Pause(CDbl(txtPause.Text))
@@ -569,7 +575,7 @@ Friend Class frmExport
                                 'End the export
                                 pFinalExport.FinishExporting()
                                 pFinalExport.Cleanup()
-                                If chkPause.CheckState = System.Windows.Forms.CheckState.Checked And CDbl(txtPause.Text) > 0 Then
+                                If chkPause.CheckState = System.Windows.Forms.CheckState.Checked AndAlso CDbl(txtPause.Text) > 0 Then
                                     lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                     UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                     Pause(CDbl(txtPause.Text))
@@ -599,7 +605,12 @@ Friend Class frmExport
             ElseIf optPrintPages.Checked = True Then
                 ' ParseOutPages returns Nothing when no page survives parsing and filtering.
                 pPagesToPrint = ParseOutPages(txtPrintPages.Text)
-                If (pPagesToPrint Is Nothing) Then Exit Sub
+                If (pPagesToPrint Is Nothing) Then
+                    pAnime.Hide()
+                    If ChkPauseDrawing.Checked = True Then pMxApp.PauseDrawing = False
+                    If bTurnOnFontSmoothing = True Then EnableFontSmoothing()
+                    Exit Sub
+                End If
                 If sActiveType = "SeriesLayout" Then
                     '*************************************************************************************************************
                     ' - Printing Pages Other Than All or Current For Map Series
@@ -645,7 +656,7 @@ Friend Class frmExport
                                 'End the export
                                 pFinalExport.FinishExporting()
                                 pFinalExport.Cleanup()
-                                If chkPause.CheckState = System.Windows.Forms.CheckState.Checked And CDbl(txtPause.Text) > 0 Then
+                                If chkPause.CheckState = System.Windows.Forms.CheckState.Checked AndAlso CDbl(txtPause.Text) > 0 Then
                                     lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                     UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                     Pause(CDbl(txtPause.Text))
@@ -762,7 +773,7 @@ Friend Class frmExport
                         'End the export
                         pFinalExport.FinishExporting()
                         pFinalExport.Cleanup()
-                        If chkPause.CheckState = System.Windows.Forms.CheckState.Checked And CDbl(txtPause.Text) > 0 Then
+                        If chkPause.CheckState = System.Windows.Forms.CheckState.Checked AndAlso CDbl(txtPause.Text) > 0 Then
                             lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                             UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                             Pause(CDbl(txtPause.Text))
@@ -1720,7 +1731,8 @@ Kerror:
             'It's a path so we know we can run the program and start up a default cmd prompt based on the outcome.
             lblPrintStatus.Text = "Running python script..."
             UpdateStatusBar("Running python script...", False, False)
-            ExecuteCommand(pythonexe + " " + PythonScriptFileName)
+            ' The script path is quoted so paths with spaces reach python as one argument.
+            ExecuteCommand(pythonexe & " """ & PythonScriptFileName & """")
         End If
 
         'Delete single page PDFs

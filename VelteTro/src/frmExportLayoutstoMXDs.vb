@@ -118,9 +118,7 @@ Friend Class frmExportLayoutstoMXDs
                     ' For example, texts "Main", "Set A" and "Plan" give "C:\Out\Main_Set A_Plan".
                     If pNode.ImageIndex = 8 Then sLayoutFullName = sMXDPath & sDFName & "_" & sDFKey & "_" & sLayoutName
 
-                    ' The path has no extension added here; the saved file takes the layout text
-                    ' as its name.
-                    pApplication.SaveAsDocument(sLayoutFullName, True)
+                    pApplication.SaveAsDocument(sLayoutFullName & ".mxd", True)
 
                 End If
 

@@ -335,7 +335,6 @@ fin:
         If chkDeletePDFs.Checked Then
             General_Functions.UpdateStatusBar("Deleting single page PDFs...", False, False)
             For Each row In DataGridViewPDFList.Rows
-                PrintLine(1, row.Cells(1).Value)
                 filePath = row.Cells(1).Value
                 If Dir(filePath, FileAttribute.Normal) <> "" Then
                     Kill(filePath)

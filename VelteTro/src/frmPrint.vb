@@ -117,7 +117,6 @@ Friend Class frmPrint
             Dim iStartingPageNum As Integer
             Dim sFileName As String
             Dim sFileExtension As String
-            Dim sParseFileName() As String
             Dim sFullFilePathAndName As String
             Dim sLastPageLayout As String
             Dim sThisPageLayout As String
@@ -133,9 +132,9 @@ Friend Class frmPrint
             sFullFilePathAndName = ""
             sFileExtension = ""
 
-            ' The extension is taken as the text after the first dot. "book.ps" gives base "book"
-            ' and extension "ps", so pages become "book_3.ps". A name without a dot gets ".ps"
-            ' appended.
+            ' The extension is taken as the text after the file name's last dot. "book.ps" gives
+            ' base "book" and extension "ps", so pages become "book_3.ps". A name without a dot
+            ' gets ".ps" appended.
             If chkPrintToFile.CheckState = CheckState.Checked Then
                 If TypeOf pPrinter Is ESRI.ArcGIS.Output.IPsPrinter Then
                     CommonDialog1Save.Filter = "Postscript Files (*.ps,*.eps)|*.ps,*.eps"
@@ -148,10 +147,9 @@ Friend Class frmPrint
                 End If
                 sFullFilePathAndName = CommonDialog1Save.FileName
                 If sFullFilePathAndName <> "" Then
-                    If InStr(1, sFullFilePathAndName, ".", CompareMethod.Text) > 0 Then
-                        sParseFileName = Split(sFullFilePathAndName, ".", , CompareMethod.Text)
-                        sFileName = sParseFileName(0)
-                        sFileExtension = sParseFileName(1)
+                    If System.IO.Path.GetExtension(sFullFilePathAndName) <> "" Then
+                        sFileName = System.IO.Path.ChangeExtension(sFullFilePathAndName, Nothing)
+                        sFileExtension = Mid(System.IO.Path.GetExtension(sFullFilePathAndName), 2)
                     Else
                         sFileName = sFullFilePathAndName
                         sFileExtension = "ps"
@@ -268,7 +266,7 @@ Friend Class frmPrint
 
                                         ' The pause follows every copy of every tile. Two tiles
                                         ' times three copies means six pauses for one page.
-                                        If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
+                                        If chkPause.CheckState = CheckState.Checked AndAlso txtPause.Text > 0 Then
                                             lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                             UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                             varPixels = Pause(CDbl(txtPause.Text))
@@ -434,7 +432,7 @@ Friend Class frmPrint
                                             pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                             pPrinter.FinishPrinting()
 
-                                            If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
+                                            If chkPause.CheckState = CheckState.Checked AndAlso txtPause.Text > 0 Then
                                                 lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                                 UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                                 varPixels = Pause(CDbl(txtPause.Text))
@@ -557,7 +555,7 @@ Friend Class frmPrint
                                             pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                             pPrinter.FinishPrinting()
 
-                                            If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
+                                            If chkPause.CheckState = CheckState.Checked AndAlso txtPause.Text > 0 Then
                                                 lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                                 UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                                 varPixels = Pause(CDbl(txtPause.Text))
@@ -689,9 +687,9 @@ Friend Class frmPrint
 
                                 If chkPrintToFile.CheckState = CheckState.Checked Then
                                     If pPage.PageToPrinterMapping = ESRI.ArcGIS.Carto.esriPageToPrinterMapping.esriPageMappingTile Then
-                                        pPrinter.PrintToFile = sFileName & "_" & i & "_" & n & "." & sFileExtension
+                                        pPrinter.PrintToFile = sFileName & "_" & i & If(bSkipLastPage, "-" & lPageFromSection, "") & "_" & n & "." & sFileExtension
                                     Else
-                                        pPrinter.PrintToFile = sFileName & "_" & i & "." & sFileExtension
+                                        pPrinter.PrintToFile = sFileName & "_" & i & If(bSkipLastPage, "-" & lPageFromSection, "") & "." & sFileExtension
                                     End If
                                 End If
 
@@ -702,7 +700,7 @@ Friend Class frmPrint
                                     pMxDocument.ActiveView.Output(hDC, lDPI, rectDeviceBounds, pVisBounds, Nothing)
                                     pPrinter.FinishPrinting()
 
-                                    If chkPause.CheckState = CheckState.Checked And txtPause.Text > 0 Then
+                                    If chkPause.CheckState = CheckState.Checked AndAlso txtPause.Text > 0 Then
                                         lblPrintStatus.Text = "Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds..."
                                         UpdateStatusBar("Pausing " & FormatNumber(CDbl(txtPause.Text), 0) & " seconds...", False, False)
                                         varPixels = Pause(CDbl(txtPause.Text))

@@ -441,6 +441,9 @@ ErrorHandler:
 							rasterLayer = baseLayer
 							pName = layerProperties.DataSourceName
 							s = UCase(layerProperties.DataSourceName.NameString)
+							If Len(s) = 0 Then
+								s = UCase(rasterLayer.FilePath)
+							End If
 						Else
 							pName = layerProperties.DataSourceName
 							s = UCase(pName.WorkspaceName.PathName)
@@ -448,7 +451,7 @@ ErrorHandler:
 						If InStr(1, s, UCase(sOld)) > 0 Then
 							newPath = Replace(s, sOld, sNew)
 							If TypeOf baseLayer Is ESRI.ArcGIS.Carto.IRasterLayer Then
-								pName = GetRasterDataSetName(newPath)
+								pName = GetRasterDataSetName(newPath, Len(layerProperties.DataSourceName.NameString) = 0)
 								layerProperties.DataSourceName = pName
 								wsName = pName.WorkspaceName
 								pName.WorkspaceName = wsName

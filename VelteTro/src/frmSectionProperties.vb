@@ -158,10 +158,9 @@ Friend Class frmSectionProperties
         Dim pAlternateTemplateProperties As IPropertySet
 
         SectionProperties.SetProperty("ContinuePageNumbers", optPageNumberingContinue.Checked)
-        ' Non-numeric text leaves the stored NewPageNumber unchanged. CInt rounds to even, so
-        ' "2.5" gives 2 and "3.5" gives 4. A value past the Integer range passes IsNumeric but
-        ' makes CInt throw.
-        If IsNumeric(txtPageNumber.Text) Then
+        ' Non-numeric text, or a value past the Integer range, leaves the stored NewPageNumber
+        ' unchanged. CInt rounds to even, so "2.5" gives 2 and "3.5" gives 4.
+        If IsNumeric(txtPageNumber.Text) AndAlso Math.Abs(CDbl(txtPageNumber.Text)) < Integer.MaxValue Then
             SectionProperties.SetProperty("NewPageNumber", CInt(txtPageNumber.Text))
         End If
 
@@ -197,8 +196,9 @@ Friend Class frmSectionProperties
                 pAlternateTemplateProperties.SetProperty("AddMethod", "AddAtPage")  'alternate added begining at a particular page
             End If
             ' Both add and substitute options are stored whatever Method is chosen, so switching
-            ' methods keeps the other settings. Non-numeric page text is stored as 1.
-            If IsNumeric(Me.txtInsertPageNumber.Text) Then
+            ' methods keeps the other settings. Non-numeric page text, or a value past the Integer
+            ' range, is stored as 1.
+            If IsNumeric(Me.txtInsertPageNumber.Text) AndAlso Math.Abs(CDbl(Me.txtInsertPageNumber.Text)) < Integer.MaxValue Then
                 pAlternateTemplateProperties.SetProperty("AddPageNumber", CInt(Me.txtInsertPageNumber.Text))
             Else
                 pAlternateTemplateProperties.SetProperty("AddPageNumber", 1)
@@ -210,7 +210,7 @@ Friend Class frmSectionProperties
             Else
                 pAlternateTemplateProperties.SetProperty("SubstituteMethod", "SubstitutePages")
             End If
-            If IsNumeric(Me.txtSubstitutePageNumbers.Text) Then
+            If IsNumeric(Me.txtSubstitutePageNumbers.Text) AndAlso Math.Abs(CDbl(Me.txtSubstitutePageNumbers.Text)) < Integer.MaxValue Then
                 ' Stored as a single Integer, so only one page number is kept here.
                 pAlternateTemplateProperties.SetProperty("SubstitutePageList", CInt(Me.txtSubstitutePageNumbers.Text))
             Else
@@ -269,10 +269,10 @@ Friend Class frmSectionProperties
         Dim sAddMethod As String
         Dim sSubstituteMethod As String
 
-        If m_bInitializing Then Exit Sub
+        ' Clearing the list leaves no item selected.
+        If m_bInitializing Or Me.lstAlternateTemplates.SelectedIndex < 0 Then Exit Sub
 
-        ' Requires a selected item and a property set already stored in SectionProperties under
-        ' every alternate key.
+        ' Requires a property set already stored in SectionProperties under every alternate key.
         sKey = m_pAlternateTemplateKeys(Me.lstAlternateTemplates.SelectedIndex + 1)
         pAlternateTemplateProperties = SectionProperties.GetProperty(sKey)
         sMethod = pAlternateTemplateProperties.GetProperty("Method")

@@ -162,6 +162,8 @@ Public Class CommandTests
                            Dim dialog = CType(form, VelteTro.frmSectionProperties)
                            title = dialog.Text
                            dialog.optPageNumberingStart.Checked = True
+                           ' A number past the Integer range, typed on the way, is not taken.
+                           dialog.txtPageNumber.Text = "99999999999"
                            dialog.txtPageNumber.Text = "5"
                            Assert.Equal(True, f.Books.SectionProperties("BookLayout1Section1").GetProperty("ContinuePageNumbers"))
                            dialog.cmdOK.PerformClick()

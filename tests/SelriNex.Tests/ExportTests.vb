@@ -81,8 +81,8 @@ Public Class ExportTests
 
     ''' <summary>
     ''' Export of every page of a four-page series: to PNG, named by page name, each the page's size at 96 dpi and each
-    ''' showing its own sheet; to PDF, one page per file, and the merge script, run, merges them into one PDF of four
-    ''' pages. The layout is left on its default page.
+    ''' showing its own sheet; to PDF (in a folder with a space), one page per file, and the merge script, run, merges
+    ''' them into one PDF of four pages. The layout is left on its default page.
     ''' </summary>
     <Fact>
     Public Sub ExportWritesEachPageOfASeriesAndTheScriptMergesThePdfs()
@@ -99,10 +99,11 @@ Public Class ExportTests
             Next
             Assert.Equal(4, png.Select(Function(n) Convert.ToBase64String(System.IO.File.ReadAllBytes(System.IO.Path.Combine(f.Folder, n)))).Distinct().Count())
 
-            Export(f.App, f.Folder, d, "PDF (*.pdf)", "atlas.pdf")
-            Assert.Equal(4, ToolsBrowserTests.MergedWidths(System.IO.Path.Combine(f.Folder, "atlas.pdf"))?.Length)
-            Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(f.Folder, ".pdf", ".py"))
-            Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(System.IO.Path.Combine(f.Folder, "atlas_" & k & ".pdf"))))
+            Dim pdfs = Directory.CreateDirectory(System.IO.Path.Combine(f.Folder, "my pdfs")).FullName
+            Export(f.App, pdfs, d, "PDF (*.pdf)", "atlas.pdf")
+            Assert.Equal(4, ToolsBrowserTests.MergedWidths(System.IO.Path.Combine(pdfs, "atlas.pdf"))?.Length)
+            Assert.Equal({"atlas.pdf", "atlas.py", "atlas_1.pdf", "atlas_2.pdf", "atlas_3.pdf", "atlas_4.pdf"}, Written(pdfs, ".pdf", ".py"))
+            Assert.All(Enumerable.Range(1, 4), Sub(k) Assert.Equal(1, PdfPages(System.IO.Path.Combine(pdfs, "atlas_" & k & ".pdf"))))
             Assert.Equal("15|Sheet: East Vale|East Vale  2|sheets", f.Shown())
             Assert.Empty(d.Errors)
         End Using
@@ -111,7 +112,7 @@ Public Class ExportTests
     ''' <summary>
     ''' File names and pages of a series starting at page 5 (layout pages 1 to 8), with the GeoPDF extension present:
     ''' odd pages of a range named by page name; base name and page number dropped; all pages to AI ("atlas.ai" keeps
-    ''' its base name); GeoPDF picked and then PNG: the page is drawn.
+    ''' its base name); GeoPDF picked and then PNG: the page is drawn; a range with no page left keeps the dialog open.
     ''' </summary>
     <Fact>
     Public Sub ExportNamesFilesByTheNamingOptionsAndPageRanges()
@@ -134,6 +135,17 @@ Public Class ExportTests
                     Dim drawn = From x In Enumerable.Range(0, page.Width \ 4) From y In Enumerable.Range(0, page.Height \ 4) Where page.GetPixel(x * 4, y * 4).ToArgb() <> Color.White.ToArgb()
                     Assert.NotEmpty(drawn)
                 End Using
+
+                ' No page left by the odd/even filter: the dialog stays open with drawing and the animation back.
+                Dim state As Boolean() = Nothing
+                Export(f.App, f.Folder, d, "PNG (*.png)", "none.png", "6", more:=Sub(x)
+                                                                          x.cmbPrintSides.Text = "Odd Pages"
+                                                                          x.cmdOK.PerformClick()
+                                                                          state = {f.App.PauseDrawing, f.App.MainForm.StatusProgress.Available}
+                                                                          x.cmbPrintSides.Text = "All pages in range"
+                                                                      End Sub)
+                Assert.Equal({False, False}, state)
+                Assert.True(System.IO.File.Exists(System.IO.Path.Combine(f.Folder, "none_6.png")))
                 Assert.Empty(d.Errors)
             End Using
         Finally

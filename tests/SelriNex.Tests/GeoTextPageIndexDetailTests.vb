@@ -285,7 +285,8 @@ Public Class GeoTextPageIndexDetailTests
         End Using
     End Sub
 
-    ''' <summary>Without page names a line is "Page n"; lines that do not fit the rectangle's height go into further columns.</summary>
+    ''' <summary>Without page names a line is "Page n"; lines that do not fit the rectangle's height go into further columns
+    ''' (measured in the page's units).</summary>
     <Fact>
     Public Sub PageIndexWithoutPageNamesFillsColumnsWhereTheFrameIsTooShort()
         Using f As New Fixture()
@@ -299,6 +300,12 @@ Public Class GeoTextPageIndexDetailTests
             Assert.Equal({"Page 1", "Page 2", "Page 3"}, index.Select(Function(l) l.Text))
             Dim places = index.Select(Function(l) CType(CType(l, IElement).Geometry, ESRI.ArcGIS.Geometry.IPoint)).Select(Function(p) (Math.Round(p.X, 6), Math.Round(p.Y, 6)))
             Assert.Equal({(0.5, 3.0), (0.5, Math.Round(3 - 1 / 6, 6)), (1.5, 3.0)}, places)
+            ' The same on a page in millimetres, the lines measured in millimetres.
+            f.App.MxDocument.PageLayout.Page.Units = esriUnits.esriMillimeters
+            CType(f.PageIndex, IElement).Geometry = MakeEnvelope(12.7, 66, 63.5, 76.2)
+            manager.RefreshIndex(3)
+            places = Lines(f.PageIndex).Select(Function(l) CType(CType(l, IElement).Geometry, ESRI.ArcGIS.Geometry.IPoint)).Select(Function(p) (Math.Round(p.X, 6), Math.Round(p.Y, 6)))
+            Assert.Equal({(12.7, 76.2), (12.7, Math.Round(76.2 - 25.4 / 6, 6)), (38.1, 76.2)}, places)
             Assert.Empty(f.Messages)
         End Using
     End Sub

@@ -243,7 +243,8 @@ Public Class LegendTests
 
     ''' <summary>
     ''' Tools' Legend Labeler puts labeler settings, edited on its page, on the feature layer selected in the TOC, and the
-    ''' pages relabel its legend; Edit's item removes them after asking. With no layer selected both say so.
+    ''' pages relabel its legend (inside a group layer as well); Edit's item removes them after asking. With no layer
+    ''' selected both say so.
     ''' </summary>
     <Fact>
     Public Sub LegendLabelerCommandsPutSettingsOnTheSelectedLayerAndRemoveThem()
@@ -269,6 +270,14 @@ Public Class LegendTests
                 renderer.SetLayoutToPage(page.Item1)
                 Assert.Equal(page.Item2, Label(lakes))
             Next
+            ' Moved into a group layer, it is relabelled all the same.
+            Dim group As New GroupLayer()
+            f.Frame.Map.DeleteLayer(lakes)
+            group.Add(lakes)
+            f.Frame.Map.AddLayer(group)
+            renderer.SetPageLayout(f.App.MxDocument.PageLayout)
+            renderer.SetLayoutToPage(1)
+            Assert.Equal("Lake Mere, Lake Tarn", Label(lakes))
 
             Click(f.App, "FENDEVEXLegendLabeler.DeleteLegendLabelerProperties")
             Assert.False(labeler.IsAutoRefreshedLegend(lakes))

@@ -257,4 +257,29 @@ Public Class PageRendererTests
         End Using
     End Sub
 
+    ''' <summary>A renderer on the document's layout, its series frame given a tool macro ("Stamp") to run "Before" or
+    ''' "After" drawing.</summary>
+    Friend Shared Function RendererWithToolMacro(f As SeriesDocument, runs As String) As VelteTro.FENDEVEXPageRenderer
+        Dim series = f.Props(f.Element(Of IMapFrame)("Sheets Frame"), "MapSeriesProperties")
+        For Each kv In {("RunMacro" & runs, CObj(True)), ("Macro" & runs & "Document", "C:\tools.tbx"), ("Macro" & runs & "Module", "Stamp"), ("MacroType", "Tool")}
+            series.SetProperty(kv.Item1, kv.Item2)
+        Next
+        Dim renderer As New VelteTro.FENDEVEXPageRenderer()
+        renderer.SetPageLayout(f.App.MxDocument.PageLayout)
+        Return renderer
+    End Function
+
+    ''' <summary>
+    ''' A series starting at layout page 5 hides its frame on pages 1 to 4; on page 5 the frame, shown again, runs its
+    ''' before-macro, a tool, and the tool's failure (the geoprocessor here runs none) reaches the caller.
+    ''' </summary>
+    <Fact>
+    Public Sub AMacroFailingOnAFrameShownAgainReachesTheCaller()
+        Using f As New SeriesDocument(startingPage:=5)
+            Dim renderer = RendererWithToolMacro(f, "Before")
+            renderer.SetLayoutToPage(1)
+            Assert.Contains("Stamp", Assert.Throws(Of COMException)(Sub() renderer.SetLayoutToPage(5)).Message)
+        End Using
+    End Sub
+
 End Class

@@ -60,7 +60,7 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>Page ranges: listed pages and runs (pages past the series' end skipped), odd or even pages of the range
-    ''' or of all, and copies (a spooled job of the same name gets " (2)").</summary>
+    ''' or of all, and copies (a spooled job of the same name gets " (2)"; the pause box, emptied, is not read).</summary>
     <Fact>
     Public Sub PagesOddEvenAndCopies()
         Using f As New TocTests.Fixture(), d As New Answers()
@@ -70,6 +70,7 @@ Public Class PrintTests
                                                                                           p.txtPrintPages.Text = "1-4"
                                                                                           p.cmbPrintSides.Text = "Even Pages"
                                                                                           p.txtCopies.Value = 2
+                                                                                          p.txtPause.Text = ""
                                                                                       End Sub))
             Assert.Equal(Names("Road Series", "1", "3"), Print(f, d, Sub(p)
                                                                          p.optPrintAll.Checked = True
@@ -81,7 +82,8 @@ Public Class PrintTests
 
     ''' <summary>
     ''' A book: the current section (its templates' pages in book order, each template shown in turn, the one shown before
-    ''' shown again at the end) and a range of book pages, spooled under the book's name and the job's page count.
+    ''' shown again at the end) and a range of book pages, spooled under the book's name and the job's page count; a
+    ''' book page in two sections, printed to file.
     ''' </summary>
     <Fact>
     Public Sub TheCurrentSectionAndARangeOfABook()
@@ -91,6 +93,18 @@ Public Class PrintTests
             Assert.Equal("BookLayout1Section1Template3", f.Toc.ActiveKey)
             Assert.Equal(Names("Atlas", "1", "2", "3"), Print(f, d, Sub(p) p.txtPrintPages.Text = "4-5,8"))
             Assert.Equal("BookLayout1Section1Template3", f.Toc.ActiveKey)
+
+            ' With "Appendix" numbered from 1, book page 1 is in both sections: printed to file, each has its own file.
+            BookTests.EditSection(f.Books, "BookLayout1Section2", Sub(s)
+                                                                      s.SetProperty("ContinuePageNumbers", False)
+                                                                      s.SetProperty("NewPageNumber", 1)
+                                                                  End Sub)
+            Assert.Empty(Print(f, d, Sub(p)
+                                         p.txtPrintPages.Text = "1"
+                                         p.chkPrintToFile.Checked = True
+                                         p.CommonDialog1Save.FileName = System.IO.Path.Combine(f.Folder, "atlas.prn")
+                                     End Sub))
+            Assert.Equal({"atlas_1-1.prn", "atlas_1.prn"}, System.IO.Directory.GetFiles(f.Folder, "atlas*").Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Empty(d.Errors)
         End Using
     End Sub
@@ -98,7 +112,7 @@ Public Class PrintTests
     ''' <summary>
     ''' Tiles: a page larger than the paper goes out as one sheet per tile of the paper's size (top half, then bottom
     ''' half); the "to" box caps the tiles; printed to file, each page and tile gets the file name the dialog builds from
-    ''' the name chosen, nothing is spooled; a later job without Print to file is spooled.
+    ''' the name chosen (in a folder with a dot as well), nothing is spooled; a later job without Print to file is spooled.
     ''' </summary>
     <Fact>
     Public Sub TilesAndPrintToFile()
@@ -137,6 +151,14 @@ Public Class PrintTests
                         End Sub)
             ' Unticked again, the next job reaches the printer.
             Assert.Equal(Names("Road Series", "2"), Print(f, d, Sub(p) p.txtPrintPages.Text = "2"))
+            ' A dot in a folder's name is not the extension's.
+            Dim dotted = Directory.CreateDirectory(System.IO.Path.Combine(f.Folder, "my.out")).FullName
+            Print(f, d, Sub(p)
+                            p.txtPrintPages.Text = "2"
+                            p.chkPrintToFile.Checked = True
+                            p.CommonDialog1Save.FileName = System.IO.Path.Combine(dotted, "road.prn")
+                        End Sub)
+            Assert.Equal({"road_2.prn"}, System.IO.Directory.GetFiles(dotted).Select(Function(p) System.IO.Path.GetFileName(p)))
             Assert.Equal({"road_1.prn", "road_1_1.prn", "road_1_2.prn", "road_2.prn", "road_3.prn", "road_3_1.prn", "road_3_2.prn", "road_4.prn"},
                          System.IO.Directory.GetFiles(f.Folder, "road*").Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Empty(d.Errors)

@@ -179,6 +179,16 @@ Public Class SeriesIndexTests
                     Assert.Equal(" " & listings(CInt(Math.Min(k * perPage, listings.Count) - 1)).Name, manager.LastListing(k))
                 Next
             Next
+            ' On a page in millimetres (the element, columns and margins in them), text is measured in millimetres too.
+            f.App.MxDocument.PageLayout.Page.Units = esriUnits.esriMillimeters
+            f.NewIndexElement(127, 76.2)
+            f.SetUpIndex(configure:=Sub(p)
+                                        For Each name In {"Listing", "Page"}
+                                            CType(CType(p.GetProperty("ColumnsProperties"), IPropertySet).GetProperty(name), IPropertySet).SetProperty("ColumnWidth", 50.8)
+                                        Next
+                                    End Sub)
+            Dim rows = Math.Floor((76.2 - (LineHeight(12, True) * 25.4 + 0.1)) / (LineHeight(10, False) * 25.4 + 0.1))
+            Assert.Equal(CInt(Math.Ceiling(listings.Count / rows)), CInt(f.Manager().PageCount))
             Assert.Empty(f.Messages)
         End Using
     End Sub

@@ -206,7 +206,8 @@ Public Class ThematicSeriesTests
         Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
             Dim frame = FrameWithLayers(f.App, f.Folder)
             Dim ids = GiveLayerIDs(frame.Map)
-            Dim dlg = ShowThemeDialog(frame, CType(CallGeneral("NewThemeProperties"), IPropertySet), "Theme 1")
+            ' The saved set names a layer no longer in the map after towns: towns keep their saved state.
+            Dim dlg = ShowThemeDialog(frame, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(2), True}, {"GONE", False}}), "Theme 1")
             dlg.tvwLayers.Nodes(ids(1)).Checked = False
             dlg.SSTabThemeProps.SelectedIndex = 1
             ClickNode(dlg.tvwLayerOrder, dlg.tvwLayerOrder.Nodes(ids(2)))
@@ -333,6 +334,20 @@ Public Class ThematicSeriesTests
             mgr.SetMapToPageNumber(3)
             Assert.Contains("Page number out of range", Assert.Single(shown))
             Assert.Equal({True, False, False}, Visibility(map))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A series frame beside a frame of two themes: on theme 2's pages (the series' pages again) the series' after-macro,
+    ''' a tool, runs as well, and the tool's failure (the geoprocessor here runs none) reaches the caller.
+    ''' </summary>
+    <Fact>
+    Public Sub SeriesAfterMacroRunsOnTheSeriesPagesOfEveryTheme()
+        Using f As New PageRendererTests.SeriesDocument()
+            Dim frame = FrameWithLayers(f.App, f.Folder)
+            Dim towns = New Dictionary(Of String, Boolean) From {{GiveLayerIDs(frame.Map)(0), True}}
+            StoreThemes(frame, ("THEME1", "One", True, MakeTheme(towns)), ("THEME2", "Two", True, MakeTheme(towns)))
+            Assert.Contains("Stamp", Assert.Throws(Of COMException)(Sub() PageRendererTests.RendererWithToolMacro(f, "After").SetLayoutToPage(6)).Message)
         End Using
     End Sub
 

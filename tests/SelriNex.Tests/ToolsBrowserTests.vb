@@ -57,7 +57,8 @@ Public Class ToolsBrowserTests
     ''' <summary>
     ''' Tools: Merge PDFs lists the files chosen, moves and removes them (a block already at the top or bottom stays
     ''' where it is), writes the merge script beside the output chosen and runs it with the host's Python (found past an
-    ''' older version's key that names no Python): the merged file holds the files' pages in the list's order.
+    ''' older version's key that names no Python): the merged file holds the files' pages in the list's order; the
+    ''' listed files are then deleted, as asked.
     ''' </summary>
     <Fact>
     Public Sub MergePdfsMergesTheListedFilesInTheirOrder()
@@ -95,8 +96,10 @@ Public Class ToolsBrowserTests
                 merge.cmdBrowse.PerformClick()
                 Assert.True(merge.OK_Button.Enabled)
                 Registry.LocalMachine.CreateSubKey("Software\ESRI\Python10.0").Close()
+                merge.chkDeletePDFs.Checked = True
                 merge.OK_Button.PerformClick()
                 Assert.True(merge.IsDisposed)
+                Assert.Equal({"b.pdf", "merged.pdf"}, Directory.GetFiles(folder, "*.pdf").Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n))
                 Assert.Empty(d.Captions)
                 Assert.Empty(d.Errors)
             End Using
@@ -150,12 +153,12 @@ Public Class ToolsBrowserTests
             Click(f.App, "VelteTro.ExportLayoutsToMXDs")
             Assert.False(enabledBefore)
             Assert.Equal({"Export", "Export to MXD"}, d.Captions)
-            Assert.Equal({"Atlas_Appendix_Notes", "Atlas_Sheets_Cover", "Atlas_Sheets_Key", "Atlas_Sheets_Sheet", "Map Series Layouts_Town Series", "Page Layouts_Detail"},
+            Assert.Equal({"Atlas_Appendix_Notes.mxd", "Atlas_Sheets_Cover.mxd", "Atlas_Sheets_Key.mxd", "Atlas_Sheets_Sheet.mxd", "Map Series Layouts_Town Series.mxd", "Page Layouts_Detail.mxd"},
                          System.IO.Directory.GetFiles(output).Select(Function(p) System.IO.Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal))
             Assert.Equal("PageLayout1", f.Toc.ActiveKey)
             Assert.Equal({"Overview"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
 
-            f.App.OpenDocument(System.IO.Path.Combine(output, "Atlas_Sheets_Key"))
+            f.App.OpenDocument(System.IO.Path.Combine(output, "Atlas_Sheets_Key.mxd"))
             Assert.Equal({"Key"}, LayoutTests.Texts(f.App.MxDocument.PageLayout))
             Assert.Equal("BookLayout1Section1Template3", f.Toc.ActiveKey)
             Assert.Empty(d.Errors)

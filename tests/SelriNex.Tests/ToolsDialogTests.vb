@@ -248,7 +248,8 @@ Public Class ToolsDialogTests
 
     ''' <summary>
     ''' A raster layer (held by its file path, the host's form) whose folder moved: listed by its file's folder (mend: an
-    ''' empty name string is not parsed) and reconnected in the new folder (mend: its file path is compared in upper case).
+    ''' empty name string is not parsed) and reconnected in the new folder (mend: its file path is compared in upper case),
+    ''' in all layers as well.
     ''' </summary>
     <Fact>
     Public Sub ReplacePathsReconnectsARasterLayerByItsFilePath()
@@ -273,6 +274,20 @@ Public Class ToolsDialogTests
             Assert.Equal({SeriesIndexTests.HostPath(before).ToUpper()}, listed)
             Assert.True(raster.Valid)
             Assert.Equal(SeriesIndexTests.HostPath(System.IO.Path.Combine(after, "dem.tif")).ToUpper(), raster.FilePath)
+
+            ' Replacing in all layers finds it by its file path too.
+            Directory.Move(after, before)
+            d.OnForm = Sub(form)
+                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
+                           dialog.OptReplaceAll.Checked = True
+                           dialog.txtSearchPath.Text = SeriesIndexTests.HostPath(after)
+                           dialog.TxtReplacePath.Text = SeriesIndexTests.HostPath(before)
+                           dialog.cmdOK.PerformClick()
+                       End Sub
+            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            Assert.True(raster.Valid)
+            Assert.Equal(SeriesIndexTests.HostPath(System.IO.Path.Combine(before, "dem.tif")).ToUpper(), raster.FilePath)
+            Assert.Empty(d.Errors)
         End Using
     End Sub
 
