@@ -206,7 +206,7 @@ Public Class ThematicSeriesTests
         Using f As New MapSeriesTests.HostFixture(collectMessages:=False)
             Dim frame = FrameWithLayers(f.App, f.Folder)
             Dim ids = GiveLayerIDs(frame.Map)
-            ' The saved set names a layer no longer in the map after towns: towns keep their saved state.
+            ' The saved set names a layer no longer in the map after rivers: rivers keep their saved state.
             Dim dlg = ShowThemeDialog(frame, MakeTheme(New Dictionary(Of String, Boolean) From {{ids(2), True}, {"GONE", False}}), "Theme 1")
             dlg.tvwLayers.Nodes(ids(1)).Checked = False
             dlg.SSTabThemeProps.SelectedIndex = 1
