@@ -261,15 +261,19 @@ Public Class ToolsDialogTests
             f.App.MxDocument.FocusMap.AddLayer(raster)
             Directory.Move(before, after)
             Dim listed As String() = Nothing
-            d.OnForm = Sub(form)
-                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
-                           dialog.CmdListCurrent.PerformClick()
-                           listed = dialog.lstExistingPaths.Items.Cast(Of String)().ToArray()
-                           dialog.txtSearchPath.Text = SeriesIndexTests.HostPath(before)
-                           dialog.TxtReplacePath.Text = SeriesIndexTests.HostPath(after)
-                           dialog.cmdOK.PerformClick()
-                       End Sub
-            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            Dim replace = Sub(search As String, by As String, all As Boolean)
+                              d.OnForm = Sub(form)
+                                             Dim dialog = CType(form, VelteTro.frmReplacePaths)
+                                             If all Then dialog.OptReplaceAll.Checked = True
+                                             dialog.CmdListCurrent.PerformClick()
+                                             listed = dialog.lstExistingPaths.Items.Cast(Of String)().ToArray()
+                                             dialog.txtSearchPath.Text = SeriesIndexTests.HostPath(search)
+                                             dialog.TxtReplacePath.Text = SeriesIndexTests.HostPath(by)
+                                             dialog.cmdOK.PerformClick()
+                                         End Sub
+                              Click(f.App, "VelteTro.ReplacePathsInLayouts")
+                          End Sub
+            replace(before, after, False)
             Assert.Empty(d.Errors)
             Assert.Equal({SeriesIndexTests.HostPath(before).ToUpper()}, listed)
             Assert.True(raster.Valid)
@@ -277,14 +281,7 @@ Public Class ToolsDialogTests
 
             ' Replacing in all layers finds it by its file path too.
             Directory.Move(after, before)
-            d.OnForm = Sub(form)
-                           Dim dialog = CType(form, VelteTro.frmReplacePaths)
-                           dialog.OptReplaceAll.Checked = True
-                           dialog.txtSearchPath.Text = SeriesIndexTests.HostPath(after)
-                           dialog.TxtReplacePath.Text = SeriesIndexTests.HostPath(before)
-                           dialog.cmdOK.PerformClick()
-                       End Sub
-            Click(f.App, "VelteTro.ReplacePathsInLayouts")
+            replace(after, before, True)
             Assert.True(raster.Valid)
             Assert.Equal(SeriesIndexTests.HostPath(System.IO.Path.Combine(before, "dem.tif")).ToUpper(), raster.FilePath)
             Assert.Empty(d.Errors)
